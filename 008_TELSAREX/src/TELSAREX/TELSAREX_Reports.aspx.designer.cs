@@ -1,0 +1,36 @@
+namespace TELSAREX
+{
+    public partial class TELSAREX_Reports
+    {
+        protected global::AjaxControlToolkit.ToolkitScriptManager ToolkitScriptManager1;
+        protected global::System.Web.UI.UpdatePanel UpdatePanel1;
+        protected global::System.Web.UI.WebControls.Table tblHeader;
+        protected global::System.Web.UI.WebControls.Label lblDate;
+        protected global::System.Web.UI.WebControls.Table tblSearch;
+        protected global::System.Web.UI.WebControls.RadioButtonList rblActiveOption;
+        protected global::System.Web.UI.WebControls.Button btnClearAll;
+        protected global::EditableControls.EditableDropDownList ddlOrderNo;
+        protected global::EditableControls.EditableDropDownList ddlPartNo;
+        protected global::EditableControls.EditableDropDownList ddlSection;
+        protected global::EditableControls.EditableDropDownList ddlSector;
+        protected global::System.Web.UI.WebControls.DropDownList ddlOrderBy;
+        protected global::System.Web.UI.WebControls.DropDownList ddlOutput;
+        protected global::System.Web.UI.WebControls.Table Table2;
+        protected global::System.Web.UI.WebControls.Button btnSubmit;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl divGrid;
+        protected global::System.Web.UI.WebControls.Table tblAllRecord;
+        protected global::System.Web.UI.WebControls.GridView grdTELSAREX;
+        protected global::System.Web.UI.WebControls.Button btnGrid;
+        protected global::System.Web.UI.WebControls.HiddenField hdfieldTotalRecord;
+        protected global::System.Web.UI.WebControls.Button btnShowPopup;
+        protected global::AjaxControlToolkit.ModalPopupExtender ModalPopupAlertMsg;
+        protected global::System.Web.UI.WebControls.Panel pnlpopup;
+        protected global::System.Web.UI.WebControls.Label Label1;
+        protected global::System.Web.UI.WebControls.ImageButton imgBtnClose;
+        protected global::System.Web.UI.WebControls.Image imgInfo;
+        protected global::System.Web.UI.WebControls.Label lblMessage;
+        protected global::System.Web.UI.WebControls.Button btnNo;
+        protected global::System.Web.UI.UpdateProgress UpdateProgress1;
+        protected global::AjaxControlToolkit.AlwaysVisibleControlExtender AlwaysVisibleControlExtender1;
+    }
+}

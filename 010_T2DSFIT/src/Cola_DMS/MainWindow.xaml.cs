@@ -1,0 +1,9 @@
+using System.Windows;
+
+namespace COLA_DMS
+{
+    public partial class MainWindow : Window
+    {
+
+    }
+}

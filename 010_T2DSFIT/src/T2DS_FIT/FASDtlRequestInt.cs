@@ -1,0 +1,34 @@
+namespace T2DS_FIT
+{
+    using System;
+    using System.Data.Entity;
+    using System.ComponentModel.DataAnnotations.Schema;
+    
+    /// <summary>
+    /// Most numeric and date columns are nullable, so consumers must check HasValue before
+    /// arithmetic.
+    /// </summary>
+    public class FASDtlRequestInt
+    {
+        public string AssemLineAbbrv { get; set; }
+        public string FASAsmblLn { get; set; }
+        public Nullable<int> FASCmplQty { get; set; }
+        public Nullable<System.DateTime> FASDueDt { get; set; }
+        public string FASOrdNbr { get; set; }
+        public Nullable<int> FASOrdQty { get; set; }
+        public Nullable<int> FASPrgrsPnt { get; set; }
+        public Nullable<int> FASUnfilledQty { get; set; }
+        public Nullable<bool> OrdBldRequest { get; set; }
+        public Nullable<System.DateTime> OrdBldRequiredDt { get; set; }
+        public string OrdCatlgNbr { get; set; }
+        public string OrdCdDesc { get; set; }
+        public string OrderFO { get; set; }
+        public string OrderJobName { get; set; }
+        public string OrderLineNum { get; set; }
+        public string OrderLineSL { get; set; }
+        public string OrderLineSS { get; set; }
+        public string OrdMfgPartNbr { get; set; }
+        public string OrdProdLn { get; set; }
+        public Nullable<int> TotReqQty { get; set; }
+    }
+}

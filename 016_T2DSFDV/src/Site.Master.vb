@@ -1,0 +1,11 @@
+Imports System.Web
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+
+Public Class Site
+    Inherits System.Web.UI.MasterPage
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    End Sub
+
+End Class
