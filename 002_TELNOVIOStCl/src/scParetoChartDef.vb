@@ -70,16 +70,16 @@ Public Class scParetoChartDef
         Select Case MenuItem
             Case Is = emParetoDrillDownType.Affected
                 Return "Affected Area"
-            Case Is = emParetoDrillDownType.Associate
+            Case Is = emParetoDrillDownType.Associates
                 Return "Associates"
-            Case Is = emParetoDrillDownType.Defect
+            Case Is = emParetoDrillDownType.Defects
                 Return "Defects"
-            Case Is = emParetoDrillDownType.Device
+            Case Is = emParetoDrillDownType.Devices
                 Return "Devices"
-            Case Is = emParetoDrillDownType.Disposition
+            Case Is = emParetoDrillDownType.Dispositions
                 Return "Dispositions"
-            ' ESDLlocation appears in the menu as "Area Program".
-            Case Is = emParetoDrillDownType.ESDLlocation
+            ' AreaPrograms appears in the menu as "Area Program".
+            Case Is = emParetoDrillDownType.AreaPrograms
                 Return "Area Program"
             Case Is = emParetoDrillDownType.Responsible
                 Return "Responsible Area"

@@ -87,7 +87,7 @@ namespace TELSAREX_LIB
             // dates.
             DateTime dt = System.DateTime.Now;
 
-            iTextSharp.text.Font tempFont = iTextSharp.text.FontFactory.GetFont("Arial", 8, iTextSharp.text.Font.ITALIC, iTextSharp.text.Color.BLUE);
+            iTextSharp.text.Font tempFont = iTextSharp.text.FontFactory.GetFont("Arial", 8, iTextSharp.text.Font.ITALIC, iTextSharp.text.BaseColor.Blue);
             iTextSharp.text.pdf.PdfPTable tableFooter = new iTextSharp.text.pdf.PdfPTable(2);
             tableFooter.TotalWidth = 700;
             tableFooter.DefaultCell.Border = 0;
