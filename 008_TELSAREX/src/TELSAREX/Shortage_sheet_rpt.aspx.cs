@@ -128,10 +128,10 @@ namespace TELSAREX
                         Text.Font FontDetail = Text.FontFactory.GetFont("Arial", 8);
                         Text.Font FontTitle2 = Text.FontFactory.GetFont("Arial", 12, Text.Font.ITALIC);
                         Text.Font FontHeader = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD);
-                        Text.Font FontHeader1 = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD, Text.Color.BLUE);
+                        Text.Font FontHeader1 = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD, Text.BaseColor.Blue);
                         // Landscape Letter is 792 points wide, less 25-point margins on each side,
                         // which leaves 742. The 700-point locked table width fits inside that.
-                        Text.Document document = new Text.Document(Text.PageSize.LETTER.Rotate(), 25, 25, 25, 25);
+                        Text.Document document = new Text.Document(Text.PageSize.Letter.Rotate(), 25, 25, 25, 25);
                         MemoryStream stream = new MemoryStream();
                         Text.pdf.PdfWriter writer = Text.pdf.PdfWriter.GetInstance(document, stream);
                         document.Open();
@@ -255,7 +255,7 @@ namespace TELSAREX
                                 // line, then a blank row.
                                 Text.pdf.PdfPCell cell1 = new Text.pdf.PdfPCell(new Text.Paragraph("Part", FontHeader));
                                 cell1.HorizontalAlignment = 0;
-                                cell1.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell1.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell1);
 
                               
@@ -263,7 +263,7 @@ namespace TELSAREX
 
                                 Text.pdf.PdfPCell cell2 = new Text.pdf.PdfPCell(new Text.Paragraph("Qty", FontHeader));
                                 cell2.HorizontalAlignment = 1;
-                                cell2.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell2.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell2);
 
                                
@@ -271,71 +271,71 @@ namespace TELSAREX
 
                                 Text.pdf.PdfPCell cell3 = new Text.pdf.PdfPCell(new Text.Paragraph("CompDesc", FontHeader));
                                 cell3.HorizontalAlignment = 0;
-                                cell3.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell3.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell3);
 
 
                                 Text.pdf.PdfPCell cell4 = new Text.pdf.PdfPCell(new Text.Paragraph("OFO Comments", FontHeader));
                                 cell4.HorizontalAlignment = 0;
-                                cell4.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell4.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell4);
                                 Text.pdf.PdfPCell cell5 = new Text.pdf.PdfPCell(new Text.Paragraph("Promised", FontHeader));
                                 cell5.HorizontalAlignment = 0;
-                                cell5.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell5.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell5);
                                 Text.pdf.PdfPCell cell6 = new Text.pdf.PdfPCell(new Text.Paragraph("In", FontHeader));
                                 cell6.HorizontalAlignment = 0;
-                                cell6.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell6.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell6);
 
                                 Text.pdf.PdfPCell cell7 = new Text.pdf.PdfPCell(new Text.Paragraph("In Qty", FontHeader));
                                 cell7.HorizontalAlignment = 0;
-                                cell7.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell7.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell7);
 
                                 Text.pdf.PdfPCell cell8 = new Text.pdf.PdfPCell(new Text.Paragraph("Closure Comments", FontHeader));
                                 cell8.HorizontalAlignment = 0;
-                                cell8.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell8.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell8);
                                  
                                 Text.pdf.PdfPCell cell11 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.PartNumber, FontTitle));
                                 cell11.HorizontalAlignment = 0;
-                                cell11.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell11.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell11);
 
                                 Text.pdf.PdfPCell cell22 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Quantity.ToString(), FontTitle));
                                 cell22.HorizontalAlignment = 1;
-                                cell22.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell22.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell22);
 
 
 
 
-                                Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Part_Name, FontDetail));
+                                Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.PartDesc, FontDetail));
                                 cell33.HorizontalAlignment = 0;
-                                cell33.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell33.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell33);
                                 Text.pdf.PdfPCell cell44 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.OFO_Comments.ToString(), FontDetail));
                                 cell44.HorizontalAlignment = 0;
-                                cell44.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell44.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell44);
                                 Text.pdf.PdfPCell cell55 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Promised, FontTitle));
                                 cell55.HorizontalAlignment = 0;
-                                cell55.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell55.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell55);
                                 Text.pdf.PdfPCell cell66 = new Text.pdf.PdfPCell(new Text.Paragraph(" ", FontDetail));
                                 cell66.HorizontalAlignment =0;
-                                cell66.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell66.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell66);
 
                                 Text.pdf.PdfPCell cell77 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.In_Qty, FontDetail));
                                 cell77.HorizontalAlignment = 0;
-                                cell77.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell77.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell77);
 
                                 Text.pdf.PdfPCell cell88 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Closure_comments.ToString(), FontDetail));
                                 cell88.HorizontalAlignment = 0;
-                                cell88.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell88.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell88);
 
 
@@ -347,23 +347,23 @@ namespace TELSAREX
                                 Text.pdf.PdfPCell cell111 = new Text.pdf.PdfPCell(new Text.Paragraph("WC  " + ListRecord.Cell, FontDetail));
                                 cell111.HorizontalAlignment = 0;
                                 cell111.Colspan = 2;
-                                cell111.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell111.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell111);
 
                                 Text.pdf.PdfPCell cell222 = new Text.pdf.PdfPCell(new Text.Paragraph("ShortDate:  " + ListRecord.ShortDate, FontDetail));
                                 cell222.HorizontalAlignment = 0;
-                                cell222.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell222.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell222);
 
                                 Text.pdf.PdfPCell cell333 = new Text.pdf.PdfPCell(new Text.Paragraph("ShortType:  " + ListRecord .ShortType, FontDetail));
                                 cell333.HorizontalAlignment = 0;
-                                cell333.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell333.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                table.AddCell(cell333);
 
                                 Text.pdf.PdfPCell cell444 = new Text.pdf.PdfPCell(new Text.Paragraph("Reason: " + ListRecord.Reason.ToString(), FontDetail));
                                 cell444.HorizontalAlignment = 0;
                                 cell444.Colspan = 4;
-                                cell444.BackgroundColor = new Text.Color(Color.Yellow);
+                                cell444.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell444);
 
                                 // This full-width empty cell has a default border, so it works as
@@ -434,8 +434,8 @@ namespace TELSAREX
             Text.Font FontDetail = Text.FontFactory.GetFont("Arial", 8);
             Text.Font FontTitle2 = Text.FontFactory.GetFont("Arial", 12, Text.Font.ITALIC);
             Text.Font FontHeader = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD);
-            Text.Font FontHeader1 = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD, Text.Color.BLUE);
-            Text.Document document = new Text.Document(Text.PageSize.LETTER.Rotate(), 25, 25, 25, 25);
+            Text.Font FontHeader1 = Text.FontFactory.GetFont("Arial", 10, Text.Font.BOLD, Text.BaseColor.Blue);
+            Text.Document document = new Text.Document(Text.PageSize.Letter.Rotate(), 25, 25, 25, 25);
             MemoryStream stream = new MemoryStream();
             Text.pdf.PdfWriter writer = Text.pdf.PdfWriter.GetInstance(document, stream);
             document.Open();
@@ -584,7 +584,7 @@ namespace TELSAREX
 
 
 
-                        Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Part_Name, FontDetail));
+                        Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.PartDesc, FontDetail));
                         cell33.HorizontalAlignment = 0;
                         table.AddCell(cell33);
                         Text.pdf.PdfPCell cell44 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.OFO_Comments.ToString(), FontDetail));

@@ -47,7 +47,7 @@ namespace TELSAREX
                 doc.AddSubject("Export to PDF");
                 doc.Open();
                 //Adding table with 7 columns
-                Table t = new Table(7);
+                iTextSharp.text.Table t = new iTextSharp.text.Table(7);
                 t.Padding = 2;
                 t.Spacing = 0;
                 // These relative widths add up to 100, so each one reads as a percent of the table
@@ -61,7 +61,7 @@ namespace TELSAREX
                 c.Leading = 30f;
                 c.Colspan = 7;
                 c.Border = 0;
-                c.BackgroundColor = new iTextSharp.text.Color(System.Drawing.Color.Gray);
+                c.BackgroundColor = new iTextSharp.text.BaseColor(System.Drawing.Color.Gray);
 
                 t.AddCell(c);
 
@@ -188,7 +188,7 @@ namespace TELSAREX
             Byte[] bytes;
 
             //Create an iTextSharp Document which is an abstraction of a PDF but **NOT** a PDF
-            Document document = new Document(PageSize.LETTER, 50, 50, 50, 50);
+            Document document = new Document(PageSize.Letter, 50, 50, 50, 50);
 
             //Create a stream that we can write to, in this case a MemoryStream
             using (MemoryStream memoryStream = new MemoryStream())

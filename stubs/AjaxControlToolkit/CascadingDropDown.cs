@@ -1,0 +1,57 @@
+// Stand-in for AjaxControlToolkit's CascadingDropDown: fills the target DropDownList in the browser from a
+// script service method (ServicePath/ServiceMethod, JSON body {knownCategoryValues: "Cat1:v1;Cat2:v2;"}, the
+// selected values of the parent lists up the ParentControlID chain) and refills it whenever the parent changes.
+// On a postback the value chosen in the browser is added to the list's items so that SelectedValue reads it.
+using System.Collections.Specialized;
+using System.Web.UI.WebControls;
+
+namespace AjaxControlToolkit
+{
+    public class CascadingDropDown : ExtenderControlBase
+    {
+        public string ParentControlID { get; set; }
+        public string Category { get; set; }
+        public string PromptText { get; set; }
+        public string ServicePath { get; set; }
+        public string ServiceMethod { get; set; }
+
+        // "Reason1:3;Reason2:5;" -> {Reason1: 3, Reason2: 5}; a missing category reads as null.
+        public static StringDictionary ParseKnownCategoryValuesString(string knownCategoryValues)
+        {
+            StringDictionary values = new StringDictionary();
+            foreach (string pair in (knownCategoryValues ?? "").Split(';'))
+            {
+                int colon = pair.IndexOf(':');
+                if (colon > 0) values[pair.Substring(0, colon)] = pair.Substring(colon + 1);
+            }
+            return values;
+        }
+
+        protected override void OnInit(System.EventArgs e)
+        {
+            base.OnInit(e);
+            var list = FindTarget(TargetControlID) as ListControl;
+            if (list == null || !Page.IsPostBack) return;
+            string posted = Page.Request.Form[list.UniqueID];
+            if (!string.IsNullOrEmpty(posted) && list.Items.FindByValue(posted) == null) list.Items.Add(new ListItem(posted, posted));
+        }
+
+        protected override void OnPreRender(System.EventArgs e)
+        {
+            base.OnPreRender(e);
+            var list = FindTarget(TargetControlID);
+            if (list == null) return;
+            var parent = FindTarget(ParentControlID);
+            string url = ResolveUrl(ServicePath) + "/" + ServiceMethod;
+            Page.ClientScript.RegisterStartupScript(GetType(), ClientID, "(function(){var d=document.getElementById('" + list.ClientID + "');" +
+                "var p=" + (parent == null ? "null" : "document.getElementById('" + parent.ClientID + "')") + ";" +
+                "d.cddCategory='" + Category + "';d.cddParent=p;var chosen=d.value;" +
+                "function load(){var k='';for(var a=p;a;a=a.cddParent){if(!a.value){d.options.length=0;d.add(new Option('" + PromptText + "',''));d.disabled=true;d.dispatchEvent(new Event('change'));return;}k=a.cddCategory+':'+a.value+';'+k;}" +
+                "var x=new XMLHttpRequest();x.open('POST','" + url + "');x.setRequestHeader('Content-Type','application/json; charset=utf-8');" +
+                "x.onload=function(){var r=JSON.parse(x.responseText);r=r.d||r;d.options.length=0;d.add(new Option('" + PromptText + "',''));" +
+                "for(var i=0;i<r.length;i++){d.add(new Option(r[i].name,r[i].value));}d.value=chosen;if(d.selectedIndex<0)d.value='';d.disabled=false;d.dispatchEvent(new Event('change'));};" +
+                "x.send(JSON.stringify({knownCategoryValues:k}));}" +
+                "d.addEventListener('change',function(){chosen=d.value;});if(p)p.addEventListener('change',load);load();})();", true);
+        }
+    }
+}
