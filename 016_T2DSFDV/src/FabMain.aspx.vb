@@ -690,7 +690,7 @@ Partial Public Class FabMain
         cellFirst.Colspan = 2
         cellFirst.HorizontalAlignment = PdfPCell.ALIGN_CENTER
         cellFirst.Border = Rectangle.NO_BORDER
-        cellFirst.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#E47F00"))
+        cellFirst.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#E47F00"))
         htmlTable.AddCell(cellFirst)
         'Added a sell to leave space between Header Table & Filter Information
         Dim cellEmpty As New PdfPCell(New Paragraph(""))
@@ -723,11 +723,11 @@ Partial Public Class FabMain
         cellNewEmpty.Border = iTextSharp.text.Rectangle.NO_BORDER
         htmlNewTable.AddCell(cellNewEmpty)
         Dim samImgCell As New PdfPCell(New Paragraph(""))
-        samImgCell.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#4FA600"))
+        samImgCell.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#4FA600"))
         htmlNewTable.AddCell(samImgCell)
         Dim cellNewHeader1 As New PdfPCell(New Paragraph("% Completed by MO"))
         cellNewHeader1.HorizontalAlignment = PdfPCell.ALIGN_CENTER
-        cellNewHeader1.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#4FA600"))
+        cellNewHeader1.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#4FA600"))
         htmlNewTable.AddCell(cellNewHeader1)
         ''First Line End
 
@@ -909,7 +909,7 @@ Partial Public Class FabMain
         ' MapPath("Pdf") resolves relative to the requesting page's folder. That folder must exist
         ' and be writable, or FileStream throws. FileMode.Create overwrites a file of the same
         ' name, as happens for two exports in one second.
-        Dim fs = New FileStream(Server.MapPath("Pdf") & "\" + fileName, FileMode.Create)
+        Dim fs = New FileStream(Server.MapPath("Pdf") & "/" + fileName, FileMode.Create)
 
         Dim myDocument As Document = New Document(PageSize.A4.Rotate(), 50, 50, 20, 20)
         Dim imagetable As PdfPTable
@@ -931,7 +931,7 @@ Partial Public Class FabMain
         cellFirst.Colspan = 2
         cellFirst.HorizontalAlignment = PdfPCell.ALIGN_CENTER
         cellFirst.Border = Rectangle.NO_BORDER
-        cellFirst.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#E47F00"))
+        cellFirst.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#E47F00"))
         htmlTable.AddCell(cellFirst)
         'Added a sell to leave space between Header Table & Filter Information
         Dim cellEmpty As New PdfPCell(New Paragraph(""))
@@ -959,11 +959,11 @@ Partial Public Class FabMain
         cellNewEmpty.Border = iTextSharp.text.Rectangle.NO_BORDER
         htmlNewTable.AddCell(cellNewEmpty)
         Dim samImgCell As New PdfPCell(New Paragraph(""))
-        samImgCell.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#4FA600"))
+        samImgCell.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#4FA600"))
         htmlNewTable.AddCell(samImgCell)
         Dim cellNewHeader1 As New PdfPCell(New Paragraph("% Completed by MO"))
         cellNewHeader1.HorizontalAlignment = PdfPCell.ALIGN_CENTER
-        cellNewHeader1.BackgroundColor = New iTextSharp.text.Color(ColorTranslator.FromHtml("#4FA600"))
+        cellNewHeader1.BackgroundColor = New iTextSharp.text.BaseColor(ColorTranslator.FromHtml("#4FA600"))
         htmlNewTable.AddCell(cellNewHeader1)
         ''First Line End
 

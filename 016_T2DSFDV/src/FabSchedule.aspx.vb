@@ -437,7 +437,7 @@ Public Class FabSchedule
             ' After binding, the detail grid always follows the first row of the current page, not
             ' an earlier selection.
             Dim lblFABHdrId As Label = DirectCast(grdCommonHeader.Rows(0).Cells(6).FindControl("lblFABHdrId"), Label)
-            hdfieldFabHdrId.Value = lblFABHdrId.ToString()
+            hdfieldFabHdrId.Value = lblFABHdrId.Text
             RefreshFASOrderDetail(Integer.Parse(lblFABHdrId.Text), MetalType)
         Else
             lblMessage.Text = "Data not available."
@@ -590,7 +590,7 @@ Public Class FabSchedule
             boundFieldNote.DataField = "Note"
             grdCommonHeader.DataBind()
             Dim lblFABHdrId As Label = DirectCast(grdCommonHeader.Rows(0).Cells(6).FindControl("lblFABHdrId"), Label)
-            hdfieldFabHdrId.Value = lblFABHdrId.ToString()
+            hdfieldFabHdrId.Value = lblFABHdrId.Text
             RefreshFASOrderDetail(Integer.Parse(lblFABHdrId.Text), MetalType)
         Else
             lblMessage.Text = "Data not available."
@@ -694,7 +694,7 @@ Public Class FabSchedule
                 dtCuHeader.Dispose()
             End Try
             Dim lblFABHdrId As Label = DirectCast(grdCommonHeader.Rows(0).Cells(6).FindControl("lblFABHdrId"), Label)
-            hdfieldFabHdrId.Value = lblFABHdrId.ToString()
+            hdfieldFabHdrId.Value = lblFABHdrId.Text
             RefreshFASOrderDetail(Integer.Parse(lblFABHdrId.Text), MetalType)
         Else
             lblMessage.Text = "Data not available."
@@ -754,7 +754,7 @@ Public Class FabSchedule
             boundFieldUniqueParts.DataField = "UniqueParts"
             grdCommonHeader.DataBind()
             Dim lblFABHdrId As Label = DirectCast(grdCommonHeader.Rows(0).Cells(6).FindControl("lblFABHdrId"), Label)
-            hdfieldFabHdrId.Value = lblFABHdrId.ToString()
+            hdfieldFabHdrId.Value = lblFABHdrId.Text
             RefreshFASOrderDetail(Integer.Parse(lblFABHdrId.Text), MetalType)
         Else
             ' An empty IB result still binds both grids, so rows left from an earlier filter are
@@ -980,18 +980,19 @@ Public Class FabSchedule
 
     Protected Sub Paginate(sender As Object, e As CommandEventArgs)
         Dim pageIndex As Integer = grdCommonHeader.PageIndex
-        ' Commands are compared case-insensitively. Only PageIndex is set here, and nothing is
-        ' rebound in this handler.
+        ' Commands are compared case-insensitively. The new PageIndex is set, then the grid is
+        ' rebound for the chosen metal type.
         Dim lower As String = e.CommandArgument.ToString().ToLower()
         If lower = "first" Then
             grdCommonHeader.PageIndex = 0
         ElseIf lower = "prev" Then
-            grdCommonHeader.PageIndex = pageIndex
+            grdCommonHeader.PageIndex = pageIndex - 1
         ElseIf lower = "next" Then
-            grdCommonHeader.PageIndex = pageIndex
+            grdCommonHeader.PageIndex = pageIndex + 1
         ElseIf lower = "last" Then
             grdCommonHeader.PageIndex = grdCommonHeader.PageCount
         End If
+        ImgQ2CNestListView_Click(sender, Nothing)
     End Sub
 
     Protected Sub grdCommonHeader_DataBound(sender As Object, e As EventArgs)
@@ -1062,18 +1063,20 @@ Public Class FabSchedule
 
     Protected Sub PaginateOrderDetail(sender As Object, e As CommandEventArgs)
         Dim pageIndex As Integer = grdFasOrderDetails.PageIndex
-        ' Commands are compared case-insensitively. Only PageIndex is set here, and nothing is
-        ' rebound in this handler.
+        ' Commands are compared case-insensitively. The new PageIndex is set, then the lines of
+        ' the header shown in the first detail row are rebound.
         Dim lower As String = e.CommandArgument.ToString().ToLower()
         If lower = "first" Then
             grdFasOrderDetails.PageIndex = 0
         ElseIf lower = "prev" Then
-            grdFasOrderDetails.PageIndex = pageIndex
+            grdFasOrderDetails.PageIndex = pageIndex - 1
         ElseIf lower = "next" Then
-            grdFasOrderDetails.PageIndex = pageIndex
+            grdFasOrderDetails.PageIndex = pageIndex + 1
         ElseIf lower = "last" Then
             grdFasOrderDetails.PageIndex = grdFasOrderDetails.PageCount
         End If
+        Dim lblFABHdrId As Label = DirectCast(grdFasOrderDetails.Rows(0).Cells(0).FindControl("lblFABHdrId"), Label)
+        RefreshFASOrderDetail(Integer.Parse(lblFABHdrId.Text), Integer.Parse(rdbMetalList.SelectedValue))
     End Sub
 
     Protected Sub grdFasOrderDetails_DataBound(sender As Object, e As EventArgs)

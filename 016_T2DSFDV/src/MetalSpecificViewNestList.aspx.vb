@@ -64,14 +64,58 @@ Partial Public Class MetalSpecificViewNestList
 
     End Sub
 
+    ''' <summary>
+    ''' Sends the nests for the query-string filters as an HTML table under an .xls name.
+    ''' </summary>
     Protected Sub ImgExcel_Click(sender As Object, e As ImageClickEventArgs)
-
+        Dim NestList As List(Of FAB_Schedule.NestListRecord) = SelectNestList()
+        If NestList.Count > 0 Then
+            Response.Clear()
+            Response.Charset = ""
+            Response.ContentType = "application/vnd.ms-excel"
+            Response.AppendHeader("content-disposition", "attachment; filename=" & ReturnFileName() & ".xls")
+            Dim sw As New System.IO.StringWriter()
+            Dim grid As New GridView()
+            grid.DataSource = NestList
+            grid.DataBind()
+            grid.RenderControl(New HtmlTextWriter(sw))
+            Response.Write(sw.ToString())
+            Response.End()
+        Else
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "alertmessage", "javascript:alert('Data does not exist.')", True)
+        End If
     End Sub
 
-
+    ''' <summary>
+    ''' Writes the same table to ~/Pdf/ and opens SendMail.aspx with it in a popup.
+    ''' </summary>
     Protected Sub ImgEmail_Click(sender As Object, e As ImageClickEventArgs)
-
+        Dim NestList As List(Of FAB_Schedule.NestListRecord) = SelectNestList()
+        If NestList.Count > 0 Then
+            Dim folderPath As String = Server.MapPath("~/Pdf/")
+            System.IO.Directory.CreateDirectory(folderPath)
+            Dim FileName As String = ReturnFileName() & ".xls"
+            Dim sw As New System.IO.StringWriter()
+            Dim grid As New GridView()
+            grid.DataSource = NestList
+            grid.DataBind()
+            grid.RenderControl(New HtmlTextWriter(sw))
+            System.IO.File.AppendAllText(folderPath & FileName, sw.ToString())
+            Dim url As String = "SendMail.aspx?filename=" & FileName & "&Flag=2"
+            ClientScript.RegisterStartupScript(Me.GetType(), "script", "window.open('" & url & "', 'popup_window', 'width=600,height=300,left=200,top=200,resizable=no');", True)
+        Else
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "alertmessage", "javascript:alert('Data does not exist.')", True)
+        End If
     End Sub
+
+    ''' <summary>
+    ''' The nests for the same query-string filters that Page_Load binds.
+    ''' </summary>
+    Private Function SelectNestList() As List(Of FAB_Schedule.NestListRecord)
+        Dim q = Request.QueryString
+        Return New FAB_Schedule().SelectMetalSpecificNestList(Integer.Parse(q("RelStatus")), Integer.Parse(q("MetalType")), q("AssyLine"),
+            If(q("Q2C") = "", Nothing, q("Q2C")), Integer.Parse(q("FABStDue")), If(q("FabStFromDt") = "", Nothing, q("FabStFromDt")), If(q("FabStToDt") = "", Nothing, q("FabStToDt")))
+    End Function
 
     Private Function ReturnFileName() As String
         ' The fixed substring offsets depend on this exact layout. The result reads

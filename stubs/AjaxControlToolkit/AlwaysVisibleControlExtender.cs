@@ -10,8 +10,6 @@ namespace AjaxControlToolkit
     {
         public VerticalSide VerticalSide { get; set; }
         public HorizontalSide HorizontalSide { get; set; }
-        public int VerticalOffset { get; set; }
-        public int HorizontalOffset { get; set; }
 
         protected override void OnPreRender(System.EventArgs e)
         {
@@ -20,8 +18,8 @@ namespace AjaxControlToolkit
             var style = (target as WebControl)?.Style ?? (target as System.Web.UI.HtmlControls.HtmlControl)?.Style;
             if (style == null) return;
             style["position"] = "fixed";
-            style[VerticalSide == VerticalSide.Bottom ? "bottom" : "top"] = VerticalSide == VerticalSide.Middle ? "50%" : VerticalOffset + "px";
-            style[HorizontalSide == HorizontalSide.Right ? "right" : "left"] = HorizontalSide == HorizontalSide.Center ? "50%" : HorizontalOffset + "px";
+            style[VerticalSide == VerticalSide.Bottom ? "bottom" : "top"] = VerticalSide == VerticalSide.Middle ? "50%" : "0";
+            style[HorizontalSide == HorizontalSide.Right ? "right" : "left"] = HorizontalSide == HorizontalSide.Center ? "50%" : "0";
         }
     }
 }

@@ -45,10 +45,10 @@ namespace AjaxControlToolkit
             string url = ResolveUrl(ServicePath) + "/" + ServiceMethod;
             Page.ClientScript.RegisterStartupScript(GetType(), ClientID, "(function(){var d=document.getElementById('" + list.ClientID + "');" +
                 "var p=" + (parent == null ? "null" : "document.getElementById('" + parent.ClientID + "')") + ";" +
-                "d.cddCategory='" + Category + "';d.cddParent=p;var chosen=d.value;" +
-                "function load(){var k='';for(var a=p;a;a=a.cddParent){if(!a.value){d.options.length=0;d.add(new Option('" + PromptText + "',''));d.disabled=true;d.dispatchEvent(new Event('change'));return;}k=a.cddCategory+':'+a.value+';'+k;}" +
+                "d.cddCategory='" + Category + "';d.cddParent=p;var chosen=d.value,seq=0;" +
+                "function load(){var k='',n=++seq;for(var a=p;a;a=a.cddParent){if(!a.value){d.options.length=0;d.add(new Option('" + PromptText + "',''));d.disabled=true;d.dispatchEvent(new Event('change'));return;}k=a.cddCategory+':'+a.value+';'+k;}" +
                 "var x=new XMLHttpRequest();x.open('POST','" + url + "');x.setRequestHeader('Content-Type','application/json; charset=utf-8');" +
-                "x.onload=function(){var r=JSON.parse(x.responseText);r=r.d||r;d.options.length=0;d.add(new Option('" + PromptText + "',''));" +
+                "x.onload=function(){if(n!==seq)return;var r=JSON.parse(x.responseText);r=r.d||r;d.options.length=0;d.add(new Option('" + PromptText + "',''));" +
                 "for(var i=0;i<r.length;i++){d.add(new Option(r[i].name,r[i].value));}d.value=chosen;if(d.selectedIndex<0)d.value='';d.disabled=false;d.dispatchEvent(new Event('change'));};" +
                 "x.send(JSON.stringify({knownCategoryValues:k}));}" +
                 "d.addEventListener('change',function(){chosen=d.value;});if(p)p.addEventListener('change',load);load();})();", true);

@@ -1,0 +1,186 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Text.RegularExpressions
+
+''' <summary>One test per job of the FAB web app, through HTTP against the running app on the rows Data.Load puts in.</summary>
+Public Class FabTests
+    Private Shared ReadOnly AppDir As String = FindAppDir()
+
+    Public Sub New()
+        Data.Load()
+    End Sub
+
+    <Fact>
+    Public Sub Dashboard_ShowsChartsAndPercentagesOfTheChosenNode()
+        Dim web = New Web().Get("FabMain.aspx?AssemblyLine=FAB")
+        Dim d = Date.Today.AddDays(-2).ToString("MM/dd/yyyy")
+        Assert.Contains("alt=""SM PRODUCTIVITY""", web.Html)
+        Assert.Contains("title=""" & d & ", 500 Pieces""", web.Html)
+        Assert.Contains("title=""" & StartDay.ToString("MM/dd/yyyy") & ", 210 Pieces""", web.Html)
+        Assert.Equal("50.00", web.Text("lblWeekToDate"))
+        Assert.Equal("50.00", web.Text("lblYrDt"))
+
+        Dim cu = Regex.Match(web.Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([^&]+)&#39;\)"">CU<")
+        web.Post("__EVENTTARGET", cu.Groups(1).Value, "__EVENTARGUMENT", cu.Groups(2).Value)
+        Assert.Contains("alt=""CU PRODUCTIVITY""", web.Html)
+        Assert.Contains("title=""" & Date.Today.AddDays(-1).ToString("MM/dd/yyyy") & ", 900 Pieces""", web.Html)
+        Assert.Equal("0.00", web.Text("lblYrDt"))
+    End Sub
+
+    <Fact>
+    Public Sub Dashboard_PdfAndMail()
+        Dim web = New Web().Get("FabMain.aspx?AssemblyLine=FAB")
+        web.Post("imgPdf.x", "3", "imgPdf.y", "3")
+        Assert.Equal("application/pdf", web.ContentType)
+        Dim pdf = PdfText(web.Body)
+        Assert.Contains("/Rotate 90", pdf)
+        Assert.Contains("(FAB DASHBOARD)", pdf)
+        Assert.Contains("Future Days : 14", pdf)
+        Assert.Contains("(50.00)", pdf)
+        Assert.Equal(4, Regex.Matches(pdf, "/Subtype\s*/Image").Count) ' two chart PNGs, each with its alpha mask
+
+        web.Get("FabMain.aspx?AssemblyLine=FAB").Post("ImgSendMail.x", "3", "ImgSendMail.y", "3")
+        Dim file = Regex.Match(web.Html, "window.open\('SendMail.aspx\?filename=(FabDashboard_[0-9_]+\.pdf)&Flag=1'").Groups(1).Value
+        ' The page writes to Server.MapPath("Pdf") & "\" & name, one file name on Linux.
+        Dim path = IO.Path.Combine(AppDir, "Pdf\" & file)
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(path))
+        IO.File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub Schedule_FiltersPagesAndShowsOrderDetails()
+        Dim web = New Web().Get("FabSchedule.aspx")
+        Assert.Contains("Displaying 1-5 of 6", web.Html)
+        Assert.Contains("Q2C-16-005", web.Grid("grdCommonHeader"))
+        Assert.DoesNotContain("Q2C-16-006", web.Grid("grdCommonHeader"))
+        Assert.Contains("K-CU-1", web.Grid("grdFasOrderDetails"))
+        Assert.Equal("1", Regex.Match(web.Html, "hdfieldFabHdrId"" value=""([^""]*)""").Groups(1).Value)
+
+        web.Post("ImageButton3.x", "1", "ImageButton3.y", "1")
+        Assert.Contains("Displaying 6-6 of 6", web.Html)
+        Assert.Contains("Q2C-16-006", web.Grid("grdCommonHeader"))
+
+        web.Post("__EVENTTARGET", web.Name("rdbMetalList"), "rdbMetalList", "2")
+        Assert.Contains("Displaying 1-1 of 1", web.Html)
+        Assert.Contains("Q2C-16-001", web.Grid("grdCommonHeader"))
+
+        web.Post("rdbMetalList", "0", "txtQ2C", "Q2C-16-003", "ImgQ2CNestListView.x", "1", "ImgQ2CNestListView.y", "1")
+        Assert.Contains("Displaying 1-1 of 1", web.Html)
+        Assert.Contains("Q2C-16-003", web.Grid("grdCommonHeader"))
+        web.Post("txtQ2C", "Q2C-NONE", "ImgQ2CNestListView.x", "1", "ImgQ2CNestListView.y", "1")
+        Assert.Matches("pnlpopup"" style=""[^""]*display:block", web.Html)
+        Assert.Equal("Data not available.", web.Text("lblMessage"))
+
+        web.Post("btnClear", "Clear")
+        Assert.Contains("Displaying 1-5 of 6", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Schedule_ExcelMailAndCuFolders()
+        Dim web = New Web().Get("FabSchedule.aspx")
+        Dim parts = {"P-1", "P-3", "CU-1", "IB-2"}
+        For metal = 0 To 3
+            Dim xls = New Web().Get("FabSchedule.aspx")
+            xls.Post("rdbMetalList", metal.ToString(), "ImgExcel.x", "1", "ImgExcel.y", "1")
+            Assert.Equal("application/vnd.ms-excel", xls.ContentType)
+            Assert.Contains(">" & If(metal = 2, "Q2C-16-001", "K-" & parts(metal)) & "<", xls.Html)
+        Next
+
+        web.Post("ImgSendMail.x", "1", "ImgSendMail.y", "1")
+        Dim file = "FabSchedule_" & Date.Now.ToString("MM_dd_yyyy") & ".xls"
+        Assert.Contains("SendMail.aspx?filename=" & file & "&Flag=2", web.Html)
+        Assert.Contains("Q2C-16-006", IO.File.ReadAllText(IO.Path.Combine(AppDir, "Pdf", file)))
+        IO.File.Delete(IO.Path.Combine(AppDir, "Pdf", file))
+
+        web.Post("__EVENTTARGET", web.Name("rdbMetalList"), "rdbMetalList", "2")
+        web.Post("__EVENTTARGET", web.Name("chkRCV"), "chkRCV", "on")
+        Assert.Contains("RCV Updated Successfully.", web.Html)
+        Assert.NotEqual(DBNull.Value, Scalar("SELECT FABHdrFolderRcvDt FROM FABHeaderData WHERE FABHdrId = 1"))
+        Assert.Equal(DBNull.Value, Scalar("SELECT FABHdrFolderMRPDt FROM FABHeaderData WHERE FABHdrId = 1"))
+    End Sub
+
+    <Fact>
+    Public Sub LineItemNotes_LoadAndSave()
+        Dim web = New Web().Get("FabSchedule.aspx")
+        web.Post("__EVENTTARGET", Regex.Match(web.Html, "&#39;([^&]*\$lnkQ2C)&#39;").Groups(1).Value)
+        Assert.Contains("window.open('LineItemNote.aspx?Q2C=Q2C-16-001&Id=1'", web.Html)
+        web.Get("LineItemNote.aspx?Q2C=Q2C-16-001&Id=1")
+        Assert.Contains("first note", web.Html)
+        web.Post("txtNewNotes", "cut the blanks again", "btnSave", "Save")
+        Assert.Contains("Line Item Notes Saved Successfully.", web.Html)
+        Assert.Contains("cut the blanks again", web.Html)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM FABHdrComment WHERE FABHdrId = 1 AND FABHdrCmt = 'cut the blanks again'")))
+
+        web.Get("LineItemNote.aspx?Q2C=Q2C-16-002&Id=2").Post("txtQ2C", "Q2C-16-001", "btnLoad", "Load")
+        Assert.Contains("cut the blanks again", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub NestLists_GridsAndExports()
+        Dim web = New Web().Get("FabSchedule.aspx").Post("ImgQ2CSpecificViewNestList.x", "1", "ImgQ2CSpecificViewNestList.y", "1")
+        Assert.Contains("window.open('Q2CSpecificViewNestList.aspx?Q2C=1'", web.Html)
+        web.Get("Q2CSpecificViewNestList.aspx?Q2C=1")
+        Assert.Contains("N-1", web.Grid("grdQ2CSpecificViewNestList"))
+        Dim xls = New Web().Get("Q2CSpecificViewNestList.aspx?Q2C=1").Post("ImgExcel.x", "1", "ImgExcel.y", "1")
+        Assert.Equal("application/vnd.ms-excel", xls.ContentType)
+        Assert.Contains(">N-1<", xls.Html)
+        web.Post("ImgEmail.x", "1", "ImgEmail.y", "1")
+        Dim file = Regex.Match(web.Html, "SendMail.aspx\?filename=(NestList_[0-9_]+\.xls)&Flag=2").Groups(1).Value
+        Assert.Contains(">N-1<", IO.File.ReadAllText(IO.Path.Combine(AppDir, "Pdf", file)))
+        IO.File.Delete(IO.Path.Combine(AppDir, "Pdf", file))
+
+        Const metal = "MetalSpecificViewNestList.aspx?RelStatus=0&MetalType=1&AssyLine=ALL&Q2C=&FABStDue=0&FabStFromDt=&FabStToDt="
+        web.Get(metal)
+        Dim grid = web.Grid("grdMetalSpecificViewNestList")
+        Assert.True(grid.Contains("N-1") AndAlso grid.Contains("N-3") AndAlso grid.Contains("N-5") AndAlso Not grid.Contains("N-7"), grid)
+        xls = New Web().Get(metal).Post("ImgExcel.x", "1", "ImgExcel.y", "1")
+        Assert.Contains(">N-5<", xls.Html)
+    End Sub
+
+    <Fact>
+    Public Sub SendMail_ValidatesTheForm()
+        Dim web = New Web().Get("SendMail.aspx?filename=FabTest.xls&Flag=2")
+        Assert.Equal("Email Fab Schedule", web.Text("lblHeading"))
+        web.Post("txtTo", "", "txtSubject", "", "btnSend", "Send")
+        Assert.Contains("<li>To is required.</li>", web.Html)
+        Assert.Contains("<li>Subject is required.</li>", web.Html)
+        Assert.Contains("alert('Invalid Data.')", web.Html)
+        web.Post("txtTo", "not-an-address", "txtSubject", "FAB", "btnSend", "Send")
+        Assert.Contains("<li>Enter a valid e-mail address.</li>", web.Html)
+        Assert.DoesNotContain("<li>Subject is required.</li>", web.Html)
+    End Sub
+
+    <Fact>
+    Public Sub DemoPrint_PieChartAndPdf()
+        Dim web = New Web().Get("DemoPrint.aspx")
+        Dim png = Convert.FromBase64String(Regex.Match(web.Html, "data:image/png;base64,([A-Za-z0-9+/=]+)").Groups(1).Value)
+        Assert.Equal(&H89, CInt(png(0)))
+        web.Post("btnExportPDF", "Export to PDF")
+        Assert.Equal("application/pdf", web.ContentType)
+        Assert.Equal(2, Regex.Matches(PdfText(web.Body), "/Subtype\s*/Image").Count) ' the pie PNG and its alpha mask
+    End Sub
+
+    ''' <summary>The PDF's text with its compressed streams inflated.</summary>
+    Private Shared Function PdfText(pdf As Byte()) As String
+        Dim raw = System.Text.Encoding.GetEncoding(28591).GetString(pdf)
+        Dim sb As New System.Text.StringBuilder(raw)
+        For Each m As Match In Regex.Matches(raw, "/FlateDecode.*?stream\r?\n", RegexOptions.Singleline)
+            Try
+                Using z As New DeflateStream(New MemoryStream(pdf, m.Index + m.Length + 2, pdf.Length - m.Index - m.Length - 2), CompressionMode.Decompress), r As New StreamReader(z, System.Text.Encoding.GetEncoding(28591))
+                    Dim buf(65535) As Char
+                    sb.Append(buf, 0, r.ReadBlock(buf, 0, buf.Length))
+                End Using
+            Catch ex As InvalidDataException
+            End Try
+        Next
+        Return sb.ToString()
+    End Function
+
+    Private Shared Function FindAppDir() As String
+        Dim d = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not Directory.Exists(IO.Path.Combine(d.FullName, "016_T2DSFDV"))
+            d = d.Parent
+        End While
+        Return IO.Path.Combine(d.FullName, "016_T2DSFDV", "src")
+    End Function
+End Class
