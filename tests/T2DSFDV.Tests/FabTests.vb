@@ -41,8 +41,7 @@ Public Class FabTests
 
         web.Get("FabMain.aspx?AssemblyLine=FAB").Post("ImgSendMail.x", "3", "ImgSendMail.y", "3")
         Dim file = Regex.Match(web.Html, "window.open\('SendMail.aspx\?filename=(FabDashboard_[0-9_]+\.pdf)&Flag=1'").Groups(1).Value
-        ' The page writes to Server.MapPath("Pdf") & "\" & name, one file name on Linux.
-        Dim path = IO.Path.Combine(AppDir, "Pdf\" & file)
+        Dim path = IO.Path.Combine(AppDir, "Pdf", file)
         Assert.StartsWith("%PDF", IO.File.ReadAllText(path))
         IO.File.Delete(path)
     End Sub
