@@ -207,6 +207,17 @@ Public Class scMESUpdateFull
             _dt_eto_workctr = Value
         End Set
     End Property
+    ''' <summary>
+    ''' The work centre whose due dates the scheduler sets: the routing step's own work centre.
+    ''' </summary>
+    Public Property due_wkr_cntr() As String
+        Get
+            Return _dt_eto_workctr
+        End Get
+        Set(ByVal Value As String)
+            _dt_eto_workctr = Value
+        End Set
+    End Property
     Public Property run_tm_tot() As Integer
         Get
             Return _run_tm_tot

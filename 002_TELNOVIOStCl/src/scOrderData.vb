@@ -165,6 +165,15 @@ Public Class scOrderData
         End Set
     End Property
 
+    ''' <summary>
+    ''' Line quantity, and the per-line increments that the FAS/FAB summary adds up; all start at 1
+    ''' like scOrderImportInfo.OrderLineQty.
+    ''' </summary>
+    Public Property OrderLineQty As Integer = 1
+    Public Property OrderLineIncrQty1 As Integer = 1
+    Public Property OrderLineAssyIncrQty1 As Integer = 1
+    Public Property OrderLineAssyIncrQty2 As Integer = 1
+
     Public Property OrderLineAssyStartDt() As System.DateTime
         Get
             Return _OrderLineAssyStartDt

@@ -11,10 +11,10 @@ Partial Public Class clsBackorders
     Public Sub AppendSection(BackOrders As StCl.scOrderImportInfo)
 
         Dim iSectNum As Integer
-        Using _1QMSMESdB As New dBc.SE0085CTEntities1
+        Using _1QMSMESdB As New SE0085CTEntities
             _1QMSMESdB.Database.Connection.ConnectionString = _CTConnection
             'Find Assembly Line object data
-            Dim al As dBc.AssemblyLine = Nothing
+            Dim al As T2DS_FIT.AssemblyLine = Nothing
             ' Joining through SEPlants means an assembly line with no plant is treated as not
             ' found. Each Count and First call runs the query against the database again.
             Dim alm = (From p In _1QMSMESdB.SEPlants Join a
@@ -38,7 +38,7 @@ Partial Public Class clsBackorders
                 Exit Sub
             End If
             'Find or Create Order Record
-            Dim ord As dBc.SEOrder = Nothing
+            Dim ord As T2DS_FIT.SEOrder = Nothing
             ' Orders are matched on OrderFO alone. A new order is saved at once, so it remains
             ' even if a later step aborts.
             Dim som = (From o In _1QMSMESdB.SEOrders
@@ -46,7 +46,7 @@ Partial Public Class clsBackorders
                       Select o)
             If som.Count = 0 Then
                 'create new Order object
-                ord = New dBc.SEOrder
+                ord = New T2DS_FIT.SEOrder
                 ord.OrderFO = BackOrders.OrderFO
                 ord.OrderJobName = BackOrders.OrderJobName
                 ord.OrderPurchaser = BackOrders.OrderPurchaser
@@ -82,7 +82,7 @@ Partial Public Class clsBackorders
                 Exit Sub
             End If
             'Find Order Line record
-            Dim ol As dBc.OrderLine = Nothing
+            Dim ol As T2DS_FIT.OrderLine = Nothing
             ' A line is identified by OrderFO, OrderLineNum, OrderLineSL and OrderLineSS together.
             Dim ooLm = (From o In _1QMSMESdB.SEOrders
                         Join l In _1QMSMESdB.OrderLines
@@ -92,7 +92,7 @@ Partial Public Class clsBackorders
                         Select l)
             If ooLm.Count = 0 Then
                 'create new Order Line object
-                ol = New dBc.OrderLine
+                ol = New T2DS_FIT.OrderLine
                 ol.OrderLineNum = BackOrders.OrderLineNum
                 ol.OrderLineQty = BackOrders.OrderLineQty
                 ol.OrderLineShipDt = BackOrders.OrderLineShipDt
@@ -110,8 +110,8 @@ Partial Public Class clsBackorders
                 ' and 3, while a count of zero or less gives none. The line and its sections are
                 ' written by the single SaveChanges below.
                 For iSectNum = 1 To BackOrders.OrdSectsCnt
-                    Dim s As dBc.OrdSection = Nothing
-                    s = New dBc.OrdSection
+                    Dim s As T2DS_FIT.OrdSection = Nothing
+                    s = New T2DS_FIT.OrdSection
                     s.OrdSectsNum = iSectNum
                     ol.OrdSections.Add(s)
                 Next
@@ -132,8 +132,8 @@ Partial Public Class clsBackorders
                                Select s)
                     If osm.Count = 0 Then
                         'create new Ord Section object
-                        Dim OSect As dBc.OrdSection = Nothing
-                        OSect = New dBc.OrdSection
+                        Dim OSect As T2DS_FIT.OrdSection = Nothing
+                        OSect = New T2DS_FIT.OrdSection
                         OSect.OrdSectsNum = BackOrders.OrdSectsNum
                         ' The new section's date fields all receive the same fixed 01/01/1901
                         ' value, and ship split is set to 0.

@@ -15,12 +15,12 @@ Partial Public Class clsBackorders
         orderInfo = New StCl.scOrderImportInfo
         orderInfo = BackOrders
 
-        Using db As New dBc.SE0085CTEntities1
+        Using db As New SE0085CTEntities
             ' Set before the first query so every query in this context uses _CTConnection.
             db.Database.Connection.ConnectionString = _CTConnection
 
             'Check if AssemblyLine Entry Exists
-            Dim _alMES As dBc.AssemblyLine
+            Dim _alMES As T2DS_FIT.AssemblyLine
             _alMES = Nothing
 
             Dim qal = From p In db.SEPlants Join a In db.AssemblyLines On p.SEPlantId Equals a.SEPlant.SEPlantId Where a.AssemLineId = orderInfo.AssemblyLine.LevelId Select a
@@ -49,14 +49,14 @@ Partial Public Class clsBackorders
             End If
 
             'Check if Order Exists
-            Dim _orderMES As dBc.SEOrder
+            Dim _orderMES As T2DS_FIT.SEOrder
             _orderMES = Nothing
 
             Dim qo = From o In db.SEOrders Where o.OrderId = orderInfo.OrderId Select o
 
             If qo.Count = 0 Then
                 'Add Order
-                _orderMES = New dBc.SEOrder
+                _orderMES = New T2DS_FIT.SEOrder
                 _orderMES.OrderFO = orderInfo.OrderFO
                 _orderMES.OrderJobName = orderInfo.OrderJobName
                 _orderMES.OrderPurchaser = orderInfo.OrderPurchaser
@@ -103,13 +103,13 @@ Partial Public Class clsBackorders
 
 
             'Check if OrderLine Exists
-            Dim _orderlineMES As dBc.OrderLine
+            Dim _orderlineMES As T2DS_FIT.OrderLine
             _orderlineMES = Nothing
             Dim qorderline = From o In db.SEOrders Join l In db.OrderLines On o.OrderId Equals l.SEOrder.OrderId Where o.OrderId = orderInfo.OrderId And l.OrderLineId = orderInfo.OrderLineId Select l
 
             If qorderline.Count = 0 Then
                 'Add OrderLine
-                _orderlineMES = New dBc.OrderLine
+                _orderlineMES = New T2DS_FIT.OrderLine
                 _orderlineMES.OrderLineNum = orderInfo.OrderLineNum
                 _orderlineMES.OrderLineQty = orderInfo.OrderLineQty
                 _orderlineMES.OrderLineShipDt = orderInfo.OrderLineShipDt
@@ -127,8 +127,8 @@ Partial Public Class clsBackorders
 
                 'Add Order Sections
                 For x = 1 To orderInfo.OrdSectsCnt
-                    Dim os As dBc.OrdSection = Nothing
-                    os = New dBc.OrdSection
+                    Dim os As T2DS_FIT.OrdSection = Nothing
+                    os = New T2DS_FIT.OrdSection
                     os.OrdSectsNum = x
                     _orderlineMES.OrdSections.Add(os)
                 Next
@@ -185,11 +185,11 @@ Partial Public Class clsBackorders
                     ' OrdSectsId.
                     Dim qos = From o In db.SEOrders Join l In db.OrderLines On o.OrderId Equals l.SEOrder.OrderId Join s In db.OrdSections On l.OrderLineId Equals s.OrderLine.OrderLineId Where o.OrderId = orderInfo.OrderId And l.OrderLineId = orderInfo.OrderLineId And s.OrdSectsId = orderInfo.OrdSectsId Select s
 
-                    Dim _SectMES As dBc.OrdSection
+                    Dim _SectMES As T2DS_FIT.OrdSection
                     ' More than one matching section changes nothing and adds nothing to the log.
                     If qos.Count = 0 Then
                         'Add Order Section
-                        _SectMES = New dBc.OrdSection
+                        _SectMES = New T2DS_FIT.OrdSection
                         _SectMES.OrdSectsNum = orderInfo.OrdSectsNum
                         _SectMES.OrdSectShipSpt = 0  '0==TS; 1==Y 
                         ' Day and month are both 01, so the parsed date is the same under either

@@ -9,7 +9,7 @@ Partial Public Class clsBackorders
         Dim ostLoad As New scOrderImportInfo
         Dim ostRet As New scOrderImportInfo
         ostLoad = BackOrders
-        Using ctx1 As New SE0085CTEntities1
+        Using ctx1 As New SE0085CTEntities
             ' Set before any query so that both queries use _CTConnection.
             ctx1.Database.Connection.ConnectionString = _CTConnection
             ' Group Join keeps an order line that has no sections, so OrdSectsCnt can be 0 instead

@@ -12,7 +12,7 @@ Partial Public Class clsBackorders
         XOrder = BackOrders
         ' When OrdSectsId is zero or less, nothing is deleted and the result carries no count.
         If XOrder.OrdSectsId > 0 Then
-            Using ctx As New SE0085CTEntities1
+            Using ctx As New SE0085CTEntities
                 ctx.Database.Connection.ConnectionString = _CTConnection
                 ' The joins require the section to belong to the given line and order, so
                 ' mismatched ids delete nothing and report 0.

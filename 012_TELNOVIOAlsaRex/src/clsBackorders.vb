@@ -18,7 +18,7 @@ Partial Public Class clsBackorders
         ' Every instance writes to this same fixed log file path.
         lcLogWriter = New clsLogWriter("C:\LogFiles\BOUImport.log")
         lcBWT2 = New LORLALIN.ecDataInterface
-        Dim lcDBC As New SE0085.dBc.clsDBC
+        Dim lcDBC As New TELNOVIO.dBc.clsDBC
         lcDBC.GetServer("SE0085CTEntities1")
         ' The connection string is read once here, after GetServer, and kept for this object's
         ' lifetime.

@@ -61,7 +61,7 @@ Public Class clsDashBoard
         Dim xProdCount As Integer
         Dim xItem As scRoutingCounts
         Dim xCntRec As ProductionCount
-        Dim Ctx As New SE0085CTEntities1
+        Dim Ctx As New SE0085CTEntities
 
         'Try to Update or create a record for each routing date
         '-----------------------------------------------------------
@@ -197,7 +197,7 @@ Public Class clsDashBoard
                                    ByVal EndDate As Date) As List(Of scRoutingCounts)
 
         Dim RoutingCntList As List(Of scRoutingCounts)
-        Dim Ctx As New SE0085CTEntities1
+        Dim Ctx As New SE0085CTEntities
         Dim dbScRoutingCounts As IQueryable(Of scRoutingCounts)
 
         Try
@@ -250,7 +250,7 @@ Public Class clsDashBoard
                                    ByVal EndDate As Date) As List(Of scRoutingCounts)
 
         Dim RoutingCntList As List(Of scRoutingCounts)
-        Dim Ctx As New SE0085CTEntities1
+        Dim Ctx As New SE0085CTEntities
         Dim dbScRoutingCounts As IQueryable(Of scRoutingCounts)
 
         Try

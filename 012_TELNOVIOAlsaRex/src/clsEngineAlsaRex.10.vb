@@ -10,7 +10,7 @@ Partial Public Class clsEngineAlsaRex
     Public Function rtnLocPickHash(Optional ByVal MatTypeFilter As Integer = 0) As Hashtable
         ' When no rows match, this empty Hashtable is returned, so callers never get Nothing.
         Dim ssb As New Hashtable
-        Using AlsaRex As New dBc.SE0085CTEntities1
+        Using AlsaRex As New SE0085CTEntities
             ' The connection string must be set before the first query runs.
             AlsaRex.Database.Connection.ConnectionString = _CTConnection
 

@@ -7,8 +7,8 @@ Partial Public Class clsEngineAlsaRex
     ''' </summary>
     Public Function rtnSPecialNotes(Optional ByVal PartType As Integer = 0) As List(Of String)
         Dim lst As New List(Of String)
-        Dim pw As SE0085.dBc.SE0085CTEntities1
-        pw = New SE0085.dBc.SE0085CTEntities1
+        Dim pw As SE0085CTEntities
+        pw = New SE0085CTEntities
         Using pw
             pw.Database.Connection.ConnectionString = _CTConnection
             ' A PartType of 0 returns notes for all part types.
@@ -43,11 +43,11 @@ Partial Public Class clsEngineAlsaRex
     ''' </summary>
     Public Sub LoadLocsAccess(ByVal LocationList As List(Of TELNOVIO.StCl.scPickLoc))
         Dim lRet, LocsCopied As Integer
-        Dim ptLoc As SE0085.dBc.TPickLoc1
-        Dim pw As SE0085.dBc.SE0085CTEntities1
+        Dim ptLoc As T2DS_FIT.TPickLoc1
+        Dim pw As SE0085CTEntities
         If LocationList IsNot Nothing Then
             If LocationList.Count > 0 Then
-                pw = New SE0085.dBc.SE0085CTEntities1
+                pw = New SE0085CTEntities
                 Using pw
                     pw.Database.Connection.ConnectionString = _CTConnection
                     For Each Location In LocationList
@@ -82,7 +82,7 @@ Partial Public Class clsEngineAlsaRex
                                                 ' is skipped even if its pick type differs, because
                                                 ' the match ignores pick type.
                                                 If rPtLoc.Count = 0 Then
-                                                    Dim ptL As New dBc.TPickLoc1
+                                                    Dim ptL As New T2DS_FIT.TPickLoc1
                                                     ptL.GroupNum = Location.plGroup
                                                     ptL.Location = Location.plLocation
                                                     ptL.PartType.PartTypeId = Location.plPartTypeId

@@ -14,7 +14,7 @@ Partial Public Class clsEngineAlsaRex
         Dim g As TPickLoc1
         If Not LocationList Is Nothing Then
             If LocationList.Count > 0 Then
-                Dim DataProvider As New SE0085.dBc.SE0085CTEntities1
+                Dim DataProvider As New SE0085CTEntities
                 Try
                     ' Set before the first query so every lookup and save below goes through
                     ' _CTConnection.
@@ -111,9 +111,9 @@ Partial Public Class clsEngineAlsaRex
     ''' anything other than exactly one match. The join keeps only follow-up types whose associate
     ''' exists in Associates.
     ''' </summary>
-    Public Function rtoFollowUpTypeById(ByRef DataProvider As SE0085.dBc.SE0085CTEntities1, ByVal FollowUpTypeId As Integer) As OrderFollowUpType
+    Public Function rtoFollowUpTypeById(ByRef DataProvider As SE0085CTEntities, ByVal FollowUpTypeId As Integer) As OrderFollowUpType
         Dim d As New OrderFollowUpType
-        Dim EngineError As New SE0085.dBc.SE0085CTEntities1
+        Dim EngineError As New SE0085CTEntities
         Try
             EngineError.Database.Connection.ConnectionString = _CTConnection
             If FollowUpTypeId > 0 Then

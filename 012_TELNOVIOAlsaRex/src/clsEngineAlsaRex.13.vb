@@ -7,7 +7,7 @@ Partial Public Class clsEngineAlsaRex
 
         Dim rtnval As Integer
 
-        Using CTModel As New SE0085CTEntities1
+        Using CTModel As New SE0085CTEntities
 
             Dim myOSect As New OrdSection
             Dim myAssyPart As New AssyPart

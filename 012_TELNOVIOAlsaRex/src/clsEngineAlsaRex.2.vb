@@ -14,7 +14,7 @@ Partial Public Class clsEngineAlsaRex
         ' Stays zero when no routing matches, the same as an exactly on-time result.
         Dim StatusDelta As TimeSpan
 
-        Using ctx As New SE0085CTEntities1
+        Using ctx As New SE0085CTEntities
             ctx.Database.Connection.ConnectionString = _CTConnection
 
             Dim qrt = From ol In ctx.OrderLines

@@ -9,7 +9,7 @@ Partial Public Class clsEngineAlsaRex
 
         Dim WAEdex As New scOrdSectionsInfo With {.OrdSectsProdNum = ProdOrderNum}
 
-        Using db As New SE0085CTEntities1
+        Using db As New SE0085CTEntities
             ' Points the context at the database held in _CTConnection.
             db.Database.Connection.ConnectionString = _CTConnection
             Dim FinishTimes = (From ol In db.OrderLines Join sc In db.OrdSections On ol.OrderLineId Equals sc.OrderLine.OrderLineId

@@ -12,7 +12,7 @@ Partial Public Class clsEngineAlsaRex            ' Partial Class - 8
         Dim PromisedShipTimeSpan As TimeSpan
         Dim scOrdSections As New scOrdSectionsInfo With {.OrdSectsProdNum = ProdOrderNum}
 
-        Using CTdBc As New SE0085CTEntities1
+        Using CTdBc As New SE0085CTEntities
             With CTdBc
                 ' This must be set before the query runs. Nothing executes until Count.
                 CTdBc.Database.Connection.ConnectionString = _CTConnection
@@ -44,7 +44,7 @@ Partial Public Class clsEngineAlsaRex            ' Partial Class - 8
 
         Dim orderSectionsInfo = New scOrdSectionsInfo()
 
-        Using CTdBc As New SE0085CTEntities1
+        Using CTdBc As New SE0085CTEntities
             With CTdBc
                 CTdBc.Database.Connection.ConnectionString = _CTConnection
 

@@ -5,7 +5,7 @@ Partial Public Class clsEngineAlsaRex
 
     Public Function rtnAttrPaintColors() As List(Of scPartAttr1)
         Dim returnList As New List(Of scPartAttr1)
-        Using CT As New SE0085CTEntities1
+        Using CT As New SE0085CTEntities
             ' The connection string must be set before the query below runs, because it only
             ' executes on Count or ToList inside this Using block.
             CT.Database.Connection.ConnectionString = _CTConnection

@@ -10,7 +10,7 @@ Partial Public Class clsEngineAlsaRex
     Function rtnAttrCUPlating() As List(Of scPartAttr1)
         Dim plCUp As New List(Of scPartAttr1)
 
-        Using ct As New SE0085CTEntities1
+        Using ct As New SE0085CTEntities
             ' Set before the first query so the context uses this connection.
             ct.Database.Connection.ConnectionString = _CTConnection
             ' Both part type code bounds and the 4095 attribute code limit are inclusive.

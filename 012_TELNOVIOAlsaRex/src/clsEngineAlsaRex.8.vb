@@ -14,7 +14,7 @@ Partial Public Class clsEngineAlsaRex
         ' Starts empty so an unknown part or a part with no matching locations returns an empty
         ' list rather than Nothing.
         Dim obj As List(Of scPickLoc) = New List(Of scPickLoc)
-        Using AlsaRex As dBc.SE0085CTEntities1 = New dBc.SE0085CTEntities1
+        Using AlsaRex As SE0085CTEntities = New SE0085CTEntities
             ' Must be set before the first query opens the connection.
             AlsaRex.Database.Connection.ConnectionString = _CTConnection
             If PickType = 0 Then

@@ -11,7 +11,7 @@ Partial Public Class clsEngineAlsaRex
 
     Public Function rtnPickTypes() As List(Of scPickType)
         Dim _rtnObj As New List(Of scPickType)
-        Dim _alsarex As New SE0085CTEntities1
+        Dim _alsarex As New SE0085CTEntities
         Try
             ' The connection string must be set here, before the first query runs, so the query
             ' goes to the database named by _CTConnection.
@@ -37,7 +37,7 @@ Partial Public Class clsEngineAlsaRex
 
     Public Function rtnPickTypesById(PickTypeId As Integer) As scPickType
         Dim _rtnObj As New scPickType
-        Dim _alsarex As New SE0085CTEntities1
+        Dim _alsarex As New SE0085CTEntities
         Try
             _alsarex.Database.Connection.ConnectionString = _CTConnection
             Dim qPickTypes = From p In _alsarex.TPickTypes
@@ -58,7 +58,7 @@ Partial Public Class clsEngineAlsaRex
 
     Public Function rtnPickTypesByAbbrv(PickTypeAbbr As String) As scPickType
         Dim _rtnObj As New scPickType
-        Dim _alsarex As New SE0085CTEntities1
+        Dim _alsarex As New SE0085CTEntities
         Try
             _alsarex.Database.Connection.ConnectionString = _CTConnection
             ' The query runs in the database, so matching follows the database collation,

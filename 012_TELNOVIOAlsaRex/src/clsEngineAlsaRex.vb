@@ -18,7 +18,7 @@ Partial Public Class clsEngineAlsaRex
         Dim Items As Integer = 0
         If OrderLineComment.OrderLineId > 0 Then
             ''Get the Order Line
-            Using ordProd As New SE0085CTEntities1
+            Using ordProd As New SE0085CTEntities
                 ' Set before the first query so the context runs against _CTConnection.
                 ordProd.Database.Connection.ConnectionString = _CTConnection
                 Dim OrdLines = (From ol In ordProd.OrderLines
@@ -75,7 +75,7 @@ Partial Public Class clsEngineAlsaRex
     ''' </summary>
     Public Function rtnFASOrdStatus(ByVal OrderLineId As Integer, ByVal FASAssemLn As String) As String
         Dim ordStatus As String = "0/0"
-        Using ordProd As New SE0085CTEntities1
+        Using ordProd As New SE0085CTEntities
             ordProd.Database.Connection.ConnectionString = _CTConnection
 
             Dim UnfilledQty = (From bk In ordProd.OrdFASExts
@@ -111,7 +111,7 @@ Partial Public Class clsEngineAlsaRex
         Dim ordSectInfo As New scOrdSectionsInfo
         ordSectInfo.OrdSectsProdNum = ProdOrderNum
 
-        Using ordProd As New SE0085CTEntities1
+        Using ordProd As New SE0085CTEntities
             ordProd.Database.Connection.ConnectionString = _CTConnection
 
             ''Joing the Section and Order by the OrderLineId

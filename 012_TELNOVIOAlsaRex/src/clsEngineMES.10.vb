@@ -25,7 +25,7 @@ Partial Public Class clsEngineMES
             If Not delVouchers Then Return False
         End If
 
-        Using ct As New SE0085CTEntities1
+        Using ct As New SE0085CTEntities
             ct.Database.Connection.ConnectionString = _CTConnection
 
             ' Group join keeps a routing with no vouchers, giving an empty vt.
@@ -100,7 +100,7 @@ Partial Public Class clsEngineMES
         Next
         WorkCentersToProcess.Add(SubProcTieWC)
         '---------------------------------------------------------------------
-        Using ct As New SE0085CTEntities1
+        Using ct As New SE0085CTEntities
             ct.Database.Connection.ConnectionString = _CTConnection
 
             Dim tempQ = From rs In ct.RoutingSeqs
@@ -188,7 +188,7 @@ Partial Public Class clsEngineMES
                 For Index = 0 To vList.Count - 1
                     ' Min and max are all taken before any order is changed, so the order of
                     ' updates does not matter.
-                    Dim temp = (From ss In tempOrderListSelection Where ss.hd_shp_splt = vList.Item(Index) Group By hd_shp_splt Into Group Select New With {Key .due_st = Group.Min(Function(d) d.due_st), Key .due_fn = Group.Max(Function(d) d.due_fn)})
+                    Dim temp = (From ss In tempOrderListSelection Where ss.hd_shp_splt = vList.Item(Index) Group By ss.hd_shp_splt Into Group Select New With {Key .due_st = Group.Min(Function(d) d.due_st), Key .due_fn = Group.Max(Function(d) d.due_fn)})
                     StartDate(Index) = temp.First.due_st
                     EndDate(Index) = temp.First.due_fn
                 Next

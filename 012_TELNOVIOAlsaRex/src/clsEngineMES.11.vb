@@ -8,7 +8,7 @@ Partial Public Class clsEngineMES
     ''' start dates, total run time, assembly line and next work centre into RtStep, and always
     ''' returns True. The step's work centre must be a key in WCDef, or the lookups throw.
     ''' </summary>
-    Private Function ScheduleWC(ByRef WCDef As Dictionary(Of String, TELNOVIO.dBc.RoutingSeq), ByRef RtStep As StCl.scMESUpdateFull, ByVal OrdSER As String, ByVal ElecClpx As String, ByVal MechClpx As String, ByVal SectCnt As Integer) As Boolean
+    Private Function ScheduleWC(ByRef WCDef As Dictionary(Of String, T2DS_FIT.RoutingSeq), ByRef RtStep As StCl.scMESUpdateFull, ByVal OrdSER As String, ByVal ElecClpx As String, ByVal MechClpx As String, ByVal SectCnt As Integer) As Boolean
         Dim HrsPerShift As Integer = 16
         Dim VlShiftPerDay As Double = HrsPerShift / 24
         Dim DateVal As TELNOVIO.AlsaRex.scDateValidate

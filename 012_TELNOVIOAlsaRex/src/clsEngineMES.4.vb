@@ -138,7 +138,7 @@ Partial Public Class clsEngineMES
         Dim LastRoutingWorkCtr As String
         Dim LastOrdSection As OrdSection = Nothing
 
-        Dim SE0085CTEntities1 As New SE0085CTEntities1()
+        Dim SE0085CTEntities1 As New SE0085CTEntities()
 
         Try
 

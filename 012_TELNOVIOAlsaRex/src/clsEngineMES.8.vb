@@ -16,7 +16,7 @@ Partial Public Class clsEngineMES
         wrkOrder = scMesOrders(0)
         Dim thisAsmsLine As AssemblyLine = Nothing
 
-        Using dbcontext As New SE0085CTEntities1()
+        Using dbcontext As New SE0085CTEntities()
 
             ' The connection string is set before any query runs. LINQ queries only run when Count
             ' or First is called.

@@ -13,7 +13,7 @@ Partial Public Class clsEngineMES
         'based on the completion signal in CutterTrax only
 
 
-        Using db As New SE0085CTEntities1
+        Using db As New SE0085CTEntities
             ' The connection string is set before any query, so every read and write goes to
             ' _CTConnection.
             db.Database.Connection.ConnectionString = _CTConnection
@@ -103,7 +103,7 @@ Partial Public Class clsEngineMES
         Dim updateDB As Boolean = False
 
 
-        Using db As New SE0085CTEntities1()
+        Using db As New SE0085CTEntities()
             db.Database.Connection.ConnectionString = _CTConnection
             ' The inner join gives one row per routing step, each with its vouchers grouped in vt.
             ' A section with no routing steps yields no rows at all.

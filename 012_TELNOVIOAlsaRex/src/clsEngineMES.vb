@@ -9,7 +9,7 @@ Partial Public Class clsEngineMES
     Private _Plant As TELNOVIO.StCl.scLevels
     Private _AssemblyLine As TELNOVIO.StCl.scLevels
 
-    Private _dtHoliday As Dictionary(Of DateTime, TELNOVIO.StCl.scHolidays) = New Dictionary(Of DateTime, scHolidays)
+    Private _dtHoliday As Dictionary(Of DateTime, scHolidays) = New Dictionary(Of DateTime, scHolidays)
     Private _dtLaborContent As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
     ''' <summary>
@@ -49,7 +49,7 @@ Partial Public Class clsEngineMES
         ' Clearing first lets a repeat call replace the cache instead of failing on keys already
         ' present.
         _dtHoliday.Clear()
-        Using dBC As New SE0085CTEntities1
+        Using dBC As New SE0085CTEntities
             dBC.Database.Connection.ConnectionString = _CTConnection
             Dim qryHoliday = dBC.HolidayLists.Where(Function(h) h.HolidayDate > laDateCol).Select(Function(h) New scHolidays With {.HolidayId = h.HolidayId, .HolidayDesc = h.HolidayDesc, .HolidayDate = h.HolidayDate, .HolidayGroup = h.HolidayGroup, .HolidayAdjDays = h.HolidayAdjDays})
             If Not qryHoliday Is Nothing Then
@@ -66,7 +66,7 @@ Partial Public Class clsEngineMES
 
     Public Sub LoadDictLabor()
         _dtLaborContent.Clear()
-        Using dBC As New SE0085CTEntities1
+        Using dBC As New SE0085CTEntities
             dBC.Database.Connection.ConnectionString = _CTConnection
             Dim qryLabor = dBC.GatexRefs.Select(Function(g) g.GateMESWorkCtr)
             If Not qryLabor Is Nothing Then
@@ -88,7 +88,7 @@ Partial Public Class clsEngineMES
     ''' </summary>
     Public Function LoadLabor(ByVal RtStep As scMESUpdateFull) As Integer
         Dim liHrs As Integer = 0
-        Using BDC As New SE0085CTEntities1
+        Using BDC As New SE0085CTEntities
             BDC.Database.Connection.ConnectionString = _CTConnection
             Dim qryLabor = BDC.SectLaborContentVws _
                 .Where(Function(l) l.OrderFO = RtStep.hd_q2c_nbr And l.OrderLineNum = RtStep.od_ln_dsply_seq_nbr And l.OrderLineSL = RtStep.hd_sub_ln_itm_id And l.OrderLineSS = RtStep.hd_orig_shpschd_id And l.OrdSectsNum = RtStep.hd_sect_id And l.GateMESWorkCtr = RtStep.dt_eto_workctr) _
@@ -133,7 +133,7 @@ Partial Public Class clsEngineMES
             listHeadder.Add(colum.ColumnName)
             liCol += 1
         Next
-        Dim lstData As New List(Of TELNOVIO.StCl.scMESBOM)
+        Dim lstData As New List(Of scMESBOM)
         For Each row As DataRow In lcData.Tables(0).Rows
             liCol = 0
             For Each itm In listHeadder
@@ -174,7 +174,7 @@ Partial Public Class clsEngineMES
             listHeadder.Add(colum.ColumnName)
             liCol += 1
         Next
-        Dim lstData As New List(Of TELNOVIO.StCl.scMESBOM)
+        Dim lstData As New List(Of scMESBOM)
         For Each row As DataRow In lcData.Tables(0).Rows
             liCol = 0
             For Each itm In listHeadder

@@ -17,7 +17,7 @@ Partial Public Class clsFASorders
                                       RequestType As em221BldReqtype) _
                                     As Integer
 
-        Dim CtxFASb As SE0085CTEntities1
+        Dim CtxFASb As SE0085CTEntities
         Dim rtn As Integer = 0
         Dim fasLine As String = "x"
         Dim OEMBuildReq As Boolean = False
@@ -50,7 +50,7 @@ Partial Public Class clsFASorders
                 BreakerType = em221BreakerType.Fixed
         End Select
 
-        CtxFASb = New SE0085CTEntities1
+        CtxFASb = New SE0085CTEntities
 
         Try
             CtxFASb.Database.Connection.ConnectionString = _CTConnection

@@ -7,7 +7,7 @@ Partial Public Class clsFASorders
         Dim ctr As Integer = 0
         Dim rtn As Integer
 
-        Using dbCTx As New SE0085CTEntities1()
+        Using dbCTx As New SE0085CTEntities()
             ' Must be set before the query runs, or it reads the default database.
             dbCTx.Database.Connection.ConnectionString = _CTConnection
             ' Only details still dated 01/01/1901 count as unfinished for this order and section.

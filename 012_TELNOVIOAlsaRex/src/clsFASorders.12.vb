@@ -13,6 +13,17 @@ Partial Public Class clsFASorders
         Breakers
         Cradles
         Fabrication
+        Plant221 = Breakers
+        Plant221B = Cradles
+        X221B = Breakers
+        X221C = Cradles
+        FAB = Fabrication
+        _2210 = Breakers
+        _2215 = Cradles
+        _Fab = Fabrication
+        e221B = Breakers
+        e221C = Cradles
+        eFAB = Fabrication
     End Enum
 
     ''' <summary>

@@ -10,7 +10,7 @@ Partial Public Class clsFASorders
         Dim RetVal As Int32 = 0                 'Assume FAILURE
         Dim OrdFASExt As OrdFASExt = Nothing
 
-        Using db = New SE0085CTEntities1()
+        Using db = New SE0085CTEntities()
             db.Database.Connection.ConnectionString = _CTConnection
             Dim query = From f In db.OrdFASExts
                         Where f.FASOrdNbr = FASOrders.FASOrdNbr

@@ -24,7 +24,7 @@ Partial Public Class clsFASorders
         Dim aOrderLine As OrderLine = Nothing
         Dim AssemblyDueDate As Date, AssemblyStartDate As Date
 
-        Dim cntEnt As New dBc.SE0085CTEntities1
+        Dim cntEnt As New SE0085CTEntities
         Try
             cntEnt.Database.Connection.ConnectionString = _CTConnection
 

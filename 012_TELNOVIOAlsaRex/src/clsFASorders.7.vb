@@ -21,7 +21,7 @@ Partial Public Class clsFASorders
             Case Else : Return rlst
         End Select
 
-        Using sectxt As New dBc.SE0085CTEntities1
+        Using sectxt As New SE0085CTEntities
             ' The context's connection string is replaced with _CTConnection before the query
             ' runs.
             sectxt.Database.Connection.ConnectionString = _CTConnection

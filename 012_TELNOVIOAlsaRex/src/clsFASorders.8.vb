@@ -4,7 +4,7 @@ Partial Public Class clsFASorders
 #Region "Update tables"
 
     Public Sub updCloseFasOrder(FASAsmLine As String, FASOrder As String, OrdSectsNum As Integer, CompleteQty As Integer)
-        Using CTDBx As New SE0085CTEntities1
+        Using CTDBx As New SE0085CTEntities
             ' Swap in the configured connection string before any call, so the stored procedure
             ' runs against that database.
             CTDBx.Database.Connection.ConnectionString = _CTConnection

@@ -401,7 +401,7 @@ Partial Public Class clsFASorders
         Dim iStatus As Integer = 0
         Dim clsFASOrd As OrdFASExt = Nothing
 
-        Using FASExtData As New SE0085CTEntities1
+        Using FASExtData As New SE0085CTEntities
             ' The connection string is replaced before any query runs, so every read and the save
             ' use _CTConnection.
             FASExtData.Database.Connection.ConnectionString = _CTConnection

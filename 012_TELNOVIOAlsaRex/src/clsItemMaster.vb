@@ -40,7 +40,7 @@ Public Class clsItemMaster
         Dim Updated As Integer
         Dim Added As Integer
         Dim Saved As Integer
-        Dim ItemUpdate As dBc.AssyPart = Nothing
+        Dim ItemUpdate As T2DS_FIT.AssyPart = Nothing
 
         RaiseEvent AssyPartUpdate("Building Hashtable...")
         Dim PartsHash As New Hashtable
@@ -134,7 +134,7 @@ Public Class clsItemMaster
             If NewItems.Count > 0 Then
                 ' One context serves every write. Each item is saved on its own, so rows saved
                 ' before an exception stay saved.
-                Using alsarex As New dBc.SE0085CTEntities1
+                Using alsarex As New SE0085CTEntities
                     alsarex.Database.Connection.ConnectionString = _CTConnection
                     For Each ni As StCl.scItemMaster In NewItems
                         System.Threading.Thread.CurrentThread.Join(0)
@@ -148,15 +148,15 @@ Public Class clsItemMaster
                         ' Assign this before the query runs. The lambda reads the variable when
                         ' the query executes, not when it is built.
                         AssyPart = ni.AssyPartNumber
-                        Dim Ent As IQueryable(Of dBc.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartNum = AssyPart)
+                        Dim Ent As IQueryable(Of T2DS_FIT.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartNum = AssyPart)
 
                         'Check If Item's Record Is In The System
-                        Dim ItemRec As IQueryable(Of dBc.AssyPart) = From p In Ent
+                        Dim ItemRec As IQueryable(Of T2DS_FIT.AssyPart) = From p In Ent
 
                         ' Each Count sends its own query. When two or more rows share the part
                         ' number, the item is neither added nor updated.
                         If ItemRec.Count = 0 Then
-                            ItemUpdate = New dBc.AssyPart
+                            ItemUpdate = New T2DS_FIT.AssyPart
                             With ItemUpdate
                                 .AssyPartNum = ni.AssyPartNumber
                                 .AssyDesc1 = ni.Description1
@@ -192,7 +192,7 @@ Public Class clsItemMaster
                             ' Enumerating runs the query again and loads a tracked entity, so the
                             ' property changes below are written by the SaveChanges after the
                             ' loop.
-                            For Each ir As dBc.AssyPart In ItemRec
+                            For Each ir As T2DS_FIT.AssyPart In ItemRec
                                 ' A zero incoming cost can make the records differ here. The
                                 ' assignments below still keep the stored cost, so only the other
                                 ' fields change.
@@ -296,13 +296,13 @@ Public Class clsItemMaster
 
     Public Function rtnByAssyPartNum(ByVal AssyPart As String) As StCl.scItemMaster
         Dim ai As New StCl.scItemMaster
-        Dim ItemUpdate As dBc.AssyPart = Nothing
+        Dim ItemUpdate As T2DS_FIT.AssyPart = Nothing
 
         ' The connection string is replaced before the first query, so the context opens against
         ' _CTConnection.
-        Using alsarex As New dBc.SE0085CTEntities1
+        Using alsarex As New SE0085CTEntities
             alsarex.Database.Connection.ConnectionString = _CTConnection
-            Dim Ent As IQueryable(Of dBc.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartNum = AssyPart)
+            Dim Ent As IQueryable(Of T2DS_FIT.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartNum = AssyPart)
 
             Dim ItemRec As IQueryable(Of StCl.scItemMaster) = From p In Ent _
                 Select New StCl.scItemMaster With { _
@@ -343,11 +343,11 @@ Public Class clsItemMaster
     Public Function rtnByAssyPartId(ByVal AssyPartId As Integer) As StCl.scItemMaster
 
         Dim ai As New StCl.scItemMaster
-        Dim ItemUpdate As dBc.AssyPart = Nothing
+        Dim ItemUpdate As T2DS_FIT.AssyPart = Nothing
 
-        Using alsarex As New dBc.SE0085CTEntities1
+        Using alsarex As New SE0085CTEntities
             alsarex.Database.Connection.ConnectionString = _CTConnection
-            Dim Ent As IQueryable(Of dBc.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartId = AssyPartId)
+            Dim Ent As IQueryable(Of T2DS_FIT.AssyPart) = alsarex.AssyParts.Where(Function(p) p.AssyPartId = AssyPartId)
 
             Dim ItemRec As IQueryable(Of StCl.scItemMaster) = From p In Ent _
                 Select New StCl.scItemMaster With { _
@@ -383,11 +383,11 @@ Public Class clsItemMaster
 
     Public Function rtnAllAssyParts() As List(Of StCl.scItemMaster)
         Dim ai As New List(Of StCl.scItemMaster)
-        Dim ItemUpdate As dBc.AssyPart = Nothing
+        Dim ItemUpdate As T2DS_FIT.AssyPart = Nothing
 
-        Using alsarex As New dBc.SE0085CTEntities1
+        Using alsarex As New SE0085CTEntities
             alsarex.Database.Connection.ConnectionString = _CTConnection
-            Dim Ent As IQueryable(Of dBc.AssyPart) = alsarex.AssyParts
+            Dim Ent As IQueryable(Of T2DS_FIT.AssyPart) = alsarex.AssyParts
 
             Dim ItemRec As IQueryable(Of StCl.scItemMaster) = From p In Ent _
                 Select New StCl.scItemMaster With { _
@@ -430,12 +430,12 @@ Public Class clsItemMaster
     Public Function rtnLikeAssyParts(ByVal AssyPart As String, Optional ByVal SkipRecords As Integer = 0, Optional ByVal TakeRecords As Integer = Integer.MaxValue) As List(Of StCl.scItemMaster)
         Dim ai As New List(Of StCl.scItemMaster)
 
-        Using alsarex As New dBc.SE0085CTEntities1
+        Using alsarex As New SE0085CTEntities
             alsarex.Database.Connection.ConnectionString = _CTConnection
-            Dim Ent As IQueryable(Of dBc.AssyPart) = alsarex.AssyParts
+            Dim Ent As IQueryable(Of T2DS_FIT.AssyPart) = alsarex.AssyParts
             ' The ordering keeps paging stable. SkipRecords 50 with TakeRecords 25 returns rows 51
             ' to 75 of the sorted matches.
-            Dim x As IOrderedQueryable(Of dBc.AssyPart) = From p In Ent Where p.AssyPartNum.Contains(AssyPart) Order By p.AssyPartNum
+            Dim x As IOrderedQueryable(Of T2DS_FIT.AssyPart) = From p In Ent Where p.AssyPartNum.Contains(AssyPart) Order By p.AssyPartNum
 
             Dim ItemRec As IQueryable(Of StCl.scItemMaster) = From p In x _
             Select New StCl.scItemMaster With { _

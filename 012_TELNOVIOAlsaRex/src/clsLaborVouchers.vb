@@ -243,7 +243,7 @@ Cleanup:
         Dim EmpId As Integer
         Dim tmpLaborData As New scLaborData
         Dim UpdateCount As Boolean = False
-        Using dBLabor As New dBc.SE0085CTEntities1
+        Using dBLabor As New SE0085CTEntities
             ' The context's connection is replaced with the string resolved in GetdBConnString.
             dBLabor.Database.Connection.ConnectionString = _CTConnection
             For Each LaborRecord As scLaborData In LaborData

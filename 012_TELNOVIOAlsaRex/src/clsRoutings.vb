@@ -85,7 +85,7 @@ Partial Public Class clsRoutings
     ''' </summary>
     Public Sub DeleteRoutingData(ByVal Q2C As String)
 
-        Using context As New dBc.SE0085CTEntities1
+        Using context As New SE0085CTEntities
 
             ' This must be set before the first call on the context, or the context uses its own
             ' configured connection.
@@ -116,7 +116,7 @@ Partial Public Class clsRoutings
         Dim _Labors As IQueryable(Of TELNOVIO.StCl.scSectionRtLaData)
         Dim _Associates As IQueryable(Of TELNOVIO.StCl.scAssociateData)
         Dim _Associate As TELNOVIO.StCl.scAssociateData
-        Dim _context As New dBc.SE0085CTEntities1
+        Dim _context As New SE0085CTEntities
         Dim wgSectionWorkCenter As String = ""
         Dim wfSectionId As Integer = SectionId
         Dim weSectionRouting As New TELNOVIO.StCl.scSectionRtLaData
@@ -211,7 +211,7 @@ Partial Public Class clsRoutings
         ' A routing counts as started only when its actual start is after this cutoff. Day and
         ' month are both 01, so culture does not change the parsed value.
         Dim wkStartCutOffDate As Date = "01/01/2000"
-        Dim _context As New dBc.SE0085CTEntities1
+        Dim _context As New SE0085CTEntities
 
         Dim _Sections As IQueryable(Of Integer)
         Dim _StartedSections As IQueryable(Of Integer)

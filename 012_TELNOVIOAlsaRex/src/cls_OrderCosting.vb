@@ -200,7 +200,7 @@ Public Class clsOrderCosting
         Dim clsAlsaRex As New clsEngineAlsaRex
         Dim clsRouting As New clsRoutings
 
-        _OrderData = clsAlsaRex.rtnOrderData(FOLineSLSS)
+        _OrderData = clsAlsaRex.rtnOrderDataByFOLineSLSS(FOLineSLSS)
         _OrderLineExt = clsAlsaRex.rtnOrderLineExtById(_OrderData.OrderLineId)
         _OrdSectsData = clsAlsaRex.rtnOrderSectsDataByLineId(_OrderData.OrderLineId)
 

@@ -127,14 +127,21 @@ partial class Session
     public void Rpc(string name, List<RpcParam> ps)
     {
         var saved = sc;
+        if (trace) Console.WriteLine($"[{Db}] RPC {name} " + string.Join(", ", ps.Select(p => $"{p.Name} {p.Type} = {(p.Value is string s ? "'" + s + "'" : p.Value)}")));
         try
         {
             int status = 0; Scope scope;
             if (name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
             {
                 scope = new Scope { InProc = true };
-                if (ps.Count > 1 && ps[1].Value is string decl) foreach (var d in ParamDecls(TSql.Lex(decl))) scope.Vars[d.Name] = new Var { Type = d.Type };
-                foreach (var p in ps.Skip(2)) if (scope.Vars.TryGetValue(p.Name, out var v)) v.Value = Coerce(v.Type, p.Value);
+                var decls = ps.Count > 1 && ps[1].Value is string decl ? ParamDecls(TSql.Lex(decl)) : new();
+                foreach (var d in decls) scope.Vars[d.Name] = new Var { Type = d.Type };
+                // values by name, or in the declared order when unnamed (FreeTDS ODBC's ? markers)
+                for (int k = 2; k < ps.Count; k++)
+                {
+                    if (string.IsNullOrEmpty(ps[k].Name) && k - 2 < decls.Count) ps[k].Name = decls[k - 2].Name;
+                    if (scope.Vars.TryGetValue(ps[k].Name, out var v)) v.Value = Coerce(v.Type, ps[k].Value);
+                }
                 sc = scope;
                 try { Run(TSql.Parse(TSql.Lex((string)ps[0].Value))); } catch (ReturnSignal) { }
             }

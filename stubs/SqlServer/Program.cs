@@ -14,7 +14,7 @@ static class Program
         var eng = new Engine { DbDir = Arg("--db", "db"), DataDir = Arg("--data", ".data") };
         int port = int.Parse(Arg("--port", "1433"));
         eng.Load();
-        try
+        if (port == 1433) try // private instances on other ports leave UDP 1434 to the shared one
         {
             var browser = new UdpClient(new IPEndPoint(IPAddress.Loopback, 1434));
             new Thread(() => Browser(browser, port)) { IsBackground = true }.Start();

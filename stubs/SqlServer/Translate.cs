@@ -107,6 +107,11 @@ partial class Session
                 });
                 continue;
             }
+            if ((x.K == K.Str || x.K == K.Var && sc.Vars.TryGetValue(x.S, out var xv) && xv.Value is string) && DateCompared(t, i))
+            {
+                if (x.K == K.Var) vars.Add(x.S);
+                Emit("T_CONVERT('datetime',"); Emit(x.ToString()); Emit(")"); continue;
+            }
             if (x.K == K.Var) vars.Add(x.S);
             if (x.Op("+") && pv?.K != K.Num && nx?.K != K.Num && (StrAt(t, i - 1, true, IsStr) || StrAt(t, i + 1, false, IsStr))) { Emit("||"); continue; }
             if (x.Is("INSERT") && nx != null && !nx.Is("INTO")) { Emit("INSERT INTO"); continue; }
@@ -179,16 +184,40 @@ partial class Session
         return null;
     }
 
-    // Names of the current catalog's text columns, so that col + col is taken as concatenation.
-    HashSet<string> textCols;
+    // Whether t[i] (a string) is compared with, or assigned to, a date column: SQL Server converts it to datetime there.
+    bool DateCompared(List<Tok> t, int i)
+    {
+        TextColumns();
+        bool Cmp(int j) => j >= 0 && j < t.Count && t[j].K == K.Op && t[j].S is "=" or "<" or ">" or "<=" or ">=" or "<>" or "!=";
+        bool DateCol(int j) => j >= 0 && j < t.Count && t[j].Name && dateCols.Contains(t[j].S);
+        return Cmp(i - 1) && DateCol(i - 2) || Cmp(i + 1) && DateCol(i + 3 < t.Count && t[i + 3].Op(".") ? i + 4 : i + 2)
+            || i >= 1 && t[i - 1].Is("BETWEEN") && DateCol(i - 2) || i >= 3 && t[i - 1].Is("AND") && t[i - 3].Is("BETWEEN") && DateCol(i - 4)
+            || InsertedInto(t, i) is string c && dateCols.Contains(c);
+    }
+
+    // The column that t[i], a whole item of INSERT ... (cols) VALUES (...), (...), goes into.
+    static string InsertedInto(List<Tok> t, int i)
+    {
+        if (!t[0].Is("INSERT") || !(t[i - 1].Op("(") || t[i - 1].Op(",")) || i + 1 >= t.Count || !(t[i + 1].Op(")") || t[i + 1].Op(","))) return null;
+        int open = i - 1, k = 0;
+        for (int d = 0; open >= 0; open--) { if (t[open].Op(")")) d++; else if (t[open].Op("(") && d-- == 0) break; else if (d == 0 && t[open].Op(",")) k++; }
+        if (open < 2 || !(t[open - 1].Is("VALUES") || t[open - 1].Op(",") && t[open - 2].Op(")"))) return null;
+        int c0 = t.FindIndex(x => x.Op("("));
+        if (c0 >= open) return null;
+        var cols = TSql.Commas(t, c0 + 1, TSql.Match(t, c0));
+        return k < cols.Count && cols[k].Count > 0 ? cols[k][^1].S : null;
+    }
+
+    // Names of the current catalog's text columns, so that col + col is taken as concatenation (and of its date columns).
+    HashSet<string> textCols, dateCols;
     HashSet<string> TextColumns()
     {
         if (textCols != null) return textCols;
-        textCols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+        textCols = new HashSet<string>(StringComparer.OrdinalIgnoreCase); dateCols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
         using var c = conn.CreateCommand();
         c.CommandText = "SELECT p.name, p.type FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type IN ('table','view')";
         using var r = c.ExecuteReader();
-        while (r.Read()) if (Col.Of(r.GetString(1)).Kind == 's' && r.GetString(1) != "") textCols.Add(r.GetString(0));
+        while (r.Read()) if (Col.Of(r.GetString(1)).Kind == 's' && r.GetString(1) != "") textCols.Add(r.GetString(0)); else if (Col.Of(r.GetString(1)).Kind == 't') dateCols.Add(r.GetString(0));
         return textCols;
     }
 

@@ -14,7 +14,7 @@ fi
 pid=$(cat .data/sqlserver.pid 2>/dev/null)
 if [ -n "$pid" ] && grep -q SqlServer.dll "/proc/$pid/cmdline" 2>/dev/null; then kill "$pid"; sleep 1; fi
 mkdir -p .data
-nohup dotnet "$dll" --db db --data .data >.data/sqlserver.log 2>&1 &
+setsid nohup dotnet "$dll" --db db --data .data >.data/sqlserver.log 2>&1 &
 pid=$!; echo $pid >.data/sqlserver.pid
 for i in $(seq 1 120); do
   if grep -q 'listening on' .data/sqlserver.log; then echo "SQL stand-in up on 127.0.0.1:1433 (log .data/sqlserver.log)"; exit 0; fi

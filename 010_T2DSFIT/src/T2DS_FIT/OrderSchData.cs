@@ -206,13 +206,14 @@ namespace T2DS_FIT
     /// </summary>
     private DateTime rtnKitStartDt(string Q2C)
     {
+      string str1 = "", str2 = "", str3 = "", str4 = "";
       //split Q2C data into its parts
       if (Q2C.Length == 15)
       {
-        string str1 = Q2C.Substring(0, 8);
-        string str2 = Q2C.Substring(8, 3);
-        string str3 = Q2C.Substring(11, 2);
-        string str4 = Q2C.Substring(13, 2);
+        str1 = Q2C.Substring(0, 8);
+        str2 = Q2C.Substring(8, 3);
+        str3 = Q2C.Substring(11, 2);
+        str4 = Q2C.Substring(13, 2);
       }
 
       // 01/01/1901 is returned when no row is found; parsing depends on the current culture's date
@@ -221,11 +222,11 @@ namespace T2DS_FIT
       #region Retrieve Order Kit Start Date
       using (SE0085CTEntities cntxt = new SE0085CTEntities())
       {
-        // The query is not filtered by Q2C, so the result is the ship date of the first joined
-        // order line.
+        // The ship date of the order line the Q2C names.
         IQueryable<DateTime?> okq = (from fo in cntxt.SEOrders
                                      join ol in cntxt.OrderLines
                                      on fo.OrderId equals ol.OrderId
+                                     where fo.OrderFO == str1 && ol.OrderLineNum == str2 && ol.OrderLineSL == str3 && ol.OrderLineSS == str4
                                      select ol.OrderLineShipDt
                            );
 
@@ -243,6 +244,53 @@ namespace T2DS_FIT
       return res;
     }
 
+    /// <summary>
+    /// Finds the order line named by the parent key in kb_user_define_2 ("Parent:" + FO 8, line 3,
+    /// SL 2, SS 2, or the 0_KANBAN_xxxxxx / 0_SPAINT_xxxxxx placeholders) and returns an order with
+    /// its OrderLineId and the due dates worked back from the kit start date: FAS due date by the
+    /// process time, original due date by the lead time, over weekends and holidays. Null when the
+    /// line is not found.
+    /// </summary>
+    public FabOpenOrder calSchedule(FabOpenOrder FabOrder)
+    {
+      string ud2 = FabOrder.kb_user_define_2 ?? "";
+      int pos = ud2.IndexOf("Parent:");
+      if (pos < 0)
+        return null;
+      string Q2C = ud2.Substring(pos + 7).Trim();
+      if (Q2C.Length < 15)
+        return null;
+      Q2C = Q2C.Substring(0, 15);
 
+      OrderLine ol;
+      if (!dvOrderId.TryGetValue(Q2C, out ol))
+      {
+        string fo = Q2C.Substring(0, 8), ln = Q2C.Substring(8, 3), sl = Q2C.Substring(11, 2), ss = Q2C.Substring(13, 2);
+        using (SE0085CTEntities cntxt = new SE0085CTEntities())
+        {
+          ol = (from o in cntxt.SEOrders
+                join l in cntxt.OrderLines on o.OrderId equals l.OrderId
+                where o.OrderFO == fo && l.OrderLineNum == ln && l.OrderLineSL == sl && l.OrderLineSS == ss
+                select l).FirstOrDefault();
+        }
+        dvOrderId[Q2C] = ol;
+      }
+      if (ol == null)
+        return null;
+
+      FabOpenOrder res = new FabOpenOrder();
+      res.OrderLineId = ol.OrderLineId;
+      // Without a kit start date the line's ship date stands in; with neither, no dates are set.
+      DateTime kitStart;
+      if (dvOdrKitStart.TryGetValue(Q2C, out kitStart) || ol.OrderLineShipDt.HasValue)
+      {
+        if (!dvOdrKitStart.ContainsKey(Q2C))
+          kitStart = rtnKitStartDt(Q2C);
+        scDateValidate dates = ProcessWeekEndsHolidays(kitStart.Date.AddDays(-_ProcTime), kitStart.Date.AddDays(-_LeadTime));
+        res.kb_fas_due_dt = dates.EndDate;
+        res.kb_orig_due_dt = dates.StartDate;
+      }
+      return res;
+    }
   }
 }

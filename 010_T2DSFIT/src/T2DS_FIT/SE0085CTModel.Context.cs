@@ -72,6 +72,7 @@ namespace T2DS_FIT
         public virtual DbSet<SectLaborContent> SectLaborContents { get; set; }
         public virtual DbSet<SectLaborContentVw> SectLaborContentVws { get; set; }
         public virtual DbSet<SEOrder> SEOrders { get; set; }
+        public virtual DbSet<RoutingSeq> RoutingSeqs { get; set; }
         public virtual DbSet<SEPlant> SEPlants { get; set; }
         public virtual DbSet<TPickLoc1> TPickLoc1 { get; set; }
         public virtual DbSet<TPickType> TPickTypes { get; set; }
@@ -192,6 +193,36 @@ namespace T2DS_FIT
         public virtual ObjectResult<Nullable<int>> sp_UpdateRunRateALL()
         {
             return ((IObjectContextAdapter)this).ObjectContext.ExecuteFunction<Nullable<int>>("sp_UpdateRunRateALL");
+        }
+    
+        public virtual int sp_CloseFASOrder(string pFASAsmblLn, string pFASOrdNbr, Nullable<int> pOrdSectsNum, Nullable<int> pCompleteQty)
+        {
+            var pFASAsmblLnParameter = pFASAsmblLn != null ?
+                new ObjectParameter("pFASAsmblLn", pFASAsmblLn) :
+                new ObjectParameter("pFASAsmblLn", typeof(string));
+    
+            var pFASOrdNbrParameter = pFASOrdNbr != null ?
+                new ObjectParameter("pFASOrdNbr", pFASOrdNbr) :
+                new ObjectParameter("pFASOrdNbr", typeof(string));
+    
+            var pOrdSectsNumParameter = pOrdSectsNum.HasValue ?
+                new ObjectParameter("pOrdSectsNum", pOrdSectsNum) :
+                new ObjectParameter("pOrdSectsNum", typeof(int));
+    
+            var pCompleteQtyParameter = pCompleteQty.HasValue ?
+                new ObjectParameter("pCompleteQty", pCompleteQty) :
+                new ObjectParameter("pCompleteQty", typeof(int));
+    
+            return ((IObjectContextAdapter)this).ObjectContext.ExecuteFunction("sp_CloseFASOrder", pFASAsmblLnParameter, pFASOrdNbrParameter, pOrdSectsNumParameter, pCompleteQtyParameter);
+        }
+    
+        public virtual int sp_DeleteRoutingDataByQ2C(string pQ2C)
+        {
+            var pQ2CParameter = pQ2C != null ?
+                new ObjectParameter("pQ2C", pQ2C) :
+                new ObjectParameter("pQ2C", typeof(string));
+    
+            return ((IObjectContextAdapter)this).ObjectContext.ExecuteFunction("sp_DeleteRoutingDataByQ2C", pQ2CParameter);
         }
     
         public virtual int sp_UpdKitCounts()
