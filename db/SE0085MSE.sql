@@ -170,16 +170,16 @@ GO
 CREATE PROCEDURE dbo.sp_SelectAllRecordsByQ2C @Q2C varchar(20)
 AS
     SELECT Q2C, Section, JobName,
-           ISNULL(EngRel, '19010101') AS EngRel, ISNULL(EngRelDays, -32767) AS EngRelDays,
-           ISNULL(KitStart, '19010101') AS KitStart,
-           ISNULL(MatRelSchedule, '19010101') AS MatRelSchedule, ISNULL(MatRelDays, -32767) AS MatRelDays,
-           ISNULL(MechLineSchedule, '19010101') AS MechLineSchedule, ISNULL(MechLineDays, -32767) AS MechLineDays,
-           ISNULL(PanelWireSchedule, '19010101') AS PanelWireSchedule, ISNULL(PanelWireDays, -32767) AS PanelWireDays,
-           ISNULL(BussingSchedule, '19010101') AS BussingSchedule, ISNULL(BussingDays, -32767) AS BussingDays,
-           ISNULL(WiringSchedule, '19010101') AS WiringSchedule, ISNULL(WiringDays, -32767) AS WiringDays,
-           ISNULL(TestSchedule, '19010101') AS TestSchedule, ISNULL(TestDays, -32767) AS TestDays,
-           ISNULL(TargetShip, '19010101') AS TargetShip, ISNULL(CurrProm, '19010101') AS CurrProm,
-           ISNULL(OrigProm, '19010101') AS OrigProm, ISNULL(ShippedDate, '19010101') AS ShippedDate
+           CAST(ISNULL(EngRel, '1901-01-01') AS datetime) AS EngRel, ISNULL(EngRelDays, -32767) AS EngRelDays,
+           CAST(ISNULL(KitStart, '1901-01-01') AS datetime) AS KitStart,
+           CAST(ISNULL(MatRelSchedule, '1901-01-01') AS datetime) AS MatRelSchedule, ISNULL(MatRelDays, -32767) AS MatRelDays,
+           CAST(ISNULL(MechLineSchedule, '1901-01-01') AS datetime) AS MechLineSchedule, ISNULL(MechLineDays, -32767) AS MechLineDays,
+           CAST(ISNULL(PanelWireSchedule, '1901-01-01') AS datetime) AS PanelWireSchedule, ISNULL(PanelWireDays, -32767) AS PanelWireDays,
+           CAST(ISNULL(BussingSchedule, '1901-01-01') AS datetime) AS BussingSchedule, ISNULL(BussingDays, -32767) AS BussingDays,
+           CAST(ISNULL(WiringSchedule, '1901-01-01') AS datetime) AS WiringSchedule, ISNULL(WiringDays, -32767) AS WiringDays,
+           CAST(ISNULL(TestSchedule, '1901-01-01') AS datetime) AS TestSchedule, ISNULL(TestDays, -32767) AS TestDays,
+           CAST(ISNULL(TargetShip, '1901-01-01') AS datetime) AS TargetShip, CAST(ISNULL(CurrProm, '1901-01-01') AS datetime) AS CurrProm,
+           CAST(ISNULL(OrigProm, '1901-01-01') AS datetime) AS OrigProm, CAST(ISNULL(ShippedDate, '1901-01-01') AS datetime) AS ShippedDate
     FROM dbo.Q2CLoading
     WHERE Q2C = @Q2C
     ORDER BY Section;

@@ -400,7 +400,7 @@ namespace RENVOBEX
 
                     //Add Footer and Header to be displayed
                     PdfTable.HeaderRows = 3;
-                    writer.PageEvent = new PRIDETIA.MSEFooter();
+                    writer.PageEvent = new PRIDETIA.RENVOBEXFooter();
 
                     //Loops through the List Collection
                     foreach (PRIDETIA.MSE.ScheduleDetails ScheduleInfo in Lists)
@@ -434,6 +434,7 @@ namespace RENVOBEX
                 {
                     string err = ex.Message;
                 }
+                Response.End();
             }
             else
             {

@@ -33,7 +33,7 @@ if [ -f "$data/smtp.pid" ] && kill -0 "$(cat "$data/smtp.pid")" 2>/dev/null; the
 fi
 # Mono's SmtpClient offers TLS 1.0 with SHA-1 suites only, which OpenSSL 3 refuses by default.
 printf 'openssl_conf = c\n[c]\nssl_conf = s\n[s]\nsystem_default = d\n[d]\nMinProtocol = TLSv1\nCipherString = DEFAULT@SECLEVEL=0\n' > "$data/openssl.cnf"
-OPENSSL_CONF=$data/openssl.cnf nohup dotnet "$dll" "$root/.data/mail" "$data/smtp.crt" "$data/smtp.key" > "$data/smtp.log" 2>&1 &
+OPENSSL_CONF=$data/openssl.cnf setsid nohup dotnet "$dll" "$root/.data/mail" "$data/smtp.crt" "$data/smtp.key" > "$data/smtp.log" 2>&1 < /dev/null &
 echo $! > "$data/smtp.pid"
 for i in $(seq 1 60); do
   (exec 3<>/dev/tcp/127.0.0.1/587) 2>/dev/null && { echo "SMTP stand-in on 127.0.0.1:587, mail in .data/mail/"; exit 0; }

@@ -184,7 +184,8 @@ partial class Session
         return null;
     }
 
-    // Whether t[i] (a string) is compared with, or assigned to, a date column: SQL Server converts it to datetime there.
+    // Whether t[i] (a string) is compared with, or assigned to, a date column, or is ISNULL(dateCol, t[i])'s fallback:
+    // SQL Server converts it to datetime there.
     bool DateCompared(List<Tok> t, int i)
     {
         TextColumns();
@@ -192,7 +193,8 @@ partial class Session
         bool DateCol(int j) => j >= 0 && j < t.Count && t[j].Name && dateCols.Contains(t[j].S);
         return Cmp(i - 1) && DateCol(i - 2) || Cmp(i + 1) && DateCol(i + 3 < t.Count && t[i + 3].Op(".") ? i + 4 : i + 2)
             || i >= 1 && t[i - 1].Is("BETWEEN") && DateCol(i - 2) || i >= 3 && t[i - 1].Is("AND") && t[i - 3].Is("BETWEEN") && DateCol(i - 4)
-            || InsertedInto(t, i) is string c && dateCols.Contains(c);
+            || InsertedInto(t, i) is string c && dateCols.Contains(c)
+            || t[i - 1].Op(",") && DateCol(i - 2) && (t[i - 3].Op(".") ? i - 4 : i - 2) is int a && a >= 2 && t[a - 1].Op("(") && t[a - 2].IsAny("ISNULL", "COALESCE");
     }
 
     // The column that t[i], a whole item of INSERT ... (cols) VALUES (...), (...), goes into.

@@ -10,7 +10,7 @@ Imports System.Text.RegularExpressions
 ''' text, checked boxes, selected options) and the given ones, named by their control id or full name.
 ''' </summary>
 Friend Class Web
-    Public Const Root As String = "http://127.0.0.1:8016/"
+    Public Shared Root As String = "http://127.0.0.1:8016/"
     Private ReadOnly client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()}) With {.BaseAddress = New Uri(Root), .Timeout = TimeSpan.FromMinutes(3)}
     Private url As String
     Public Response As HttpResponseMessage

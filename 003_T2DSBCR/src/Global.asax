@@ -1,0 +1,1 @@
+<%@ Application Language="C#" Inherits="T2DS_BCR.Global_asax" %>

@@ -1,0 +1,1 @@
+../../../stubs/GoogleJsapi/jsapi.js
