@@ -640,3 +640,14 @@ BEGIN
         WHERE o.OrderFO = @pQ2C)
 END
 GO
+
+-- Kit start date per order line (Q2C = FO 8 + line 3 + SL 2 + SS 2), read by 010 T2DS_FIT OrderSchData.
+CREATE VIEW dbo.OrderKitStartDtVw AS
+SELECT a.AssemLineAbbrv AS AssyLine, o.OrderJobName AS JobDesc, o.OrderJobName AS JobName,
+       x.OrderLineCurAssyStDt AS KitStartDt, x.OrderLineActAssyStDt,
+       o.OrderFO + l.OrderLineNum + l.OrderLineSL + l.OrderLineSS AS Q2C
+FROM dbo.SEOrder o
+JOIN dbo.OrderLine l ON l.OrderId = o.OrderId
+JOIN dbo.AssemblyLine a ON a.AssemLineId = l.AssemLineId
+JOIN dbo.OrderLinesExt x ON x.OrderLineId = l.OrderLineId
+GO

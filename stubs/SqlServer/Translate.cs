@@ -291,6 +291,7 @@ partial class Session
     {
         if (v == null || v is DBNull) return null;
         if (v is DateTime d) return d;
+        if (v is string e && e.Trim() == "") return new DateTime(1900, 1, 1); // as SQL Server converts ''
         if (v is string s && DateTime.TryParse(s.Trim(), CultureInfo.GetCultureInfo("en-US"), DateTimeStyles.None, out var r)) return r;
         if (v is string s2 && DateTime.TryParseExact(s2.Trim(), "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, out r)) return r;
         if (v is long or double) return new DateTime(1900, 1, 1).AddDays(Convert.ToDouble(v));

@@ -401,7 +401,7 @@ namespace COLA_DMS
                             case "orig_due_dt":
                                 oFabOrder.kb_orig_due_dt = Convert.ToDateTime(row.ItemArray[columnCount]);
                                 break;
-                            case "mmd_ln":
+                            case "prod_ln":
                                 oFabOrder.kb_prod_ln = Convert.ToString(row.ItemArray[columnCount]).Trim();
                                 break;
                             case "status_cd1":
@@ -695,6 +695,9 @@ namespace COLA_DMS
                         wrkcntrSeq = importString.Substring(33, 25).Trim();
                 }
             }
+            // The last part's group ends with the file.
+            if (curPart.Length > 0 && !returnHash.ContainsKey(curPart))
+                returnHash.Add(curPart, commonFunctions.FindMaterial(sequence, wrkcntrSeq));
             sr.Close();
             fsImport.Close();
             sr = null;

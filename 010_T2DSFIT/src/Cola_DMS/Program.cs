@@ -1,14 +1,11 @@
 using System;
 using System.Windows;
-using MS2TDGLib;
-using SEReport;
 using System.Collections;
 using System.Linq;
 using System.Diagnostics;
 using System.Data;
 using System.Windows.Controls;
 using Cola_DMS;
-using SE0085StCl;
 using System.ComponentModel;
 using System.Data.Entity.Core.EntityClient;
 using System.Data.Entity.Infrastructure;

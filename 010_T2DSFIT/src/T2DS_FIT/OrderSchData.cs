@@ -282,10 +282,10 @@ namespace T2DS_FIT
       res.OrderLineId = ol.OrderLineId;
       // Without a kit start date the line's ship date stands in; with neither, no dates are set.
       DateTime kitStart;
-      if (dvOdrKitStart.TryGetValue(Q2C, out kitStart) || ol.OrderLineShipDt.HasValue)
+      if (!dvOdrKitStart.TryGetValue(Q2C, out kitStart) && ol.OrderLineShipDt.HasValue)
+        kitStart = rtnKitStartDt(Q2C);
+      if (kitStart != default(DateTime))
       {
-        if (!dvOdrKitStart.ContainsKey(Q2C))
-          kitStart = rtnKitStartDt(Q2C);
         scDateValidate dates = ProcessWeekEndsHolidays(kitStart.Date.AddDays(-_ProcTime), kitStart.Date.AddDays(-_LeadTime));
         res.kb_fas_due_dt = dates.EndDate;
         res.kb_orig_due_dt = dates.StartDate;
