@@ -15,13 +15,6 @@ Public Class BuildRequestPagesTests
             1, 1, "MO0001", "221B", 2, 0, 2, Due, "258", "C1", "Picked", 250, "221BAS", "M1")
     End Sub
 
-    Private Shared Function Weekday(d As Date) As Date
-        Do While d.DayOfWeek = DayOfWeek.Saturday Or d.DayOfWeek = DayOfWeek.Sunday
-            d = d.AddDays(1)
-        Loop
-        Return d
-    End Function
-
     Private Function Request(q2c As String, section As String, button As String) As String
         Return Regex.Match(Send(q2c, section, button).Html, "value=""([^""]*)"" name=""[^""]*uXtbReqResult""").Groups(1).Value
     End Function

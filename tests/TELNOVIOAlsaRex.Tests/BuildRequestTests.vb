@@ -5,13 +5,6 @@
 Public Class BuildRequestTests
     Private ReadOnly Due As Date = Weekday(Date.Today.AddDays(3))
 
-    Private Shared Function Weekday(d As Date) As Date
-        Do While d.DayOfWeek = DayOfWeek.Saturday Or d.DayOfWeek = DayOfWeek.Sunday
-            d = d.AddDays(1)
-        Loop
-        Return d
-    End Function
-
     Private Function Order() As scOrderData
         Return New scOrderData With {.FOLineSLSS = "123456780010001"}
     End Function

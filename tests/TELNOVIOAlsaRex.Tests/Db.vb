@@ -5,15 +5,7 @@ Imports System.Data.SqlClient
 ''' </summary>
 Module Db
     Public Sub Exec(catalog As String, sql As String, ParamArray p() As Object)
-        Using cn As New SqlConnection("Data Source=127.0.0.1;Initial Catalog=" & catalog & ";User Id=ct;Password=ct")
-            cn.Open()
-            Using cmd As New SqlCommand(sql, cn)
-                For i = 0 To p.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, If(p(i), DBNull.Value))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Scalar(catalog, sql, p)
     End Sub
 
     Public Function Scalar(catalog As String, sql As String, ParamArray p() As Object) As Object
@@ -26,6 +18,14 @@ Module Db
                 Return cmd.ExecuteScalar
             End Using
         End Using
+    End Function
+
+    ''' <summary>The first weekday on or after d.</summary>
+    Public Function Weekday(d As Date) As Date
+        Do While d.DayOfWeek = DayOfWeek.Saturday Or d.DayOfWeek = DayOfWeek.Sunday
+            d = d.AddDays(1)
+        Loop
+        Return d
     End Function
 
     ''' <summary>
