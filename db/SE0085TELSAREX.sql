@@ -139,7 +139,8 @@ BEGIN
             Supplier, Impact, Expeditor_Comment, Expeditor, Closure_comments, Notes_for_receiving, Active, Created_By, Created_Dt)
         VALUES (@ShortDate, @ShortType, @Ship_Date, @Section, @Status, @Product_Line, @Order, @Associate, @Reason,
             @Component_Desc, @MH, @Cell, @ECN, @Sector, @PartNumber, @Quantity, @OFO_Comments, @SupNum, @Part_Order, @Manual_PO_Num,
-            @Supplier, @Impact, @Expeditor_Comment, @Expeditor, @Closure_comments, @Notes_for_receiving, 1, @Created_By, GETDATE());
+            @Supplier, @Impact, @Expeditor_Comment, @Expeditor, @Closure_comments, @Notes_for_receiving,
+            CASE WHEN @Status = 'Closed' THEN 0 ELSE 1 END, @Created_By, GETDATE());
         SELECT CAST(SCOPE_IDENTITY() AS INT) AS ShortId, @@ROWCOUNT AS ROW_COUNT;
     END
     ELSE
@@ -150,7 +151,7 @@ BEGIN
             Quantity = @Quantity, OFO_Comments = @OFO_Comments, SupNum = @SupNum, Part_Order = @Part_Order,
             Manual_PO_Num = @Manual_PO_Num, Supplier = @Supplier, Impact = @Impact, Expeditor_Comment = @Expeditor_Comment,
             Expeditor = @Expeditor, Closure_comments = @Closure_comments, Notes_for_receiving = @Notes_for_receiving,
-            Updated_By = @Updated_By, Updated_Dt = GETDATE()
+            Active = CASE WHEN @Status = 'Closed' THEN 0 ELSE 1 END, Updated_By = @Updated_By, Updated_Dt = GETDATE()
         WHERE ShortId = @ShortId;
         SELECT @ShortId AS ShortId, @@ROWCOUNT AS ROW_COUNT;
     END
@@ -195,7 +196,7 @@ CREATE PROCEDURE sp_LVDOShortages @OrderBy VARCHAR(20)
 AS
 SELECT s.ShortId, s.ShortDate, s.Ship_Date, s.ShortType, s.Status, s.Product_Line, s.Associate, s.Reason, s.PartDesc,
        s.MH, s.Cell, s.ECN, s.Sector, s.PartNumber, p.Part_Name, s.Quantity, s.OFO_Comments, s.SupNum, s.Part_Order,
-       s.Manual_PO_Num, s.Supplier, s.Impact, s.Expeditor_Comment, s.Closure_comments, s.Notes_for_receiving
+       s.Manual_PO_Num, s.Supplier, s.Impact, s.Expeditor_Comment, s.Closure_comments, s.Notes_for_receiving, s.Active
 FROM Shortage s JOIN Orders o ON o.Q2C = s.Q2C LEFT JOIN Part p ON p.Part_Number = s.PartNumber
 WHERE s.Product_Line = 'LVDO' AND s.Active = 1
 ORDER BY CASE WHEN @OrderBy = 'OrderNum' THEN s.Q2C END,
@@ -207,9 +208,9 @@ GO
 -- Open shortages of one order, one section or 'All', grouped by section for the shortage sheet.
 CREATE PROCEDURE sp_ShortageSheetReport @OrderNo VARCHAR(50), @Section VARCHAR(10)
 AS
-SELECT s.OrdSectsNum AS Section, s.Cell, o.ShipDt AS [Ship Date], s.PartNumber, s.Quantity, s.PartDesc, s.OFO_Comments,
+SELECT s.OrdSectsNum AS Section, s.Cell, o.ShipDt AS [Ship Date], s.PartNumber, s.Quantity, s.PartDesc, p.Part_Name, s.OFO_Comments,
        s.Promised, s.In_Qty, s.Closure_comments, s.ShortDate, s.ShortType, s.Reason
-FROM Shortage s JOIN Orders o ON o.Q2C = s.Q2C
+FROM Shortage s JOIN Orders o ON o.Q2C = s.Q2C LEFT JOIN Part p ON p.Part_Number = s.PartNumber
 WHERE s.Q2C = @OrderNo AND s.Active = 1
   AND (@Section IN ('All', '') OR s.OrdSectsNum = @Section)
 ORDER BY CAST(s.OrdSectsNum AS INT), s.ShortId;

@@ -1763,6 +1763,7 @@ namespace TELSAREX_LIB
                         PartNumber = reader["PartNumber"].ToString(),
                         Quantity = int.Parse(reader["Quantity"].ToString()),
                         PartDesc = reader["PartDesc"].ToString(),
+                        Part_Name = reader["Part_Name"].ToString(),
                         OFO_Comments = reader["OFO_Comments"].ToString(),
                         Promised = reader["Promised"].ToString(),
                         In_Qty = reader["In_Qty"].ToString(),

@@ -311,7 +311,7 @@ namespace TELSAREX
 
 
 
-                                Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.PartDesc, FontDetail));
+                                Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Part_Name, FontDetail));
                                 cell33.HorizontalAlignment = 0;
                                 cell33.BackgroundColor = new Text.BaseColor(Color.Yellow);
                                 table.AddCell(cell33);
@@ -584,7 +584,7 @@ namespace TELSAREX
 
 
 
-                        Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.PartDesc, FontDetail));
+                        Text.pdf.PdfPCell cell33 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.Part_Name, FontDetail));
                         cell33.HorizontalAlignment = 0;
                         table.AddCell(cell33);
                         Text.pdf.PdfPCell cell44 = new Text.pdf.PdfPCell(new Text.Paragraph(ListRecord.OFO_Comments.ToString(), FontDetail));
