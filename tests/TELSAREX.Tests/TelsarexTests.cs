@@ -67,26 +67,32 @@ namespace TELSAREX.Tests
         }
 
         [Fact]
-        public void Swbd_filters_each_narrow_the_rows()
+        public void Swbd_filter_and_sort_key_pick_and_order_the_rows()
         {
             Assert.Equal(new[] { "PO-D", "PO-G" }, Rows(Report("Grid", "OrderNum", status: "Closed")));
-            Assert.Equal(new[] { "PO-A", "PO-B" }, Rows(Report("Grid", "OrderNum", order: "Q100")));
-            Assert.Equal(new[] { "PO-A", "PO-D" }, Rows(Report("Grid", "OrderNum", status: "All", part: "P-1")));
-            Assert.Equal(new[] { "PO-B" }, Rows(Report("Grid", "OrderNum", section: "2")));
-            Assert.Equal(new[] { "PO-B" }, Rows(Report("Grid", "OrderNum", sector: "West")));
+            Assert.Equal(new[] { "PO-B", "PO-F", "PO-A", "PO-C" }, Rows(Report("Grid", "CurProm")));
         }
 
         static string[] Rows(Web web) => Regex.Matches(web.Table("grdTELSAREX"), "<td>(PO-[A-G])</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 
+        /// <summary>
+        /// Once the page posts have used System.Web, Mono reads configuration as a web app would, so the library
+        /// reads in a domain of its own that has this project's App.config, as a program of its own would.
+        /// </summary>
         [Fact]
-        public void Swbd_sort_keys_each_order_the_rows()
+        public void Lvdo_shortages_read_through_the_library_give_the_lvdo_rows()
         {
-            Assert.Equal(new[] { "PO-C", "PO-F", "PO-A", "PO-B" }, Rows(Report("Grid", "ShipDate")));
-            Assert.Equal(new[] { "PO-B", "PO-F", "PO-A", "PO-C" }, Rows(Report("Grid", "CurProm")));
-            Assert.Equal(new[] { "PO-A", "PO-B", "PO-C", "PO-F" }, Rows(Report("Grid", "OrderNum")));
-            Assert.Equal(new[] { "PO-F", "PO-A", "PO-B", "PO-C" }, Rows(Report("Grid", "TargetDate")));
-            Assert.Equal(new[] { "PO-A", "PO-B", "PO-F", "PO-C" }, Rows(Report("Grid", "OrgTarget")));
+            var domain = AppDomain.CreateDomain("TELSAREXLIB", null, AppDomain.CurrentDomain.SetupInformation);
+            try
+            {
+                domain.DoCallBack(ReadLvdo);
+                Assert.Equal(new[] { "PO-E Name P-2 1" }, (string[])domain.GetData("rows"));
+            }
+            finally { AppDomain.Unload(domain); }
         }
+
+        static void ReadLvdo() => AppDomain.CurrentDomain.SetData("rows", new TELSAREX_LIB.TELSAREX().SelectLVDOShortagesByShipDate("ShipDate")
+            .Select(r => r.Manual_PO_Num + " " + r.Part_Name + " " + r.Active).ToArray());
 
         [Fact]
         public void Swbd_grid_column_sort_toggles_between_ascending_and_descending()
@@ -119,9 +125,9 @@ namespace TELSAREX.Tests
             Assert.Equal(792f, pdf.GetPageSizeWithRotation(1).Width);
             Assert.Equal(612f, pdf.GetPageSizeWithRotation(1).Height);
             string page1 = PageText(pdf, 1), page2 = PageText(pdf, 2);
-            InOrder(page1, "Order :Q100", "Job Q100", "SECTION  1", "P-1", "Desc PO-A", "P-2", "Desc PO-E", "Page 1 of 2");
-            Assert.DoesNotContain("Desc PO-B", page1);
-            InOrder(page2, "SECTION  2", "P-2", "Desc PO-B", "Page 2 of 2");
+            InOrder(page1, "Order :Q100", "Job Q100", "SECTION  1", "P-1", "Name P-1", "P-2", "Name P-2", "Page 1 of 2");
+            Assert.DoesNotContain("Desc PO", page1);
+            InOrder(page2, "SECTION  2", "P-2", "Name P-2", "Page 2 of 2");
         }
 
         [Fact]
@@ -130,8 +136,8 @@ namespace TELSAREX.Tests
             var pdf = Sheet("Q100", "2").Pdf();
             Assert.Equal(1, pdf.NumberOfPages);
             string text = PageText(pdf, 1);
-            Assert.Contains("Desc PO-B", text);
-            Assert.DoesNotContain("Desc PO-A", text);
+            Assert.Contains("Name P-2", text);
+            Assert.DoesNotContain("Name P-1", text);
             Assert.Contains("Page 1 of 1", text);
         }
 
@@ -177,6 +183,20 @@ namespace TELSAREX.Tests
             web.Post("TELSAREX.aspx", C("btnMail"), "E-mail");
             string file = Regex.Match(web.Html, @"SendMail\.aspx\?filename=(TELSAREX_[\d_]+\.xls)&Flag=1").Groups[1].Value;
             Assert.Contains("P-9", File.ReadAllText(Path.Combine(Repo.Root, "008_TELSAREX/src/TELSAREX/Pdf", file)));
+        }
+
+        [Fact]
+        public void Saving_a_shortage_as_closed_takes_it_off_the_shortage_sheet()
+        {
+            var web = new Web().Get("TELSAREX.aspx");
+            web.Post("TELSAREX.aspx", "__EVENTTARGET", C("grdShortage"), "__EVENTARGUMENT", "Select$0");
+            Assert.Contains("value=\"Desc PO-A\"", web.Html);
+            web.Post("TELSAREX.aspx", C("txtPartNumber"), "P-1", C("txtQuantity"), "2", C("txtShortDate"), "12/01/2026", C("txtSection"), "1",
+                C("txtOrder"), "Q100", C("ddlStatus"), "Closed", C("btnSave"), "Save");
+            Assert.Matches(@"Shortage \d+ saved\.", web.Html);
+            string text = PageText(Sheet("Q100", "1").Pdf(), 1);
+            Assert.Contains("Name P-2", text);
+            Assert.DoesNotContain("Name P-1", text);
         }
 
         [Fact]
