@@ -1,6 +1,6 @@
 // Stand-in for the Google Charts loader script (jsapi) that 006's Default.aspx loads: google.load,
 // google.setOnLoadCallback and google.visualization's DataTable and Gauge, which draws each row's
-// value as a dial with its red/yellow/green bands on a canvas. Served by the app from Scripts/jsapi.js.
+// value as a dial with its red/yellow/green bands on a canvas. Copied to 006's Scripts/jsapi.js at build.
 var google = (function () {
     var waiting = [], loaded = false;
     window.addEventListener('load', function () { loaded = true; waiting.forEach(function (f) { f(); }); });

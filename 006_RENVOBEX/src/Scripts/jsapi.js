@@ -1,1 +1,0 @@
-../../../stubs/GoogleJsapi/jsapi.js
