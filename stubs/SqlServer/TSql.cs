@@ -332,6 +332,7 @@ static class TSql
                 if (b is "decimal" or "numeric") ty = ty.Contains('(') ? b + "_" + ty.Split('(')[1].TrimEnd(')').Replace(",", "_") : b + "_18_0";
                 else if (b == "money") ty = "decimal_19_4"; else if (b == "smallmoney") ty = "decimal_10_4";
                 else if (b is "datetime" or "smalldatetime" or "date" or "datetime2" or "time") ty = b + "_text"; // text affinity: '20160210' stays a date
+                if (ty.StartsWith("decimal") || ty.StartsWith("numeric")) ty += "_real"; // real affinity: 3.00 stays 3.0, so SUM(x)/2 keeps its fraction
                 r.Add(new Tok(K.Op, ty));
                 bool text = b.Contains("char") || b.Contains("text") || b == "sysname" || b == "uniqueidentifier";
                 if (text && !(i + 1 < t.Count && t[i + 1].Is("COLLATE"))) { r.Add(new Tok(K.Word, "COLLATE")); r.Add(new Tok(K.Word, "TSQL")); }
