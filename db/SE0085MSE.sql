@@ -94,20 +94,21 @@ AS
     ORDER BY ScheduledStart, Q2C;
 GO
 -- Run rate: units finished in the window per unit scheduled to finish in it; on time: finished by their scheduled finish.
+-- The latest thresholds saved for the line and gate colour the bands (0 when none is saved).
 CREATE PROCEDURE dbo.sp_SelectMeasureScheduleExec
     @pAssemblyLineAbbrv varchar(20), @pMfgGate varchar(50), @pSchedBeginDate datetime, @pSchedEndDate datetime
 AS
     SELECT CASE WHEN s.Scheduled = 0 THEN 0 ELSE s.Completed * 100 / s.Scheduled END AS PctRunKPI,
            CASE WHEN s.Completed = 0 THEN 0 ELSE s.OnTime * 100 / s.Completed END AS PctSchKPI,
-           c.RunRateRed AS PctRunRed, c.RunRateYellow AS PctRunYellow,
-           c.RunRateRed AS PctSchRed, c.RunRateYellow AS PctSchYellow
-    FROM (SELECT SUM(CASE WHEN ScheduledFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Scheduled,
-                 SUM(CASE WHEN ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Completed,
-                 SUM(CASE WHEN ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate AND ActualFinish <= ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
+           ISNULL(c.RunRateRed, 0) AS PctRunRed, ISNULL(c.RunRateYellow, 0) AS PctRunYellow,
+           ISNULL(c.RunRateRed, 0) AS PctSchRed, ISNULL(c.RunRateYellow, 0) AS PctSchYellow
+    FROM (SELECT SUM(CASE WHEN ScheduledFinish >= @pSchedBeginDate AND ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Scheduled,
+                 SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Completed,
+                 SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND ActualFinish <= ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
           FROM dbo.MSESchedule
-          WHERE AssemblyLineAbbrv = @pAssemblyLineAbbrv AND (@pMfgGate = 'ALL' OR MfgGate = @pMfgGate)) s,
-         dbo.MSEConfiguration c
-    WHERE c.MSEConfigId = (SELECT MAX(MSEConfigId) FROM dbo.MSEConfiguration
+          WHERE AssemblyLineAbbrv = @pAssemblyLineAbbrv AND (@pMfgGate = 'ALL' OR MfgGate = @pMfgGate)) s
+         LEFT JOIN dbo.MSEConfiguration c
+       ON c.MSEConfigId = (SELECT MAX(MSEConfigId) FROM dbo.MSEConfiguration
                            WHERE AssemblyLineAbbrv = @pAssemblyLineAbbrv AND MfgGate = @pMfgGate
                              AND BeginDate <= @pSchedEndDate AND EndDate >= @pSchedBeginDate);
 GO
@@ -118,9 +119,9 @@ AS
            CASE WHEN Scheduled = 0 THEN 0 ELSE Completed * 100 / Scheduled END AS PctRunKPI,
            CASE WHEN Completed = 0 THEN 0 ELSE OnTime * 100 / Completed END AS PctSchKPI
     FROM (SELECT g.MfgGate, g.GateSeq,
-                 SUM(CASE WHEN s.ScheduledFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Scheduled,
-                 SUM(CASE WHEN s.ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Completed,
-                 SUM(CASE WHEN s.ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate AND s.ActualFinish <= s.ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
+                 SUM(CASE WHEN s.ScheduledFinish >= @pSchedBeginDate AND s.ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Scheduled,
+                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Completed,
+                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND s.ActualFinish <= s.ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
           FROM dbo.MfgGate g
           LEFT JOIN dbo.MSESchedule s ON s.AssemblyLineAbbrv = g.AssemblyLineAbbrv AND s.MfgGate = g.MfgGate
           WHERE g.AssemblyLineAbbrv = @pAssemblyLineAbbrv AND (@pMfgGate = 'ALL' OR g.MfgGate = @pMfgGate)
@@ -134,9 +135,9 @@ AS
            CASE WHEN Scheduled = 0 THEN 0 ELSE Completed * 100 / Scheduled END AS PctRunKPI,
            CASE WHEN Completed = 0 THEN 0 ELSE OnTime * 100 / Completed END AS PctSchKPI
     FROM (SELECT g.MfgGate, g.GateSeq,
-                 SUM(CASE WHEN s.ScheduledFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Scheduled,
-                 SUM(CASE WHEN s.ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate THEN 1 ELSE 0 END) AS Completed,
-                 SUM(CASE WHEN s.ActualFinish BETWEEN @pSchedBeginDate AND @pSchedEndDate AND s.ActualFinish <= s.ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
+                 SUM(CASE WHEN s.ScheduledFinish >= @pSchedBeginDate AND s.ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Scheduled,
+                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Completed,
+                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND s.ActualFinish <= s.ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
           FROM dbo.MfgGate g
           LEFT JOIN dbo.MSESchedule s ON s.AssemblyLineAbbrv = g.AssemblyLineAbbrv AND s.MfgGate = g.MfgGate
           WHERE g.AssemblyLineAbbrv = @pAssemblyLineAbbrv
