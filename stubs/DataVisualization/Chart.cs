@@ -260,8 +260,9 @@ namespace System.Web.UI.DataVisualization.Charting
                             foreach (PointF p in line) g.FillEllipse(b, p.X - s.MarkerSize / 2f, p.Y - s.MarkerSize / 2f, s.MarkerSize, s.MarkerSize);
                 }
                 for (int i = 0; i < pts.Count; i++)
-                    if (!string.IsNullOrEmpty(pts[i].ToolTip))
-                        toolTips.Add(new KeyValuePair<string, PointF>(pts[i].ToolTip, new PointF(xPos(i), yPos(baseLine[i] + (stacked.Contains(s) ? 0 : pts[i].YValues[0])))));
+                    if (!string.IsNullOrEmpty(pts[i].ToolTip ?? s.ToolTip)) // the series' tool tip stands for each point's; #VALY{G} is its value
+                        toolTips.Add(new KeyValuePair<string, PointF>(System.Text.RegularExpressions.Regex.Replace(pts[i].ToolTip ?? s.ToolTip, @"#VALY(\{(\w+)\})?",
+                            m => pts[i].YValues[0].ToString(m.Groups[2].Success ? m.Groups[2].Value : "G")), new PointF(xPos(i), yPos(baseLine[i] + (stacked.Contains(s) ? 0 : pts[i].YValues[0])))));
                 for (int i = 0; i < pts.Count; i++)
                     if (!string.IsNullOrEmpty(pts[i].Label))
                     {

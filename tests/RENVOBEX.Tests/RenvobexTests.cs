@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Net.Http;
 using System.Text;
@@ -13,8 +14,9 @@ namespace RENVOBEX.Tests
         static readonly DateTime Today = DateTime.Today;
         static string D(int days) { return Today.AddDays(days).ToString("MM/dd/yyyy"); }
 
-        // Line SWBD: Mech has units on time (U1), late (U2) and unfinished (U3) in the last 30 days, Wiring one
-        // on time (U4) and five long overdue (L1-L5). Over 30 days the line runs 3 of 4 units (75%), 2 of 3 on time (66%).
+        // Line SWBD: Mech has units on time (U1), late (U2) and unfinished (U3) in the last 30 days and one due and
+        // finished today at 15:00 with 3 hours' run time (U5), Wiring one on time (U4) and five long overdue (L1-L5).
+        // Over 30 days to today the line runs 4 of 5 units (80%), 3 of 4 on time (75%).
         static RenvobexTests()
         {
             WebForm.Sql("DELETE FROM MSEUserRole; INSERT INTO MSEUserRole (UserName, Role) VALUES (@p0, 'Admin')", WebForm.User);
@@ -23,13 +25,15 @@ namespace RENVOBEX.Tests
             Unit("U1", "Mech", -12, -8, -9);
             Unit("U2", "Mech", -7, -5, -3);
             Unit("U3", "Mech", -4, -2, null);
+            Unit("U5", "Mech", -1, 0.625, 0.625);
+            WebForm.Sql("UPDATE MSESchedule SET RunTime = 3 WHERE Q2C = 'U5'");
             Unit("U4", "Wiring", -7, -6, -6);
             for (int i = 1; i <= 5; i++) Unit("L" + i, "Wiring", -45, -40, null);
             WebForm.Sql("DELETE FROM Q2CLoading; INSERT INTO Q2CLoading (Q2C, Section, JobName, EngRel, EngRelDays, MatRelSchedule, MechLineSchedule, MechLineDays) " +
                 "VALUES ('Q2C-0000001', '01', 'Plant A', @p0, 3, @p0, @p0, -1)", Today);
         }
 
-        static void Unit(string q2c, string gate, int start, int finish, int? actual)
+        static void Unit(string q2c, string gate, int start, double finish, double? actual)
         {
             WebForm.Sql("INSERT INTO MSESchedule (Q2C, JobName, AssemblyLineAbbrv, MfgGate, ScheduledStart, ScheduledFinish, ActualFinish, RunTime) " +
                 "VALUES (@p0, 'Job ' + @p0, 'SWBD', @p1, @p2, @p3, @p4, 8)", q2c, gate, Today.AddDays(start), Today.AddDays(finish),
@@ -49,14 +53,25 @@ namespace RENVOBEX.Tests
             var web = new WebForm().SignIn().Get("Default.aspx");
             Assert.Equal(WebForm.User, web.Field("txtUser"));
             Assert.Equal("Admin", web.Field("txtRole"));
-            Assert.Contains("data.setValue(0,1,75) ;", web.Html);
-            Assert.Contains("data.setValue(0,1,66) ;", web.Html);
-            Assert.Contains("redTo: 50,greenFrom: 80", web.Html);
+            Assert.Equal("80 50 80", Gauge(web.Html, "chart_Rundiv"));
+            Assert.Equal("75 50 80", Gauge(web.Html, "chart_Schedulediv"));
             Assert.Contains("alt=\"% of Run Rate\"", web.Html);
             Assert.Contains("alt=\"% On Time\"", web.Html);
+        }
 
-            WebForm.Sql("DELETE FROM MSEConfiguration");
-            Assert.DoesNotContain("data.setValue", new WebForm().SignIn().Get("Default.aspx").Html);
+        // The value, red and green limits written into the page's script for the gauge drawn in div.
+        static string Gauge(string html, string div)
+        {
+            Match m = Regex.Match(html, "data.setValue\\(0,1,(\\d+)\\) ;var chart = new google.visualization.Gauge\\(document.getElementById\\('" + div +
+                "'\\)\\); var options = \\{width: 800, height: 300, redFrom: 0, redTo: (\\d+),greenFrom: (\\d+),");
+            return m.Success ? m.Groups[1].Value + " " + m.Groups[2].Value + " " + m.Groups[3].Value : null;
+        }
+
+        [Fact]
+        public void GaugeScriptIsServedWhole()
+        {
+            string script = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/GoogleJsapi/jsapi.js"));
+            Assert.Equal(script, new WebForm().SignIn().Get("Scripts/jsapi.js").Html);
         }
 
         [Fact]
@@ -76,14 +91,20 @@ namespace RENVOBEX.Tests
             var web = new WebForm().SignIn().Get("Default.aspx");
             string[] filter = { "PerformanceSummaryAssemblyLine", "SWBD", "PerformanceSummaryMfgGate", "Mech", "PerformanceBeginDt", D(-30), "PerformanceEndDt", D(0) };
             web.Post(filter.Concat(new[] { "__EVENTTARGET", "Button1" }).ToArray());
-            Assert.Contains("data.setValue(0,1,66) ;", web.Html);
-            Assert.Contains("data.setValue(0,1,50) ;", web.Html);
-            Assert.Contains("redTo: 40,greenFrom: 60", web.Html);
+            Assert.Equal("75 40 60", Gauge(web.Html, "chart_Rundiv"));
+            Assert.Equal("66 40 60", Gauge(web.Html, "chart_Schedulediv"));
 
             web.Post(filter.Concat(new[] { "ImgPerformanceExcel.x", "1", "ImgPerformanceExcel.y", "1" }).ToArray());
             Assert.Equal("application/vnd.ms-excel", web.Response.Content.Headers.ContentType.MediaType);
-            Assert.Matches("<td>Mech</td><td>3</td><td>2</td><td>1</td><td>66</td><td>50</td>", web.Html);
+            Assert.Matches("<td>Mech</td><td>4</td><td>3</td><td>2</td><td>75</td><td>66</td>", web.Html);
             Assert.DoesNotContain("Wiring", web.Html);
+
+            // A gate with no thresholds saved shows its own figures, its bands at 0.
+            WebForm.Sql("DELETE FROM MSEConfiguration WHERE MfgGate = 'Wiring'");
+            web.Get("Default.aspx").Post("PerformanceSummaryAssemblyLine", "SWBD", "PerformanceSummaryMfgGate", "Wiring", "PerformanceBeginDt", D(-30),
+                "PerformanceEndDt", D(0), "__EVENTTARGET", "Button1");
+            Assert.Equal("100 0 0", Gauge(web.Html, "chart_Rundiv"));
+            Assert.Equal("100 0 0", Gauge(web.Html, "chart_Schedulediv"));
         }
 
         [Fact]
@@ -123,16 +144,20 @@ namespace RENVOBEX.Tests
         {
             var web = new WebForm().SignIn().Get("Default.aspx");
             string[] filter = { "__EVENTTARGET", "btnGateLoad", "GateLoadAssemblyLine", "SWBD", "GateLoadMfgGate", "Mech", "GateLoadBeginDt", D(-30),
-                "GateLoadEndDt", D(0), "ReturnUnits", "1", "HeadCount", "0" };
-            web.Post(filter.Concat(new[] { "IncFinished", "0" }).ToArray());
+                "GateLoadEndDt", D(0) };
+            web.Post(filter.Concat(new[] { "ReturnUnits", "1", "HeadCount", "0", "IncFinished", "0" }).ToArray());
             Assert.Equal("Mech", web.Field("hdGateLoadMfgGate"));
-            string open = Regex.Match(web.Html, "<img [^>]*alt=\"Mech Load\"[^>]*>").Value;
-            Assert.NotEqual("", open);
+            Assert.Contains("alt=\"Mech Load\"", web.Html);
+            Assert.Equal("1", Loads(web.Html));                                          // U3, the one unit open
 
-            web.Get("Default.aspx").Post(filter.Concat(new[] { "IncFinished", "1" }).ToArray());
-            string all = Regex.Match(web.Html, "<img [^>]*alt=\"Mech Load\"[^>]*>").Value;
-            Assert.NotEqual("", all);
-            Assert.NotEqual(open, all);
+            web.Get("Default.aspx").Post(filter.Concat(new[] { "ReturnUnits", "0", "HeadCount", "2", "IncFinished", "1" }).ToArray());
+            Assert.Equal("4 4 4 1.5", Loads(web.Html));                                  // hours per head, a day each: U1-U3 8, U5 3
+        }
+
+        // The day's loads of the gate-load chart, from its points' tool tips.
+        static string Loads(string html)
+        {
+            return string.Join(" ", Regex.Matches(html, "title=\"Data Point Y Value: ([^\"]*)\"").Cast<Match>().Select(m => m.Groups[1].Value));
         }
 
         [Fact]
