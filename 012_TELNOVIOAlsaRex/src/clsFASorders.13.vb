@@ -160,7 +160,7 @@ Partial Public Class clsFASorders
 #Region "Loading and schedule"
     ''' <summary>
     ''' Open FAS orders of the line due by EndDate, one row per FAS order with the requested
-    ''' sections in SectionList ("1,2"), by due date.
+    ''' sections in SectionList ("1,2"; "0", all sections, when none is requested), by due date.
     ''' </summary>
     Public Function rtnFASScheduleAll(ByVal EndDate As Date, ByVal FasAssemblyLine As emFASAsmblyLn) As List(Of scOrdFASExtGrid01)
         Dim AsmblLn As String = FASLine(FasAssemblyLine)
@@ -174,7 +174,7 @@ Partial Public Class clsFASorders
             Dim rtn As New List(Of scOrdFASExtGrid01)
             For Each r In q.ToList
                 Dim g = ToGrid(r.f, r.OrderLine, r.SEOrder)
-                g.SectionList = String.Join(",", r.Sects)
+                g.SectionList = If(r.Sects.Any, String.Join(",", r.Sects), "0")
                 rtn.Add(g)
             Next
             Return rtn

@@ -53,7 +53,7 @@ Public Class BuildRequestPagesTests
     Public Sub LoadingGrids_CountTheRequestedSectionsOnTheirDueDate()
         Request("123456780010001", "*", "uXbtReqBreaker")
         Dim web = New Web().Get("221Load.aspx?AssemblyLine=221B")
-        Dim row = Regex.Match(web.Grid("uXdgv221LoadReq"), Regex.Escape(Due.ToString("M/d/yyyy")) & "[^/]*").Value
+        Dim row = Regex.Match(web.Grid("uXdgv221LoadReq"), Regex.Escape(Due.ToString("MM/dd/yyyy")) & "[^/]*").Value
         Assert.Equal({"0", "2", "0", "2"}, row.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Take(4).ToArray())
     End Sub
 
@@ -70,6 +70,17 @@ Public Class BuildRequestPagesTests
         ' Both requested sections are stamped built complete.
         Assert.Equal(2, CInt(Scalar("SE0085CT", "SELECT COUNT(*) FROM OrdFASExtDtl WHERE OrdBldCompleteDt >= @p0", Date.Today)))
         Assert.Contains("Cradle Build Request Status", New Web().Get("CradleBuildRequestPage.aspx").Html)
+    End Sub
+
+    <Fact>
+    Public Sub Schedule_ClearOrderWithNoRequestClosesAllItsSections()
+        Request("123456780010001", "*", "uXbtReqBreaker")
+        Request("123456780010001", "*", "uXbtCancelBkrReq")
+        Dim sched = New Web().Get("221Sched.aspx?AssemblyLine=221B")
+        ' No section is requested: the row names section 0, all sections.
+        Assert.Contains("MO0001 0 C1", sched.Grid("OrdersGrid"))
+        sched.Post("__EVENTTARGET", "ctl00$MainContent$OrdersGrid", "__EVENTARGUMENT", "ClearOrder$0")
+        Assert.Equal(2, CInt(Scalar("SE0085CT", "SELECT COUNT(*) FROM OrdFASExtDtl WHERE OrdBldCompleteDt >= @p0", Date.Today)))
     End Sub
 
     <Fact>
