@@ -79,6 +79,15 @@ Partial Public Class clsEngineAlsaRex
     End Function
 
     ''' <summary>
+    ''' The item master's record of the part, Nothing when the part is not found.
+    ''' </summary>
+    Public Function rtnByAssyPartNum(ByVal AssyPart As String) As scItemMaster
+        Dim im = New clsItemMaster().rtnByAssyPartNum(AssyPart)
+        If im.AssyPartId = 0 Then Return Nothing
+        Return im
+    End Function
+
+    ''' <summary>
     ''' Open (not shipped) lines of an assembly line whose ship date lies between the two dates.
     ''' </summary>
     Public Function rtnOVDataAllOpen(ByVal AssemLineAbbrv As String, ByVal BegDate As Date, ByVal EndDate As Date) As List(Of scOrderData)

@@ -116,7 +116,7 @@ Partial Public Class clsFASorders
                     If flds(0).Trim.StartsWith("NW") Or flds(0).Trim.StartsWith("GM") Or flds(0).Trim.StartsWith("394") Or flds(0).Trim.StartsWith("244") Or flds(0).Trim.StartsWith("252") Or flds(0).Trim.StartsWith("311") Then
 
                         Dim sca As New scItemMaster
-                        sca = New clsItemMaster().rtnByAssyPartNum(flds(0).Trim)
+                        sca = lmEngAlsaRex.rtnByAssyPartNum(flds(0).Trim)
                         If sca Is Nothing = False Then
 
                             OrderFas.OrdFASExt.OrdCatlgNbr = sca.Description1

@@ -116,7 +116,7 @@ Partial Public Class clsFASorders
                 If lsValuefield(0).Trim.StartsWith("NW") Or lsValuefield(0).Trim.StartsWith("GM") Or lsValuefield(0).Trim.StartsWith("394") Or lsValuefield(0).Trim.StartsWith("244") Or lsValuefield(0).Trim.StartsWith("252") Or lsValuefield(0).Trim.StartsWith("311") Then
 
                     lmFASil = New scItemMaster
-                    lmFASil = New clsItemMaster().rtnByAssyPartNum(lsValuefield(0).Trim)
+                    lmFASil = lcEngineT1Q2.rtnByAssyPartNum(lsValuefield(0).Trim)
 
                     If Not lmFASil Is Nothing Then
                         lcFASdata.OrdFASExt.OrdCatlgNbr = lmFASil.Description1

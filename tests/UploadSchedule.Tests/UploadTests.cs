@@ -73,6 +73,25 @@ namespace UploadSchedule.Tests
         }
 
         [Fact]
+        public void UploadKeepsTheFileCatalogOfAnNwPartTheItemMasterLacks()
+        {
+            Sql("SE0085CT", "DELETE FROM SEOrder; DELETE FROM OrderLine; DELETE FROM AssemblyLine; DELETE FROM SEPlant; DELETE FROM OrdFASExt");
+            Sql("SE0085CT", "SET IDENTITY_INSERT SEPlant ON; INSERT INTO SEPlant (SEPlantId, SEPlantActive, SEPlantDesin, SEPlantName) VALUES (1, 1, '0085', 'Plant 85'); SET IDENTITY_INSERT SEPlant OFF");
+            Sql("SE0085CT", "INSERT INTO AssemblyLine (AssemLineAbbrv, AssemLineActive, AssemLineName, SEPlantId) VALUES ('NW221B', 1, 'Breakers', 1)");
+            Sql("SE0085CT", "INSERT INTO SEOrder (OrderFO, OrderJobName) VALUES ('12345678', 'JOB A')");
+            Sql("SE0085CT", "INSERT INTO OrderLine (AssemLineId, OrderId, OrderLineNum, OrderLineSL, OrderLineSS, OrderLineShipDt, OrderLineAssyStartDt) SELECT MAX(a.AssemLineId), MAX(o.OrderId), '001', '01', '01', @p0, @p1 FROM AssemblyLine a, SEOrder o", new DateTime(2027, 3, 26), new DateTime(2027, 3, 15));
+            Sql("SE0085Q2C02", "DELETE FROM mdsq2ccd; INSERT INTO mdsq2ccd (col_nm, col_nm_cd_nbr, col_nm_cd_char, cd_desc_seq_nbr, cd_desc, lng_cd, last_chg_dt, last_chg_rsn_cd) VALUES ('PRGRS_PNT', 300, '300', 1, 'Released', 'EN', @p0, 'A')", new DateTime(1901, 1, 1));
+            File.WriteAllText(OpenOrders, "header\n" +
+                "NW9Z99X\tNW9Z99X-P\t2\t2\t3/26/2027\t3/26/2027\t1/1/1901\t300\t\tN\tA\tJOB A\t3/17/2027\t1/1/1901\t12345678-001-01-01\t\t258\t0\t221B\t221BAS\t1/1/1901\t\n");
+
+            Assert.Equal("Completed", PressUpload());
+
+            // Not in the item master: the file's catalog and part number stay; due 2 days after assembly start.
+            Assert.Equal("NW9Z99X:NW9Z99X-P:03/17/2027", (string)Scalar("SE0085CT",
+                "SELECT OrdCatlgNbr + ':' + OrdMfgPartNbr + ':' + CONVERT(varchar(10), FASDueDt, 101) FROM OrdFASExt"));
+        }
+
+        [Fact]
         public void UploadWithoutTheFileSaysSo()
         {
             File.Delete(OpenOrders);
