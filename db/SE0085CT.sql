@@ -641,7 +641,8 @@ BEGIN
 END
 GO
 
--- Kit start date per order line (Q2C = FO 8 + line 3 + SL 2 + SS 2), read by 010 T2DS_FIT OrderSchData.
+-- Kit start date per order line (Q2C = FO 8 + line 3 + SL 2 + SS 2), read by 010 T2DS_FIT OrderSchData;
+-- a line without a kit start date has no row.
 CREATE VIEW dbo.OrderKitStartDtVw AS
 SELECT a.AssemLineAbbrv AS AssyLine, o.OrderJobName AS JobDesc, o.OrderJobName AS JobName,
        x.OrderLineCurAssyStDt AS KitStartDt, x.OrderLineActAssyStDt,
@@ -650,4 +651,5 @@ FROM dbo.SEOrder o
 JOIN dbo.OrderLine l ON l.OrderId = o.OrderId
 JOIN dbo.AssemblyLine a ON a.AssemLineId = l.AssemLineId
 JOIN dbo.OrderLinesExt x ON x.OrderLineId = l.OrderLineId
+WHERE x.OrderLineCurAssyStDt IS NOT NULL
 GO

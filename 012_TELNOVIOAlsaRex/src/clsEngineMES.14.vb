@@ -65,8 +65,9 @@ Partial Public Class clsEngineMES
 
     ''' <summary>
     ''' Backward-schedules one order line's MES routing steps: each section's target date is its
-    ''' od_trgt_dt, and every routing series of the assembly line is walked upstream from its last
-    ''' work center (the one with no next work center) by ScheduleSubProc.
+    ''' od_trgt_dt (the CT order line's target date when the rows carry none), and every routing
+    ''' series of the assembly line is walked upstream from its last work center (the one with no
+    ''' next work center) by ScheduleSubProc.
     ''' </summary>
     Public Sub ScheduleOrder(ByRef OrderList As List(Of scMESUpdateFull))
         If OrderList Is Nothing OrElse OrderList.Count = 0 Then Exit Sub
@@ -76,6 +77,7 @@ Partial Public Class clsEngineMES
         Dim ElecClpx As String = "0"
         Dim MechClpx As String = "0"
         Dim Ties As New List(Of RoutingSeq)
+        Dim LineTargetDt As Date? = Nothing
         Using ct As New SE0085CTEntities
             ct.Database.Connection.ConnectionString = _CTConnection
             Dim ext = (From x In ct.OrderLinesExts
@@ -87,6 +89,10 @@ Partial Public Class clsEngineMES
                 If Not String.IsNullOrEmpty(ext.OrderLineElecClpx) Then ElecClpx = ext.OrderLineElecClpx
                 If Not String.IsNullOrEmpty(ext.OrderLineMechClpx) Then MechClpx = ext.OrderLineMechClpx
             End If
+            LineTargetDt = (From l In ct.OrderLines
+                            Where l.SEOrder.OrderFO = key.OrderFO And l.OrderLineNum = key.OrderLineNum And
+                                  l.OrderLineSL = key.OrderLineSL And l.OrderLineSS = key.OrderLineSS
+                            Select l.OrderLineTargetDt).FirstOrDefault
             Ties = (From rs In ct.RoutingSeqs
                     Where rs.AssemLineId = _AssemblyLine.LevelId And (rs.RtSeqNextWorkCtr Is Nothing Or rs.RtSeqNextWorkCtr = "")
                     Order By rs.RtSeqSeries
@@ -94,6 +100,7 @@ Partial Public Class clsEngineMES
         End Using
         Dim TargetDate(25) As Date
         For Each rtStep In OrderList
+            If rtStep.od_trgt_dt <= CDate("01/01/1901") And LineTargetDt.HasValue Then rtStep.od_trgt_dt = LineTargetDt.Value
             If rtStep.hd_sect_id >= 0 And rtStep.hd_sect_id <= 24 Then TargetDate(rtStep.hd_sect_id) = rtStep.od_trgt_dt
         Next
         Dim SectCnt As Integer = OrderList.Select(Function(o) o.hd_sect_id).Distinct.Count

@@ -111,6 +111,26 @@ namespace Cola_DMS.Tests
         }
 
         [Fact]
+        public void ImportsFasFabOpenOrdersAfterAnUploadCreatedABackOrder()
+        {
+            LoadSchedule();
+            Sql("SE0085CT", "DELETE FROM OrdFASExt; SET IDENTITY_INSERT AssemblyLine ON; INSERT INTO AssemblyLine (AssemLineId, AssemLineAbbrv, AssemLineActive, AssemLineName, SEPlantId) VALUES (3, 'NW221B', 1, 'Breakers', 1); SET IDENTITY_INSERT AssemblyLine OFF");
+            Sql("SE0085Q2C02", "DELETE FROM mdsq2ccd; INSERT INTO mdsq2ccd (col_nm, col_nm_cd_nbr, col_nm_cd_char, cd_desc_seq_nbr, cd_desc, lng_cd, last_chg_dt, last_chg_rsn_cd) VALUES ('PRGRS_PNT', 300, '300', 1, 'Released', 'EN', @p0, 'A')", NoDate);
+            System.IO.File.WriteAllText(@"S:\Transfer\SE0085dB\OS\FASExport\mpac open orders.txt", "header\n" +
+                "CAT-7\tCAT-7-P\t1\t1\t3/26/2027\t3/26/2027\t1/1/1901\t300\t\tN\tA\tJOB C\t3/17/2027\t1/1/1901\t77778888-001-01-01\t\t\t0\t221B\t221BAS\t1/1/1901\t\n");
+            Assert.Equal("Completed", Call(New("COLA_DMS.EntityData"), "RunMPACScheduleUpdate"));
+            Assert.NotEqual(0, LineId("77778888"));
+            Sql("dbfas", "DELETE FROM fasnest; DELETE FROM fasfbord; DELETE FROM faskbord");
+            LoadFasOrder("MO000001", "114EMK", "Parent: 123456780010101");
+
+            Call(New("Cola_DMS.DMSController"), "ImportFasOpenOrders");
+
+            // The back order has no kit start date yet; the parent line's dates are worked back from its own.
+            Assert.Equal("MO000001:" + LineId("12345678") + ":03/12/2027:03/01/2027",
+                Rows("SE0085FAB", "SELECT fb_q2c_nbr, OrderLineId, kb_fas_due_dt, kb_orig_due_dt FROM FabOpenOrder"));
+        }
+
+        [Fact]
         public void ImportsFasHistoryIntoDailyWorkCenterCompletions()
         {
             LoadSchedule();
@@ -227,6 +247,30 @@ namespace Cola_DMS.Tests
 
             // The open line's frames step takes the MES totals: 30 + 45 minutes, started 7/2.
             Assert.Equal("FRAMES:75:07/02/2026:25", Rows("SE0085CT", "SELECT RoutingWorkCenter, RoutingRunTimeMin, RoutingActStartDt, RoutingStatusCD FROM SectionsRouting"));
+        }
+
+        [Fact]
+        public void FasFuSchedulesTheMesRoutingBackFromTheOrderLineTargetDate()
+        {
+            LoadSchedule();
+            Sql("SE0085CT", "DELETE FROM OrdSection; DELETE FROM SectionsRouting; DELETE FROM RoutingSeq");
+            // The open line's target date, a Wednesday at least two weeks ahead; the MES rows carry none.
+            DateTime target = DateTime.Today.AddDays(14);
+            while (target.DayOfWeek != DayOfWeek.Wednesday) target = target.AddDays(1);
+            Sql("SE0085CT", "INSERT INTO SEOrder (OrderFO, OrderJobName) VALUES ('55556666', 'JOB B')");
+            Sql("SE0085CT", "INSERT INTO OrderLine (AssemLineId, OrderId, OrderLineNum, OrderLineSL, OrderLineSS, OrderLineShipDt, OrderLineTargetDt, OrderLineShipped) SELECT 1, MAX(OrderId), '001', '00', '01', @p0, @p1, 0 FROM SEOrder", target.AddDays(7), target);
+            Sql("SE0085CT", "INSERT INTO OrdSection (OrderLineId, OrdSectsNum, OrdSectsProdNum, OrdSectShipSpt) SELECT MAX(OrderLineId), 1, '008500000011', 0 FROM OrderLine");
+            Sql("SE0085CT", "INSERT INTO RoutingSeq (AssemLineId, RtSeqWorkCenter, RtSeqNextWorkCtr, RtSeqSeries, RtSeqQueueTm, RtSeqLeadTm, RtSeqBaseTm, RtSeqFeatureTm1, RtSeqFeatureTm2, RtSeqFeatureTm3, RtSeqFeatureTm4, RtSeqFeatureTm5, RtSeqFeatureKey) VALUES (1, 'TEST', '', 'A', 0, 0, 60, 0, 0, 0, 0, 0, ''), (1, 'ASSY', 'TEST', 'A', 0, 0, 60, 0, 0, 0, 0, 0, '')");
+            foreach (var t in new[] { "mespohdr", "mespodtl", "messordr" }) Sql("dbmes", "DELETE FROM " + t);
+            Sql("dbmes", "INSERT INTO mespohdr (plnt, eto_ln, q2c_nbr, ln_nbr, bom_nbr, sub_ln_itm_id, orig_shpschd_id, shp_splt, sect_id, prdn_ord_nbr, disp_dt) VALUES ('0085', 'SWBD', '55556666', 1, 10, '00', '01', 0, 1, '008500000011', @p0)", NoDate);
+            Sql("dbmes", "INSERT INTO messordr (plnt, q2c_nbr, ln_nbr, bom_nbr, ln_dsply_seq_nbr, sub_ln_itm_id, orig_shpschd_id, curr_prom_dt) VALUES ('0085', '55556666', 1, 10, '001', '00', '01', @p0)", target.AddDays(7));
+            foreach (var wc in new[] { "ASSY", "TEST" })
+                Sql("dbmes", "INSERT INTO mespodtl (prdn_ord_nbr, series, eto_workctr, run_tm_mins, due_to_strt_dt, due_to_fnsh_dt, act_strt_dt, act_fnsh_dt, prdn_dtl_status_cd, update_dt) VALUES ('008500000011', 'A', @p0, 60, @p1, @p1, @p1, @p1, '40', @p1)", wc, NoDate);
+
+            Call(New("COLA_DMS.EntityData"), "fasFU", "SWBD");
+
+            Assert.Equal("ASSY:" + target.AddDays(-1).ToString("MM/dd/yyyy") + "|TEST:" + target.ToString("MM/dd/yyyy"),
+                Rows("SE0085CT", "SELECT RoutingWorkCenter, RoutingSchFinishDt FROM SectionsRouting ORDER BY RoutingWorkCenter"));
         }
 
         [Fact]
