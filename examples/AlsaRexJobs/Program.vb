@@ -13,8 +13,21 @@ Module Program
                 Dim plant = New clsPlant().rtnPlantById(1)
                 Dim lines = New clsAssemblyLine(plant).rtnAssemblyLines(True)
                 Dim bo As New clsBackorders(plant.PlantLevel, lines(0))
+                Try
+                    IO.File.OpenText(args(1)).Close()
+                Catch ex As Exception
+                    Console.WriteLine("Cannot read the backlog file: " & ex.Message)
+                    Environment.Exit(1)
+                End Try
+                ' An order line already in CT is updated in place (its ids from LoadSection), not added
+                ' again; a new line of an order seen before in the file joins that order.
+                Dim orderIds As New Dictionary(Of String, Integer)
                 For Each rec As scOrderImportInfo In bo.ImportBacklog(args(1), plant, lines)
-                    Console.WriteLine(rec.FOLineSLSS & " " & rec.AssemblyLine.LevelAbbrv & " " & bo.UpdateSection(rec).Replace(vbCrLf, " "))
+                    Dim found = bo.LoadSection(rec)
+                    rec.OrderLineId = found.OrderLineId
+                    rec.OrderId = If(found.OrderId = 0 AndAlso orderIds.ContainsKey(rec.OrderFO), orderIds(rec.OrderFO), found.OrderId)
+                    Console.WriteLine(rec.FOLineSLSS & " " & rec.AssemblyLine.LevelAbbrv & " " & bo.UpdateSection(rec, False).Replace(vbCrLf, " "))
+                    If Not orderIds.ContainsKey(rec.OrderFO) Then orderIds(rec.OrderFO) = bo.LoadSection(rec).OrderId
                 Next
             Case "costing"
                 Dim cost As New clsOrderCosting(args(1), Date.Now)
