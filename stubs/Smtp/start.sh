@@ -1,7 +1,7 @@
 #!/bin/bash
 # Starts the SMTP stand-in (see Program.cs) in the background on 127.0.0.1:587 for smtp.gmail.com.
 # Builds it if needed, makes its self-signed certificate (kept in .data/smtp/, never committed), makes the
-# system and Mono trust it, points smtp.gmail.com at this machine, and waits until the port answers.
+# system and Mono trust it, and waits until the port answers.
 # Messages land in .data/mail/ under the repository root. Stop: kill "$(cat .data/smtp/smtp.pid)".
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
@@ -25,8 +25,6 @@ if ! cmp -s "$data/smtp.crt" /usr/local/share/ca-certificates/smtp-standin.crt; 
   update-ca-certificates >/dev/null 2>&1
   cert-sync --quiet /etc/ssl/certs/ca-certificates.crt
 fi
-
-grep -q "^127.0.0.1[[:space:]]\+smtp.gmail.com" /etc/hosts || echo "127.0.0.1 smtp.gmail.com" >> /etc/hosts
 
 if [ -f "$data/smtp.pid" ] && kill -0 "$(cat "$data/smtp.pid")" 2>/dev/null; then
   kill "$(cat "$data/smtp.pid")"; sleep 1

@@ -1,12 +1,11 @@
 // Stand-in for Microsoft SQL Server / Sybase ASE: catalogs kept in SQLite files, and a small T-SQL
-// interpreter (batches, stored procedures with parameters, variables, IF/WHILE, RETURN, transactions).
+// interpreter (batches, stored procedures with parameters, variables, IF, RETURN, transactions).
 using System.Collections.Concurrent;
 using System.Globalization;
 using Microsoft.Data.Sqlite;
 
 class TsqlError : Exception { public int Number; public TsqlError(int n, string m) : base(m) { Number = n; } }
 class ReturnSignal : Exception { public object Value; public ReturnSignal(object v) { Value = v; } }
-class LoopSignal : Exception { public bool Break; public LoopSignal(bool b) { Break = b; } }
 
 class Var { public string Type; public object Value; }
 class Scope { public Dictionary<string, Var> Vars = new(StringComparer.OrdinalIgnoreCase); public bool InProc; }
@@ -127,7 +126,6 @@ partial class Session
     public void Rpc(string name, List<RpcParam> ps)
     {
         var saved = sc;
-        if (trace) Console.WriteLine($"[{Db}] RPC {name} " + string.Join(", ", ps.Select(p => $"{p.Name} {p.Type} = {(p.Value is string s ? "'" + s + "'" : p.Value)}")));
         try
         {
             int status = 0; Scope scope;
@@ -205,15 +203,6 @@ partial class Session
         {
             case 'b': Run(s.Body); break;
             case 'i': if (Truth(s.Cond)) { if (s.Then != null) Run(s.Then); } else if (s.Else != null) Run(s.Else); break;
-            case 'w':
-                while (Truth(s.Cond))
-                {
-                    try { if (s.Then != null) Run(s.Then); } catch (LoopSignal l) { if (l.Break) break; }
-                }
-                break;
-            case 't':
-                try { Run(s.Body); } catch (TsqlError) { Run(s.Catch); }
-                break;
             default: Simple(s.T); break;
         }
     }
@@ -250,13 +239,10 @@ partial class Session
                 foreach (var r in rows) { Out.U8(0xD1); for (int i = 0; i < cols.Count; i++) Out.Value(cols[i], r[i]); }
                 rowCount = rows.Count; Done(0xC1, rows.Count, true);
                 break;
-            case "INSERT": case "UPDATE": case "DELETE": case "MERGE":
+            case "INSERT": case "UPDATE": case "DELETE":
                 rowCount = NonQuery(t);
                 if (h.Is("INSERT")) identity = Scalar("SELECT last_insert_rowid()");
                 Done(h.Is("INSERT") ? 0xC3 : h.Is("DELETE") ? 0xC4 : 0xC5, rowCount, true);
-                break;
-            case "TRUNCATE":
-                rowCount = NonQuery(new List<Tok> { new(K.Word, "DELETE"), new(K.Word, "FROM") }.Concat(t.Skip(2)).ToList());
                 break;
             case "CREATE": case "ALTER": case "DROP": Ddl(t); break;
             case "DECLARE": Declare(t); break;
@@ -273,15 +259,7 @@ partial class Session
             case "ROLLBACK":
                 if (TranCount > 0) { var id = BitConverter.GetBytes(TranId); Rollback(); Out.EnvBytes(10, new byte[0], id); }
                 break;
-            case "RAISERROR": case "THROW":
-                {
-                    var args = TSql.Commas(t, h.Is("THROW") ? 1 : 2, h.Is("THROW") ? t.Count : TSql.Match(t, 1));
-                    var msg = Eval(h.Is("THROW") ? args[1] : args[0]);
-                    throw new TsqlError(h.Is("THROW") ? Convert.ToInt32(Eval(args[0])) : 50000, Convert.ToString(msg));
-                }
-            case "BREAK": throw new LoopSignal(true);
-            case "CONTINUE": throw new LoopSignal(false);
-            case "PRINT": case "SAVE": case "GRANT": case "DENY": break;
+            case "PRINT": break;
             default: throw new TsqlError(102, $"Incorrect syntax near '{h.S}'.");
         }
     }
@@ -399,39 +377,6 @@ partial class Session
         if (ret != null) Assign(ret, false, status);
     }
 
-    // Compiles each statement of a new procedure in SQLite (variables as NULL) and logs what would fail,
-    // so that a script's mistakes show in the log at start rather than at the first call.
-    void Check(Proc proc)
-    {
-        var saved = sc; sc = new Scope();
-        foreach (var p in proc.Params) sc.Vars[p.Name] = new Var { Type = p.Type };
-        void Try(List<Tok> t)
-        {
-            try { using var c = Prepare(t, out _); c.Prepare(); }
-            catch (Exception ex) { Console.Error.WriteLine($"{Db}: procedure {proc.Name}: {(ex as TsqlError ?? Translate(ex)).Message} in: {TSql.Text(t)}"); }
-        }
-        void Walk(Stmt s)
-        {
-            if (s == null) return;
-            foreach (var b in (s.Body ?? new()).Concat(s.Catch ?? new())) Walk(b);
-            Walk(s.Then); Walk(s.Else);
-            if (s.Cond != null) Try(new List<Tok> { new(K.Word, "SELECT"), new(K.Word, "CASE"), new(K.Word, "WHEN") }.Concat(s.Cond).Concat(TSql.Lex("THEN 1 END")).ToList());
-            if (s.Kind != 's') return;
-            var t = s.T;
-            if (t[0].Is("DECLARE")) foreach (var part in TSql.Commas(t, 1, t.Count)) { int p = 1; if (part[p].Is("AS")) p++; if (!part[p].Is("TABLE")) sc.Vars[part[0].S] = new Var { Type = TSql.ReadType(part, ref p) }; }
-            else if (t[0].Is("SELECT") && IsAssign(t))
-            {
-                int i = 1; while (!(t[i].K == K.Var && (t[i + 1].Op("=") || t[i + 1].Op("+=")))) i++;
-                Try(t.Take(i).Concat(t.Skip(i + 2)).ToList());
-            }
-            else if (t[0].IsAny("SELECT", "INSERT", "UPDATE", "DELETE")) Try(t);
-            else if (t[0].Is("SET") && t.Count > 3 && t[1].K == K.Var) Try(new List<Tok> { new(K.Word, "SELECT") }.Concat(t.Skip(3)).ToList());
-        }
-        try { foreach (var s in TSql.Parse(proc.Body)) Walk(s); }
-        catch (Exception ex) { Console.Error.WriteLine($"{Db}: procedure {proc.Name}: {ex.Message}"); }
-        finally { sc = saved; }
-    }
-
     void Ddl(List<Tok> t)
     {
         var what = t[1].IsAny("UNIQUE", "CLUSTERED", "NONCLUSTERED") ? t[2] : t[1];
@@ -448,7 +393,6 @@ partial class Session
             else proc.Params = ParamDecls(t.GetRange(p, e - p));
             proc.Body = t.GetRange(e + 1, t.Count - e - 1);
             eng.SetProc(Db, proc);
-            Check(proc);
             return;
         }
         if (what.IsAny("FUNCTION", "TRIGGER", "SCHEMA", "DATABASE", "USER", "LOGIN", "ROLE", "STATISTICS", "INDEX", "SYNONYM")) return;

@@ -23,7 +23,7 @@ class Tok
     };
 }
 
-class Stmt { public char Kind; public List<Tok> T, Cond; public Stmt Then, Else; public List<Stmt> Body, Catch; }
+class Stmt { public char Kind; public List<Tok> T, Cond; public Stmt Then, Else; public List<Stmt> Body; }
 
 static class TSql
 {
@@ -91,7 +91,7 @@ static class TSql
 
     static readonly HashSet<string> Starts = new(StringComparer.OrdinalIgnoreCase) {
         "SELECT","INSERT","UPDATE","DELETE","DECLARE","SET","IF","ELSE","BEGIN","END","RETURN","EXEC","EXECUTE","USE","CREATE",
-        "DROP","ALTER","WHILE","TRUNCATE","PRINT","COMMIT","ROLLBACK","RAISERROR","BREAK","CONTINUE","SAVE","THROW","GRANT","DENY" };
+        "DROP","ALTER","PRINT","COMMIT","ROLLBACK" };
 
     public static List<Stmt> Parse(List<Tok> t)
     {
@@ -105,19 +105,12 @@ static class TSql
         while (p < t.Count && t[p].Op(";")) p++;
         if (p >= t.Count) return null;
         var h = t[p]; var next = p + 1 < t.Count ? t[p + 1] : null;
-        if (h.Is("IF") || h.Is("WHILE"))
+        if (h.Is("IF"))
         {
-            p++; var s = new Stmt { Kind = h.Is("IF") ? 'i' : 'w', Cond = Read(t, ref p, null) };
+            p++; var s = new Stmt { Kind = 'i', Cond = Read(t, ref p, null) };
             s.Then = ParseStmt(t, ref p);
             int q = p; while (q < t.Count && t[q].Op(";")) q++;
-            if (s.Kind == 'i' && q < t.Count && t[q].Is("ELSE")) { p = q + 1; s.Else = ParseStmt(t, ref p); }
-            return s;
-        }
-        if (h.Is("BEGIN") && next != null && next.Is("TRY"))
-        {
-            p += 2; var s = new Stmt { Kind = 't', Body = Block(t, ref p), Catch = new List<Stmt>() };
-            p++; // TRY
-            if (p + 1 < t.Count && t[p].Is("BEGIN") && t[p + 1].Is("CATCH")) { p += 2; s.Catch = Block(t, ref p); p++; }
+            if (q < t.Count && t[q].Is("ELSE")) { p = q + 1; s.Else = ParseStmt(t, ref p); }
             return s;
         }
         if (h.Is("BEGIN") && !(next != null && next.IsAny("TRAN", "TRANSACTION", "DISTRIBUTED")))
@@ -146,7 +139,7 @@ static class TSql
         return r;
     }
 
-    // Reads one plain statement (head given) or an IF/WHILE condition (head null).
+    // Reads one plain statement (head given) or an IF condition (head null).
     static List<Tok> Read(List<Tok> t, ref int p, Tok head)
     {
         var r = new List<Tok>(); int depth = 0, cases = 0; bool sel = head != null && head.Is("SELECT"), set = false, values = false;

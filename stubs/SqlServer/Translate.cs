@@ -7,10 +7,6 @@ using Microsoft.Data.Sqlite;
 
 partial class Session
 {
-    static readonly bool trace = Environment.GetEnvironmentVariable("SQLSTANDIN_TRACE") == "1";
-    static readonly HashSet<string> TableHints = new(StringComparer.OrdinalIgnoreCase) {
-        "NOLOCK","READUNCOMMITTED","UPDLOCK","ROWLOCK","HOLDLOCK","NOWAIT","READPAST","TABLOCK","TABLOCKX","XLOCK","PAGLOCK","READCOMMITTED","SERIALIZABLE","REPEATABLEREAD" };
-
     string Translate(List<Tok> src, out Dictionary<int, string> hints, out HashSet<string> vars, HashSet<string> cats)
     {
         var t = new List<Tok>(src);
@@ -56,7 +52,6 @@ partial class Session
         for (int i = 0; i < t.Count; i++)
         {
             var x = t[i]; var nx = i + 1 < t.Count ? t[i + 1] : null; var pv = i > 0 ? t[i - 1] : null;
-            if (x.Op("(") && nx != null && nx.K == K.Word && TableHints.Contains(nx.S) && i + 2 < t.Count && t[i + 2].Op(")")) { i += 2; continue; }
             if (x.Op("(")) { depth++; Emit("("); continue; }
             if (x.Op(")")) { Flush(depth); depth--; Emit(")"); continue; }
             if (x.Is("SELECT"))
@@ -67,10 +62,8 @@ partial class Session
                 {
                     int k; string lim;
                     if (t[j + 1].Op("(")) { k = TSql.Match(t, j + 1); lim = Piece(j + 2, k); } else { k = j + 1; lim = Piece(k, k + 1); }
-                    k++; bool pct = k < t.Count && t[k].Is("PERCENT"); if (pct) k++;
-                    if (k + 1 < t.Count && t[k].Is("WITH") && t[k + 1].Is("TIES")) k += 2;
-                    if (!pct) limits.Add((depth, lim));
-                    j = k;
+                    limits.Add((depth, lim));
+                    j = k + 1;
                 }
                 i = j - 1; continue;
             }
@@ -80,7 +73,6 @@ partial class Session
                 if (i + 2 < t.Count && t[i + 1].Is("FETCH")) { int e = t.FindIndex(i + 3, y => y.IsAny("ROWS", "ROW")); lim = Piece(i + 3, e); i = e + (e + 1 < t.Count && t[e + 1].Is("ONLY") ? 1 : 0); }
                 Emit($"LIMIT {lim} OFFSET {off}"); continue;
             }
-            if (x.Is("WITH") && nx != null && nx.Op("(") && i + 2 < t.Count && t[i + 2].K == K.Word && TableHints.Contains(t[i + 2].S)) { i = TSql.Match(t, i + 1); continue; }
             if (x.K == K.Word && nx != null && nx.Op("("))
             {
                 switch (x.S.ToUpperInvariant())
@@ -232,7 +224,6 @@ partial class Session
             using var a = conn.CreateCommand(); a.CommandText = $"ATTACH DATABASE @f AS \"{c}\""; a.Parameters.AddWithValue("@f", eng.PathOf(c));
             a.ExecuteNonQuery(); attached.Add(c);
         }
-        if (trace) Console.WriteLine($"[{Db}] {sql}");
         var cmd = conn.CreateCommand(); cmd.CommandText = sql;
         foreach (var v in vars)
         {

@@ -2,11 +2,6 @@
 # Starts the SQL Server / Sybase stand-in (TDS on 127.0.0.1:1433, SQL Browser on UDP 1434) in the background.
 # Catalogs are made afresh from db/*.sql under .data/; the log is .data/sqlserver.log.
 cd "$(dirname "$0")/../.." || exit 1
-# 001's hard-coded server name points at this machine; FreeTDS answers to 012's and 010's Sybase driver name.
-if [ -w /etc/hosts ] && ! grep -q 'dbserver\.example' /etc/hosts; then echo '127.0.0.1 dbserver.example' >>/etc/hosts; fi
-if command -v odbcinst >/dev/null && ! odbcinst -q -d -n 'Sybase ASE ODBC Driver' >/dev/null 2>&1; then
-  printf '[Sybase ASE ODBC Driver]\nDescription=FreeTDS in place of Sybase ASE (TDSHOST, TDSPORT, TDSVER)\nDriver=libtdsodbc.so\n' | odbcinst -i -d -r >/dev/null
-fi
 dll=stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll
 if [ ! -f "$dll" ] || [ -n "$(find stubs/SqlServer -name '*.cs' -newer "$dll")" ]; then
   dotnet build stubs/SqlServer/SqlServer.csproj -v q -nologo >/dev/null || exit 1
