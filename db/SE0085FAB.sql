@@ -246,10 +246,26 @@ SELECT Line FROM (SELECT 'ALL' AS Line, 0 AS Ord
 ORDER BY Ord, Line
 GO
 
+-- A schedule header takes its line, job and order-line fields from SE0085CT, its Q2C and dates from its fab orders;
+-- AddOn counts the orders dated after the schedule was submitted, Unreleased those not released yet.
+CREATE VIEW dbo.FabHeaderVw AS
+SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
+       so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
+       h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
+       (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
+       (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
+       (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
+       (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
+       (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
+FROM FABHeaderData h
+JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
+JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
+JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId
+GO
+
 -- Schedule headers of every metal matching the seven filters: release status (0 no unreleased order,
 -- 1 some), line (ALL or NULL: every line), Q2C, and a from/to range on the fab start (@pFABStDue 0) or due date (1).
--- A header takes its line, job and order-line fields from SE0085CT, its Q2C and dates from its fab orders; AddOn
--- counts the orders dated after the schedule was submitted. Its note is the latest line item note.
+-- Its note is the latest line item note.
 CREATE PROCEDURE sp_SelectCommonHeaderRecords
     @pReleaseStatus INT, @pMetalType INT, @pAssyLine VARCHAR(50) = NULL, @pQ2C VARCHAR(50) = NULL, @pFABStDue INT,
     @pFabDtRng1 VARCHAR(30) = NULL, @pFabDtRng2 VARCHAR(30) = NULL
@@ -261,18 +277,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        (SELECT ISNULL(SUM(o.kb_ord_qty), 0) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 2) AS CuPieces,
        (SELECT TOP 1 c.FABHdrCmt FROM FABHdrComment c WHERE c.FABHdrId = hd.FABHdrId ORDER BY c.FABHdrCmtId DESC) AS Note,
        hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
   AND (@pAssyLine IS NULL OR @pAssyLine = 'ALL' OR hd.Line = @pAssyLine)
   AND (@pQ2C IS NULL OR hd.Q2C = @pQ2C)
@@ -295,18 +300,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        ol2.kb_ord_nbr AS OrderNo, ol2.kb_mfg_part_nbr AS PartNo, ol2.kb_ord_qty AS PartQty,
        DATEDIFF(DAY, hd.FabStartDt, hd.FabDueDt) AS LeadTimeDays, ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote,
        hd.OrderFO, hd.OrderLineNum, hd.OrderLineSL, hd.OrderLineSS, hd.OrderLineId, hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 JOIN FabOpenOrder ol2 ON ol2.FABHdrId = hd.FABHdrId
 JOIN ProdWCXref x2 ON x2.ProdWorkCtr = ol2.fb_workctr
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
@@ -332,18 +326,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        (SELECT COUNT(*) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 1 AND ISNULL(o.fb_nest_id, '') <> '' AND o.fb_cmpl_dt IS NULL) AS ProgQ,
        (SELECT TOP 1 c.FABHdrCmt FROM FABHdrComment c WHERE c.FABHdrId = hd.FABHdrId ORDER BY c.FABHdrCmtId DESC) AS Note,
        hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
   AND (@pAssyLine IS NULL OR @pAssyLine = 'ALL' OR hd.Line = @pAssyLine)
   AND (@pQ2C IS NULL OR hd.Q2C = @pQ2C)
@@ -368,18 +351,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        ol2.kb_ord_nbr AS OrderNo, ol2.kb_mfg_part_nbr AS PartNo, ol2.kb_ord_qty AS PartQty,
        DATEDIFF(DAY, hd.FabStartDt, hd.FabDueDt) AS LeadTimeDays, ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote,
        hd.OrderFO, hd.OrderLineNum, hd.OrderLineSL, hd.OrderLineSS, hd.OrderLineId, hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 JOIN FabOpenOrder ol2 ON ol2.FABHdrId = hd.FABHdrId
 JOIN ProdWCXref x2 ON x2.ProdWorkCtr = ol2.fb_workctr
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
@@ -402,18 +374,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        (SELECT ISNULL(SUM(o.kb_ord_qty), 0) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 2) AS Pieces,
        (SELECT COUNT(DISTINCT o.kb_mfg_part_nbr) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 2) AS UniqueParts,
        hd.FABHdrId, ISNULL(CONVERT(VARCHAR(10), hd.FABHdrFolderRcvDt, 101), '') AS RCV, ISNULL(CONVERT(VARCHAR(10), hd.FABHdrFolderMRPDt, 101), '') AS MRP
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
   AND (@pAssyLine IS NULL OR @pAssyLine = 'ALL' OR hd.Line = @pAssyLine)
   AND (@pQ2C IS NULL OR hd.Q2C = @pQ2C)
@@ -436,18 +397,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        DATEDIFF(DAY, hd.FabStartDt, hd.FabDueDt) AS LeadTimeDays, ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote,
        hd.OrderFO, hd.OrderLineNum, hd.OrderLineSL, hd.OrderLineSS, hd.OrderLineId, hd.FABHdrId,
        ISNULL(CONVERT(VARCHAR(10), hd.FABHdrFolderRcvDt, 101), '') AS RCV, ISNULL(CONVERT(VARCHAR(10), hd.FABHdrFolderMRPDt, 101), '') AS MRP
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 JOIN FabOpenOrder ol2 ON ol2.FABHdrId = hd.FABHdrId
 JOIN ProdWCXref x2 ON x2.ProdWorkCtr = ol2.fb_workctr
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
@@ -470,18 +420,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        (SELECT ISNULL(SUM(o.kb_ord_qty), 0) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 3) AS Pieces,
        (SELECT COUNT(DISTINCT o.kb_mfg_part_nbr) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 3) AS UniqueParts,
        hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
   AND (@pAssyLine IS NULL OR @pAssyLine = 'ALL' OR hd.Line = @pAssyLine)
   AND (@pQ2C IS NULL OR hd.Q2C = @pQ2C)
@@ -503,18 +442,7 @@ SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShi
        ol2.kb_ord_nbr AS OrderNo, ol2.kb_mfg_part_nbr AS PartNo, ol2.kb_ord_qty AS PartQty,
        DATEDIFF(DAY, hd.FabStartDt, hd.FabDueDt) AS LeadTimeDays, ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote,
        hd.OrderFO, hd.OrderLineNum, hd.OrderLineSL, hd.OrderLineSS, hd.OrderLineId, hd.FABHdrId
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 JOIN FabOpenOrder ol2 ON ol2.FABHdrId = hd.FABHdrId
 JOIN ProdWCXref x2 ON x2.ProdWorkCtr = ol2.fb_workctr
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
@@ -532,18 +460,7 @@ CREATE PROCEDURE sp_SelectMetalSpecificNestList
     @pFabDtRng1 VARCHAR(30) = NULL, @pFabDtRng2 VARCHAR(30) = NULL
 AS
 SELECT DISTINCT ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote, CONVERT(VARCHAR(10), hd.FabStartDt, 101) AS FabStart
-FROM (SELECT h.FABHdrId, h.OrderLineId, al.AssemLineAbbrv AS Line, so.OrderJobName AS JobName, ol.OrderLineSER AS SER,
-             so.OrderFO, ol.OrderLineNum, ol.OrderLineSL, ol.OrderLineSS, h.FABHdrShipSpltDueDt, h.FABHdrSubmitOrdDt,
-             h.FABHdrFolderRcvDt, h.FABHdrFolderMRPDt,
-             (SELECT MAX(o.fb_q2c_nbr) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS Q2C,
-             (SELECT MIN(o.kb_ord_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabStartDt,
-             (SELECT MIN(o.kb_fas_due_dt) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId) AS FabDueDt,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_ord_dt > h.FABHdrSubmitOrdDt) AS AddOn,
-             (SELECT COUNT(*) FROM FabOpenOrder o WHERE o.FABHdrId = h.FABHdrId AND o.kb_status_cd = 'U') AS Unreleased
-      FROM FABHeaderData h
-      JOIN SE0085CT.dbo.OrderLine ol ON ol.OrderLineId = h.OrderLineId
-      JOIN SE0085CT.dbo.SEOrder so ON so.OrderId = ol.OrderId
-      JOIN SE0085CT.dbo.AssemblyLine al ON al.AssemLineId = ol.AssemLineId) hd
+FROM FabHeaderVw hd
 JOIN FabOpenOrder ol2 ON ol2.FABHdrId = hd.FABHdrId
 JOIN ProdWCXref x2 ON x2.ProdWorkCtr = ol2.fb_workctr
 WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus

@@ -17,12 +17,15 @@ class Engine
     public string DataDir, DbDir;
     readonly Dictionary<string, string> paths = new(StringComparer.OrdinalIgnoreCase);
     readonly ConcurrentDictionary<string, Proc> procs = new(StringComparer.OrdinalIgnoreCase);
+    readonly ConcurrentDictionary<string, List<Tok>> views = new(StringComparer.OrdinalIgnoreCase);
     public IEnumerable<string> Catalogs => paths.Keys;
     public bool Has(string db) => paths.ContainsKey(db);
     public string PathOf(string db) => paths[db];
     public void SetProc(string db, Proc p) => procs[db + "." + p.Name] = p;
     public void DropProc(string db, string name) => procs.TryRemove(db + "." + name, out _);
     public Proc FindProc(string db, string name) => procs.TryGetValue(db + "." + name, out var p) ? p : null;
+    public void SetView(string db, string name, List<Tok> select) => views[db + "." + name] = select;
+    public List<Tok> FindView(string db, string name) => views.TryGetValue(db + "." + name, out var v) ? v : null;
 
     // Creates every catalog afresh from db/<Catalog>.sql.
     public void Load()
@@ -394,6 +397,11 @@ partial class Session
             proc.Body = t.GetRange(e + 1, t.Count - e - 1);
             eng.SetProc(Db, proc);
             return;
+        }
+        // SQLite views can't name another catalog: such a view's SELECT is put in where the view is named (Translate)
+        if (t[0].Is("CREATE") && what.Is("VIEW") && t.Where((x, i) => i + 1 < t.Count && t[i + 1].Op(".") && eng.Has(x.S) && !x.Is(Db)).Any())
+        {
+            int a = t.FindIndex(x => x.Is("AS")); eng.SetView(Db, t[a - 1].S, t.GetRange(a + 1, t.Count - a - 1)); return;
         }
         if (what.IsAny("FUNCTION", "TRIGGER", "SCHEMA", "DATABASE", "USER", "LOGIN", "ROLE", "STATISTICS", "INDEX", "SYNONYM")) return;
         if (t[0].Is("ALTER") && what.Is("TABLE") && t.Any(x => x.IsAny("CONSTRAINT", "CHECK", "NOCHECK"))) return;

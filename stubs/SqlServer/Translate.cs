@@ -10,6 +10,9 @@ partial class Session
     string Translate(List<Tok> src, out Dictionary<int, string> hints, out HashSet<string> vars, HashSet<string> cats)
     {
         var t = new List<Tok>(src);
+        for (int i = 1; i < t.Count; i++)
+            if (t[i - 1].IsAny("FROM", "JOIN") && t[i].Name && eng.FindView(Db, t[i].S) is List<Tok> v)
+            { t.RemoveAt(i); t.InsertRange(i, v.Prepend(new Tok(K.Op, "(")).Append(new Tok(K.Op, ")"))); }
         for (int i = 0; i < t.Count; i++)
         {
             if (t[i].Name && t[i].S.Equals("dbo", StringComparison.OrdinalIgnoreCase) && i + 1 < t.Count && t[i + 1].Op(".")) { t.RemoveRange(i, 2); i--; }
