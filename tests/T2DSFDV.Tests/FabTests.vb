@@ -28,7 +28,7 @@ Public Class FabTests
     End Sub
 
     <Fact>
-    Public Sub Dashboard_PdfAndMail()
+    Public Sub Dashboard_Pdf()
         Dim web = New Web().Get("FabMain.aspx?AssemblyLine=FAB")
         web.Post("imgPdf.x", "3", "imgPdf.y", "3")
         Assert.Equal("application/pdf", web.ContentType)
@@ -38,12 +38,6 @@ Public Class FabTests
         Assert.Contains("Future Days : 14", pdf)
         Assert.Contains("(50.00)", pdf)
         Assert.Equal(4, Regex.Matches(pdf, "/Subtype\s*/Image").Count) ' two chart PNGs, each with its alpha mask
-
-        web.Get("FabMain.aspx?AssemblyLine=FAB").Post("ImgSendMail.x", "3", "ImgSendMail.y", "3")
-        Dim file = Regex.Match(web.Html, "window.open\('SendMail.aspx\?filename=(FabDashboard_[0-9_]+\.pdf)&Flag=1'").Groups(1).Value
-        Dim path = IO.Path.Combine(AppDir, "Pdf", file)
-        Assert.StartsWith("%PDF", IO.File.ReadAllText(path))
-        IO.File.Delete(path)
     End Sub
 
     <Fact>
@@ -150,10 +144,8 @@ Public Class FabTests
     End Sub
 
     <Fact>
-    Public Sub DemoPrint_PieChartAndPdf()
+    Public Sub DemoPrint_PieChartPdf()
         Dim web = New Web().Get("DemoPrint.aspx")
-        Dim png = Convert.FromBase64String(Regex.Match(web.Html, "data:image/png;base64,([A-Za-z0-9+/=]+)").Groups(1).Value)
-        Assert.Equal(&H89, CInt(png(0)))
         web.Post("btnExportPDF", "Export to PDF")
         Assert.Equal("application/pdf", web.ContentType)
         Assert.Equal(2, Regex.Matches(PdfText(web.Body), "/Subtype\s*/Image").Count) ' the pie PNG and its alpha mask

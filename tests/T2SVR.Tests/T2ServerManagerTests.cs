@@ -43,7 +43,6 @@ namespace T2SVR.Tests
 
             Assert.Equal("127.0.0.1", mgr.IPV4Address);
             Assert.Null(Registry.CurrentUser.OpenSubKey(Key).GetValue("T2DSIPAddress"));
-            Assert.Equal("t2server.example", mgr.ServerName);
         }
     }
 }

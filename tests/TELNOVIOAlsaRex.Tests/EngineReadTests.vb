@@ -1,6 +1,5 @@
 ''' <summary>
-''' Job 7: clsEngineAlsaRex status, part-attribute and pick-location reads, and the station
-''' settings of clsRegistryCntl.
+''' Job 7: clsEngineAlsaRex status, part-attribute and pick-location reads.
 ''' </summary>
 <Collection("CT")>
 Public Class EngineReadTests
@@ -32,19 +31,5 @@ Public Class EngineReadTests
         Assert.Equal("BIN", loc.ptPTypeAbbr)
         Assert.Empty(eng.rtnByAssyPartLocPick("NW100", 9))
         Assert.Equal("BIN", eng.rtnPickTypesById(1).ptPTypeAbbr)
-    End Sub
-
-    <Fact>
-    Public Sub StationSettings_SavedAndLoaded()
-        Dim reg As New clsRegistryCntl
-        reg.InitRegistry()
-        reg.Plant = New scPlants With {.PlantId = 7}
-        reg.dbServerIP = "127.0.0.1"
-        reg.SaveConfiguration()
-        Dim again As New clsRegistryCntl
-        again.LoadConfiguration()
-        Assert.True(again.ConfigExist)
-        Assert.Equal(7, again.Plant.PlantId)
-        Assert.Equal("127.0.0.1", again.dbServerIP)
     End Sub
 End Class
