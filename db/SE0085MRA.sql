@@ -51,6 +51,7 @@ FROM NCR n LEFT JOIN CNIASSIGNMENT c ON c.NCR_Number = n.NCR_Number
 WHERE n.NCR_Number = @NCR_Number;
 GO
 -- Inserts the assignment when @CNI_Assignment_Number is 0 (Record_Count 1), else updates it (Record_Count 0).
+-- Given 0 for an NCR that already has an assignment, updates that one (Record_Count 1): one assignment per NCR.
 -- A CNI or ETQ number of 0 means none.
 CREATE PROCEDURE sp_InsertOrUpdateCNIASSIGNMENTRecord
     @CNI_Assignment_Number INT,
@@ -64,6 +65,13 @@ CREATE PROCEDURE sp_InsertOrUpdateCNIASSIGNMENTRecord
     @UserName NVARCHAR(100),
     @DomainName NVARCHAR(100)
 AS
+DECLARE @Record_Count INT
+SET @Record_Count = 0
+IF @CNI_Assignment_Number = 0
+BEGIN
+    SET @Record_Count = 1
+    SELECT @CNI_Assignment_Number = CNI_Assignment_Number FROM CNIASSIGNMENT WHERE NCR_Number = @NCR_Number;
+END
 IF @CNI_Assignment_Number = 0
 BEGIN
     INSERT INTO CNIASSIGNMENT (NCR_Number, Part_Number, Quantity, Supplier_RMA_Number, Address, CNI_Number, ETQ_Number, UserName, DomainName)
@@ -76,7 +84,7 @@ BEGIN
     SET Supplier_RMA_Number = @Supplier_RMA_Number, Address = @Address, CNI_Number = NULLIF(@CNI_Number, 0),
         ETQ_Number = NULLIF(@ETQ_Number, 0), UserName = @UserName, DomainName = @DomainName
     WHERE CNI_Assignment_Number = @CNI_Assignment_Number;
-    SELECT 0 AS Record_Count, @CNI_Assignment_Number AS CNI_Assignment_Number;
+    SELECT @Record_Count AS Record_Count, @CNI_Assignment_Number AS CNI_Assignment_Number;
 END
 GO
 -- Changes @Old_Serial_Number of the assignment to @Serial_Number, or adds @Serial_Number when the assignment

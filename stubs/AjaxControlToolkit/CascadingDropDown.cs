@@ -1,7 +1,9 @@
 // Stand-in for AjaxControlToolkit's CascadingDropDown: fills the target DropDownList in the browser from a
 // script service method (ServicePath/ServiceMethod, JSON body {knownCategoryValues: "Cat1:v1;Cat2:v2;"}, the
 // selected values of the parent lists up the ParentControlID chain) and refills it whenever the parent changes.
-// On a postback the value chosen in the browser is added to the list's items so that SelectedValue reads it.
+// The chosen value is also kept in a hidden field (the toolkit's client state), which is posted even when the script
+// has disabled the list. On a postback, once view state is loaded, the value chosen in the browser is selected in
+// the list (its item added when absent) so that SelectedValue reads it.
 using System.Collections.Specialized;
 using System.Web.UI.WebControls;
 
@@ -27,20 +29,23 @@ namespace AjaxControlToolkit
             return values;
         }
 
-        protected override void OnInit(System.EventArgs e)
+        protected override void OnLoad(System.EventArgs e)
         {
-            base.OnInit(e);
+            base.OnLoad(e);
             var list = FindTarget(TargetControlID) as ListControl;
             if (list == null || !Page.IsPostBack) return;
-            string posted = Page.Request.Form[list.UniqueID];
-            if (!string.IsNullOrEmpty(posted) && list.Items.FindByValue(posted) == null) list.Items.Add(new ListItem(posted, posted));
+            string chosen = Page.Request.Form[list.UniqueID] ?? Page.Request.Form[list.UniqueID + "_ClientState"];
+            if (chosen == null) return;
+            if (list.Items.FindByValue(chosen) == null) list.Items.Add(chosen == "" ? new ListItem(PromptText, "") : new ListItem(chosen, chosen));
+            list.SelectedValue = chosen;
         }
 
         protected override void OnPreRender(System.EventArgs e)
         {
             base.OnPreRender(e);
-            var list = FindTarget(TargetControlID);
+            var list = FindTarget(TargetControlID) as ListControl;
             if (list == null) return;
+            Page.ClientScript.RegisterHiddenField(list.UniqueID + "_ClientState", list.SelectedValue);
             var parent = FindTarget(ParentControlID);
             string url = ResolveUrl(ServicePath) + "/" + ServiceMethod;
             Page.ClientScript.RegisterStartupScript(GetType(), ClientID, "(function(){var d=document.getElementById('" + list.ClientID + "');" +
@@ -51,7 +56,7 @@ namespace AjaxControlToolkit
                 "x.onload=function(){if(n!==seq)return;var r=JSON.parse(x.responseText);r=r.d||r;d.options.length=0;d.add(new Option('" + PromptText + "',''));" +
                 "for(var i=0;i<r.length;i++){d.add(new Option(r[i].name,r[i].value));}d.value=chosen;if(d.selectedIndex<0)d.value='';d.disabled=false;d.dispatchEvent(new Event('change'));};" +
                 "x.send(JSON.stringify({knownCategoryValues:k}));}" +
-                "d.addEventListener('change',function(){chosen=d.value;});if(p)p.addEventListener('change',load);load();})();", true);
+                "var h=document.getElementsByName('" + list.UniqueID + "_ClientState')[0];d.addEventListener('change',function(){chosen=h.value=d.value;});if(p)p.addEventListener('change',load);load();})();", true);
         }
     }
 }

@@ -72,6 +72,30 @@ namespace MRA.Tests
         }
 
         [Fact]
+        public void TwoCniSavesOnOnePageKeepOneAssignmentWithBothSerials()
+        {
+            int ncr = NewNcr("T-CNI3", 2);
+            var web = new WebForm().SignIn().Get("CNIAssignment.aspx?NCR_Number=" + ncr).Post("btnSave", "Save", "txtRMANo", "RMA-3", "txtSerialNo1", "SN-A");
+            web.Post("btnSave", "Save", "txtSerialNo2", "SN-B");
+            Assert.Contains("CNI Assignment saved successfully.", web.Html);
+            Assert.Equal(1, WebForm.Sql("SELECT COUNT(*) FROM CNIASSIGNMENT WHERE NCR_Number=@p0", ncr));
+            Assert.Equal(2, WebForm.Sql("SELECT COUNT(*) FROM SerialNumber s JOIN CNIASSIGNMENT c ON c.CNI_Assignment_Number=s.CNI_Assignment_Number WHERE c.NCR_Number=@p0", ncr));
+
+            web.Get("CNIAssignment.aspx?NCR_Number=" + ncr);
+            Assert.Equal("SN-A", web.Field("txtSerialNo1"));
+            Assert.Equal("SN-B", web.Field("txtSerialNo2"));
+        }
+
+        [Fact]
+        public void NcrSaveChangesAndClearsStoredReasons()
+        {
+            int ncr = NewNcr("T-RSN", 1);
+            WebForm.Sql("UPDATE NCR SET Reason1=5,Reason2=6,Reason3=7 WHERE NCR_Number=@p0", ncr);
+            new WebForm().SignIn().Get("NCR.aspx?NCR_Number=" + ncr).Post("btnSave", "Save", "ddlReason1", "7", "ddlReason2", "5", "ddlReason3", "");
+            Assert.Equal("7,5,", WebForm.Sql("SELECT CAST(Reason1 AS varchar(9))+','+CAST(Reason2 AS varchar(9))+','+ISNULL(CAST(Reason3 AS varchar(9)),'') FROM NCR WHERE NCR_Number=@p0", ncr));
+        }
+
+        [Fact]
         public void ReasonListsLeaveOutReasonsAlreadyPicked()
         {
             WebForm.Sql("DELETE FROM MRAParams WHERE MRAParamName='REASON'");
