@@ -84,6 +84,10 @@ namespace MRA
                 {
                     mailMessage.Body = txtMsg.Text.ToString().Trim();
                 }
+                else
+                {
+                    mailMessage.Body = string.Empty;
+                }
 
                 System.Net.Mail.Attachment attachment;
                 attachment = new System.Net.Mail.Attachment(attachmentPath);

@@ -41,6 +41,8 @@ Public Class SendMail
             '' add message body ''
             If txtMsg.Text.Trim() IsNot Nothing AndAlso txtMsg.Text.Trim() <> "" Then
                 msg.Body = txtMsg.Text.ToString().Trim()
+            Else
+                msg.Body = ""
             End If
             '' add attachment ''
             Dim att As New System.Net.Mail.Attachment(Server.MapPath("~/Pdf/" & System.IO.Path.GetFileName(FileName)))

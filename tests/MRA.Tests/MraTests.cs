@@ -122,6 +122,15 @@ namespace MRA.Tests
             string mail = Directory.GetFiles(Path.Combine(root, ".data", "mail"), "*.eml").Select(File.ReadAllText).Single(m => m.Contains(subject));
             Assert.Contains("NCR_" + ncr + ".pdf", mail);
 
+            web.Get("SendMail.aspx?Flag=1&filename=NCR_" + ncr + ".pdf").Post("btnSend", "Send", "txtTo", "", "txtSubject", subject + " empty");
+            Assert.Contains("Invalid Data.", web.Html);
+            web.Get("SendMail.aspx?Flag=1&filename=NCR_" + ncr + ".pdf").Post("btnSend", "Send", "txtTo", "qa@example.com", "txtSubject", subject + " empty");
+            Assert.Contains("Email Sent Successfully.", web.Html);
+            mail = Directory.GetFiles(Path.Combine(root, ".data", "mail"), "*.eml").Select(File.ReadAllText).Single(m => m.Contains(subject + " empty"));
+            byte[] pdf = Convert.FromBase64String(Regex.Match(mail, "filename=\"?NCR_" + ncr + "\\.pdf[^\\n]*\\n(?:[^\\r\\n]+\\r?\\n)*\\r?\\n([A-Za-z0-9+/=\\r\\n]+)").Groups[1].Value);
+            Assert.Equal(File.ReadAllBytes(Path.Combine(root, "005_MRA", "src", "Pdf", "NCR_" + ncr + ".pdf")), pdf);
+            Assert.Contains("(Part #: T-MAIL)", Encoding.ASCII.GetString(new iTextSharp.text.pdf.PdfReader(pdf).GetPageContent(1)));
+
             web.Get("SendMail.aspx?Flag=1&filename=../web.config").Post("btnSend", "Send", "txtTo", "qa@example.com");
             Assert.Contains("Invalid Data.", web.Html);
         }

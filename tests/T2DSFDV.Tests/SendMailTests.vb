@@ -29,6 +29,14 @@ Public Class SendMailTests
         Assert.Contains("Today's dashboard", eml)
         Assert.Contains("filename=" & file, eml)
         Assert.Contains(Convert.ToBase64String(IO.File.ReadAllBytes(pdf)).Substring(0, 60), eml.Replace(vbCrLf, ""))
+
+        web.Get("SendMail.aspx?filename=" & file & "&Flag=1").Post("txtTo", "", "txtSubject", subject & " empty", "btnSend", "Send")
+        Assert.Contains("alert('Invalid Data.')", web.Html)
+        web.Get("SendMail.aspx?filename=" & file & "&Flag=1").Post("txtTo", "planner@example.com", "txtSubject", subject & " empty", "btnSend", "Send")
+        Assert.Contains("alert('Email Sent Successfully.')", web.Html)
+        eml = Directory.GetFiles(Path.Combine(root.FullName, ".data", "mail"), "*.eml").Select(Function(f) IO.File.ReadAllText(f)).Single(Function(t) t.Contains(subject & " empty"))
+        Dim attached = Regex.Match(eml, "filename=""?" & Regex.Escape(file) & "[^\n]*\n(?:[^\r\n]+\r?\n)*\r?\n([A-Za-z0-9+/=\r\n]+)").Groups(1).Value
+        Assert.Equal(IO.File.ReadAllBytes(pdf), Convert.FromBase64String(attached))
         IO.File.Delete(pdf)
     End Sub
 End Class

@@ -200,6 +200,13 @@ namespace TELSAREX.Tests
             string eml = Directory.GetFiles(Path.Combine(Repo.Root, ".data/mail")).Select(File.ReadAllText).Single(t => t.Contains("Shortages " + name));
             Assert.Contains("buyer@example.com", eml);
             Assert.Contains(name, eml);
+
+            web.Get("SendMail.aspx?filename=" + name + "&Flag=1");
+            web.Post("SendMail.aspx?filename=" + name + "&Flag=1", "txtTo", "buyer@example.com", "txtSubject", "Shortages empty " + name, "txtMsg", "", "btnSend", "Send");
+            Assert.Contains("Email Sent Successfully.", web.Html);
+            eml = Directory.GetFiles(Path.Combine(Repo.Root, ".data/mail")).Select(File.ReadAllText).Single(t => t.Contains("Shortages empty " + name));
+            string attached = Regex.Match(eml, "filename=\"?" + Regex.Escape(name) + "[^\\n]*\\n(?:[^\\r\\n]+\\r?\\n)*\\r?\\n([A-Za-z0-9+/=\\r\\n]+)").Groups[1].Value;
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Repo.Root, "008_TELSAREX/src/TELSAREX/Pdf", name)), Convert.FromBase64String(attached));
         }
 
         [Fact]

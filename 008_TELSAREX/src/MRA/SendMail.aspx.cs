@@ -50,11 +50,14 @@ namespace MRA
                 mail.From = new MailAddress("test@gmail.com");
                 mail.To.Add(strTo);
                 mail.Subject = txtSubject.Text.ToString().Trim();
-                // The body is set only when the trimmed text is non-empty, so otherwise the
-                // message goes out with no body.
+                // The body is the trimmed text, or an empty body when none was typed.
                 if (txtMsg.Text.Trim() != null && !string.IsNullOrEmpty(txtMsg.Text.Trim()))
                 {
                     mail.Body = txtMsg.Text.ToString().Trim();
+                }
+                else
+                {
+                    mail.Body = string.Empty;
                 }
 
                 Attachment attachment = null;
