@@ -1,7 +1,7 @@
 <%@ Page Title="CNI Assignment" Language="C#" MasterPageFile="~/Site.Master" AutoEventWireup="true" Inherits="MRA.CNIAssignment" %>
 <asp:Content ContentPlaceHolderID="Main1Content" runat="server">
-    <asp:ImageButton ID="ImgBack" runat="server" AlternateText="Back" OnClick="ImgBack_Click" />
-    <asp:ImageButton ID="ImgSendMail" runat="server" AlternateText="Send Mail" />
+    <asp:ImageButton ID="ImgBack" runat="server" ImageUrl="~/Images/Back.png" AlternateText="Back" OnClick="ImgBack_Click" />
+    <asp:ImageButton ID="ImgSendMail" runat="server" ImageUrl="~/Images/email.png" AlternateText="Send Mail" />
     <ajaxToolkit:ToolkitScriptManager ID="ToolkitScriptManager1" runat="server" />
     <asp:UpdatePanel ID="UpdatePanel1" runat="server">
         <ContentTemplate>
@@ -47,7 +47,7 @@
             <ajaxToolkit:ModalPopupExtender ID="ModalPopupAlertMsg" runat="server" TargetControlID="btnShowPopup" PopupControlID="pnlpopup" CancelControlID="btnNo" />
             <asp:Panel ID="pnlpopup" runat="server" BackColor="White" BorderStyle="Solid" BorderWidth="1">
                 <asp:Label ID="Label1" runat="server" Text="Message" />
-                <asp:ImageButton ID="imgBtnClose" runat="server" AlternateText="Close" />
+                <asp:ImageButton ID="imgBtnClose" runat="server" ImageUrl="~/Images/close.png" AlternateText="Close" />
                 <asp:Image ID="imgInfo" runat="server" />
                 <asp:Label ID="lblMessage" runat="server" />
                 <asp:Button ID="btnNo" runat="server" Text="OK" />

@@ -40,7 +40,7 @@
         <ajaxToolkit:ModalPopupExtender ID="ModalPopupAlertMsg" runat="server" TargetControlID="btnShowPopup" PopupControlID="pnlpopup" CancelControlID="btnNo" />
         <asp:Panel ID="pnlpopup" runat="server" BackColor="White" BorderStyle="Solid" BorderWidth="1">
             <asp:Label ID="Label1" runat="server" Text="Message" />
-            <asp:ImageButton ID="imgBtnClose" runat="server" AlternateText="Close" />
+            <asp:ImageButton ID="imgBtnClose" runat="server" ImageUrl="~/Images/close.png" AlternateText="Close" />
             <asp:Image ID="imgInfo" runat="server" />
             <asp:Label ID="lblMessage" runat="server" />
             <asp:Button ID="btnNo" runat="server" Text="OK" />
