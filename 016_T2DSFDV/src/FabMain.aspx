@@ -49,11 +49,11 @@
                 </tr>
             </table>
             <div id="divGraph" runat="server">
-                <asp:Chart ID="ProductvityChart" runat="server" Width="1200px" Height="280px">
+                <asp:Chart ID="ProductvityChart" runat="server" EnableViewState="true" Width="1200px" Height="280px">
                     <ChartAreas><asp:ChartArea Name="ChartArea1" /></ChartAreas>
                 </asp:Chart>
                 <br />
-                <asp:Chart ID="LoadChart" runat="server" Width="1200px" Height="280px">
+                <asp:Chart ID="LoadChart" runat="server" EnableViewState="true" Width="1200px" Height="280px">
                     <ChartAreas><asp:ChartArea Name="ChartArea1" /></ChartAreas>
                 </asp:Chart>
             </div>

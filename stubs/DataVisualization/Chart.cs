@@ -27,7 +27,8 @@ namespace System.Web.UI.DataVisualization.Charting
         public Color BorderlineColor { get; set; } = Color.Empty;
         public int BorderlineWidth { get; set; } = 1;
 
-        public Chart() : base(HtmlTextWriterTag.Img) { }
+        // As in the chart control, view state is off unless the page turns it on (EnableViewState="true").
+        public Chart() : base(HtmlTextWriterTag.Img) { EnableViewState = false; }
 
         public void SaveImage(Stream imageStream, ChartImageFormat format)
         {
