@@ -43,7 +43,7 @@ namespace MRA.Tests
             web.Post("btnSave", "Save", "txtRMANo", "RMA-9", "txtCNINo", "77", "txtAddress", "1 Main St", "txtSerialNo1", "SN-A");
             Assert.Contains("CNI Assignment saved successfully.", web.Html);
             Assert.Equal(77, WebForm.Sql("SELECT CNI_Number FROM CNIASSIGNMENT WHERE NCR_Number=@p0 AND Supplier_RMA_Number='RMA-9'", ncr));
-            Assert.Equal("mra-test", WebForm.Sql("SELECT UserName FROM CNIASSIGNMENT WHERE NCR_Number=@p0", ncr));
+            Assert.Equal(WebForm.User, WebForm.Sql("SELECT UserName FROM CNIASSIGNMENT WHERE NCR_Number=@p0", ncr));
             Assert.Equal("SN-A", WebForm.Sql("SELECT s.Serial_Number FROM SerialNumber s JOIN CNIASSIGNMENT c ON c.CNI_Assignment_Number=s.CNI_Assignment_Number WHERE c.NCR_Number=@p0", ncr));
 
             web.Get("CNIAssignment.aspx?NCR_Number=" + ncr);
@@ -159,4 +159,9 @@ namespace MRA.Tests
             Assert.Contains("Invalid Data.", web.Html);
         }
     }
+}
+
+partial class WebForm
+{
+    public const string Root = "http://127.0.0.1:8005/", Database = "Data Source=127.0.0.1;Initial Catalog=SE0085MRA;User ID=sa;Password=sa";
 }

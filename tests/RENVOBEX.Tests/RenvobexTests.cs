@@ -190,3 +190,8 @@ namespace RENVOBEX.Tests
         }
     }
 }
+
+partial class WebForm
+{
+    public const string Root = "http://127.0.0.1:8006/", Database = "Data Source=127.0.0.1;Initial Catalog=SE0085MSE;User ID=sa;Password=sa";
+}

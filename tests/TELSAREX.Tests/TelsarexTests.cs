@@ -3,7 +3,7 @@ using System.IO;
 using System.Linq;
 using System.Text.RegularExpressions;
 using Xunit;
-using static TELSAREX.Tests.Web;
+using static WebForm;
 
 namespace TELSAREX.Tests
 {
@@ -12,17 +12,17 @@ namespace TELSAREX.Tests
         public TelsarexTests() { Db.Seed(); }
 
         /// <summary>Opens the report page and submits it with the given filters, sort key and output.</summary>
-        static Web Report(string output, string orderBy, string status = "Open", string order = "All", string part = "All", string section = "All", string sector = "All")
+        static WebForm Report(string output, string orderBy, string status = "Open", string order = "All", string part = "All", string section = "All", string sector = "All")
         {
-            var web = new Web().Get("TELSAREX_Reports.aspx");
-            return web.Post("TELSAREX_Reports.aspx", C("rblActiveOption"), status, C("ddlOrderNo"), order, C("ddlPartNo"), part,
+            var web = new WebForm(false).Get("TELSAREX_Reports.aspx");
+            return web.Post(C("rblActiveOption"), status, C("ddlOrderNo"), order, C("ddlPartNo"), part,
                 C("ddlSection"), section, C("ddlSector"), sector, C("ddlOrderBy"), orderBy, C("ddlOutput"), output, C("btnSubmit"), "Submit");
         }
 
-        static Web Sheet(string order, string section)
+        static WebForm Sheet(string order, string section)
         {
-            var web = new Web().Get("Shortage_sheet_rpt.aspx");
-            return web.Post("Shortage_sheet_rpt.aspx", C("ddlOrderNo"), order, C("ddlSection"), section, C("btnSubmit"), "Submit");
+            var web = new WebForm(false).Get("Shortage_sheet_rpt.aspx");
+            return web.Post(C("ddlOrderNo"), order, C("ddlSection"), section, C("btnSubmit"), "Submit");
         }
 
         [Fact]
@@ -30,8 +30,8 @@ namespace TELSAREX.Tests
         {
             foreach (var (button, page) in new[] { ("btnDataEntry", "/TELSAREX.aspx"), ("btnReport", "/TELSAREX_Reports.aspx"), ("ctl00", "/Shortage_sheet_rpt.aspx") })
             {
-                var web = new Web().Get("Default.aspx");
-                web.Post("Default.aspx", C(button), "x");
+                var web = new WebForm(false).Get("Default.aspx");
+                web.Post(C(button), "x");
                 Assert.Equal(302, (int)web.Response.StatusCode);
                 Assert.EndsWith(page, web.Response.Headers.Location.ToString());
                 Assert.Equal(200, (int)web.Get(page.Substring(1)).Response.StatusCode);
@@ -47,7 +47,7 @@ namespace TELSAREX.Tests
             Assert.DoesNotContain("PO-B", grid);
             Assert.Contains("Displaying 1-5 of 6", grid);
             string next = Regex.Match(grid, "name=\"([^\"]*ImageButton3)\"").Groups[1].Value;
-            grid = web.Post("TELSAREX_Reports.aspx", next + ".x", "1", next + ".y", "1").Table("grdTELSAREX");
+            grid = web.Post(next + ".x", "1", next + ".y", "1").Table("grdTELSAREX");
             Assert.Contains("PO-B", grid);
             Assert.DoesNotContain("PO-A", grid);
             Assert.Contains("Displaying 6-6 of 6", grid);
@@ -73,7 +73,7 @@ namespace TELSAREX.Tests
             Assert.Equal(new[] { "PO-B", "PO-F", "PO-A", "PO-C" }, Rows(Report("Grid", "CurProm")));
         }
 
-        static string[] Rows(Web web) => Regex.Matches(web.Table("grdTELSAREX"), "<td>(PO-[A-G])</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
+        static string[] Rows(WebForm web) => Regex.Matches(web.Table("grdTELSAREX"), "<td>(PO-[A-G])</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 
         /// <summary>
         /// Once the page posts have used System.Web, Mono reads configuration as a web app would, so the library
@@ -98,9 +98,9 @@ namespace TELSAREX.Tests
         public void Swbd_grid_column_sort_toggles_between_ascending_and_descending()
         {
             var web = Report("Grid", "OrderNum");
-            web.Post("TELSAREX_Reports.aspx", "__EVENTTARGET", C("grdTELSAREX"), "__EVENTARGUMENT", "Sort$Quantity");
+            web.Post("__EVENTTARGET", C("grdTELSAREX"), "__EVENTARGUMENT", "Sort$Quantity");
             Assert.Equal(new[] { "PO-C", "PO-A", "PO-B", "PO-F" }, Rows(web));
-            web.Post("TELSAREX_Reports.aspx", "__EVENTTARGET", C("grdTELSAREX"), "__EVENTARGUMENT", "Sort$Quantity");
+            web.Post("__EVENTTARGET", C("grdTELSAREX"), "__EVENTARGUMENT", "Sort$Quantity");
             Assert.Equal(new[] { "PO-F", "PO-B", "PO-A", "PO-C" }, Rows(web));
         }
 
@@ -152,35 +152,35 @@ namespace TELSAREX.Tests
         [Fact]
         public void Data_entry_adds_finds_changes_closes_exports_and_mails_a_shortage()
         {
-            var web = new Web().Get("TELSAREX.aspx");
-            web.Post("TELSAREX.aspx", Entry("P-9", "8"));
+            var web = new WebForm(false).Get("TELSAREX.aspx");
+            web.Post(Entry("P-9", "8"));
             int id = int.Parse(Regex.Match(web.Html, @"Shortage (\d+) saved\.").Groups[1].Value);
-            Assert.Equal(8, Convert.ToInt32(Db.Scalar("SELECT Quantity FROM Shortage WHERE ShortId = @p0", id)));
+            Assert.Equal(8, Convert.ToInt32(WebForm.Sql("SELECT Quantity FROM Shortage WHERE ShortId = @p0", id)));
 
-            web.Post("TELSAREX.aspx", C("txtSearchQ2C"), "Q300", C("txtSearchShortType"), "Missing", C("ddlSearchStatus"), "Open", C("btnSearch"), "Search");
+            web.Post(C("txtSearchQ2C"), "Q300", C("txtSearchShortType"), "Missing", C("ddlSearchStatus"), "Open", C("btnSearch"), "Search");
             string grid = web.Table("grdShortage");
             Assert.Contains("P-9", grid);
             Assert.DoesNotContain("P-3", grid);
             int last = Regex.Matches(grid, @"Select\$\d+").Count - 1;
-            web.Post("TELSAREX.aspx", "__EVENTTARGET", C("grdShortage"), "__EVENTARGUMENT", "Select$" + last);
+            web.Post("__EVENTTARGET", C("grdShortage"), "__EVENTARGUMENT", "Select$" + last);
             Assert.Contains("value=\"Entry desc\"", web.Html);
 
-            web.Post("TELSAREX.aspx", C("txtPartNumber"), "P-9", C("txtQuantity"), "11", C("txtShortDate"), "12/10/2026", C("txtSection"), "3",
+            web.Post(C("txtPartNumber"), "P-9", C("txtQuantity"), "11", C("txtShortDate"), "12/10/2026", C("txtSection"), "3",
                 C("txtOrder"), "Q300", C("ddlStatus"), "Open", C("btnSave"), "Save");
             Assert.Contains("Shortage " + id + " saved.", web.Html);
-            Assert.Equal(11, Convert.ToInt32(Db.Scalar("SELECT Quantity FROM Shortage WHERE ShortId = @p0", id)));
+            Assert.Equal(11, Convert.ToInt32(WebForm.Sql("SELECT Quantity FROM Shortage WHERE ShortId = @p0", id)));
 
-            web.Post("TELSAREX.aspx", C("btnCloseShortage"), "Close Shortage");
+            web.Post(C("btnCloseShortage"), "Close Shortage");
             Assert.Contains("Shortage " + id + " closed.", web.Html);
-            Assert.Equal("Closed", Db.Scalar("SELECT Status FROM Shortage WHERE ShortId = @p0", id));
+            Assert.Equal("Closed", WebForm.Sql("SELECT Status FROM Shortage WHERE ShortId = @p0", id));
 
             var page = web.Html;
-            web.Post("TELSAREX.aspx", C("btnExcel"), "Export to Excel");
+            web.Post(C("btnExcel"), "Export to Excel");
             Assert.Equal("application/vnd.ms-excel", web.ContentType);
             Assert.Contains("P-9", web.Html);
 
-            web.Body = System.Text.Encoding.UTF8.GetBytes(page);
-            web.Post("TELSAREX.aspx", C("btnMail"), "E-mail");
+            web.Html = page;
+            web.Post(C("btnMail"), "E-mail");
             string file = Regex.Match(web.Html, @"SendMail\.aspx\?filename=(TELSAREX_[\d_]+\.xls)&Flag=1").Groups[1].Value;
             Assert.Contains("P-9", File.ReadAllText(Path.Combine(Repo.Root, "008_TELSAREX/src/TELSAREX/Pdf", file)));
         }
@@ -188,10 +188,10 @@ namespace TELSAREX.Tests
         [Fact]
         public void Saving_a_shortage_as_closed_takes_it_off_the_shortage_sheet()
         {
-            var web = new Web().Get("TELSAREX.aspx");
-            web.Post("TELSAREX.aspx", "__EVENTTARGET", C("grdShortage"), "__EVENTARGUMENT", "Select$0");
+            var web = new WebForm(false).Get("TELSAREX.aspx");
+            web.Post("__EVENTTARGET", C("grdShortage"), "__EVENTARGUMENT", "Select$0");
             Assert.Contains("value=\"Desc PO-A\"", web.Html);
-            web.Post("TELSAREX.aspx", C("txtPartNumber"), "P-1", C("txtQuantity"), "2", C("txtShortDate"), "12/01/2026", C("txtSection"), "1",
+            web.Post(C("txtPartNumber"), "P-1", C("txtQuantity"), "2", C("txtShortDate"), "12/01/2026", C("txtSection"), "1",
                 C("txtOrder"), "Q100", C("ddlStatus"), "Closed", C("btnSave"), "Save");
             Assert.Matches(@"Shortage \d+ saved\.", web.Html);
             string text = PageText(Sheet("Q100", "1").Pdf(), 1);
@@ -202,10 +202,10 @@ namespace TELSAREX.Tests
         [Fact]
         public void Data_entry_refuses_an_empty_required_field()
         {
-            var web = new Web().Get("TELSAREX.aspx");
-            web.Post("TELSAREX.aspx", Entry("", "8"));
+            var web = new WebForm(false).Get("TELSAREX.aspx");
+            web.Post(Entry("", "8"));
             Assert.Contains("Part Number is required.", web.Html);
-            Assert.Equal(0, Convert.ToInt32(Db.Scalar("SELECT COUNT(*) FROM Shortage WHERE Manual_PO_Num = 'PO-N'")));
+            Assert.Equal(0, Convert.ToInt32(WebForm.Sql("SELECT COUNT(*) FROM Shortage WHERE Manual_PO_Num = 'PO-N'")));
         }
 
         [Fact]
@@ -213,16 +213,16 @@ namespace TELSAREX.Tests
         {
             string name = "mailtest_" + Guid.NewGuid().ToString("N").Substring(0, 8) + ".pdf";
             File.WriteAllText(Path.Combine(Repo.Root, "008_TELSAREX/src/TELSAREX/Pdf", name), "%PDF-1.4 test attachment");
-            var web = new Web().Get("SendMail.aspx?filename=" + name + "&Flag=1");
+            var web = new WebForm(false).Get("SendMail.aspx?filename=" + name + "&Flag=1");
             Assert.Contains("TELSAREX as of", web.Html);
-            web.Post("SendMail.aspx?filename=" + name + "&Flag=1", "txtTo", "buyer@example.com", "txtSubject", "Shortages " + name, "txtMsg", "See attached", "btnSend", "Send");
+            web.Post("txtTo", "buyer@example.com", "txtSubject", "Shortages " + name, "txtMsg", "See attached", "btnSend", "Send");
             Assert.Contains("Email Sent Successfully.", web.Html);
             string eml = Directory.GetFiles(Path.Combine(Repo.Root, ".data/mail")).Select(File.ReadAllText).Single(t => t.Contains("Shortages " + name));
             Assert.Contains("buyer@example.com", eml);
             Assert.Contains(name, eml);
 
             web.Get("SendMail.aspx?filename=" + name + "&Flag=1");
-            web.Post("SendMail.aspx?filename=" + name + "&Flag=1", "txtTo", "buyer@example.com", "txtSubject", "Shortages empty " + name, "txtMsg", "", "btnSend", "Send");
+            web.Post("txtTo", "buyer@example.com", "txtSubject", "Shortages empty " + name, "txtMsg", "", "btnSend", "Send");
             Assert.Contains("Email Sent Successfully.", web.Html);
             eml = Directory.GetFiles(Path.Combine(Repo.Root, ".data/mail")).Select(File.ReadAllText).Single(t => t.Contains("Shortages empty " + name));
             string attached = Regex.Match(eml, "filename=\"?" + Regex.Escape(name) + "[^\\n]*\\n(?:[^\\r\\n]+\\r?\\n)*\\r?\\n([A-Za-z0-9+/=\\r\\n]+)").Groups[1].Value;
@@ -232,8 +232,8 @@ namespace TELSAREX.Tests
         [Fact]
         public void SendMail_refuses_a_bad_address()
         {
-            var web = new Web().Get("SendMail.aspx?filename=x.pdf&Flag=1");
-            web.Post("SendMail.aspx?filename=x.pdf&Flag=1", "txtTo", "not-an-address", "txtSubject", "s", "btnSend", "Send");
+            var web = new WebForm(false).Get("SendMail.aspx?filename=x.pdf&Flag=1");
+            web.Post("txtTo", "not-an-address", "txtSubject", "s", "btnSend", "Send");
             Assert.Contains("Invalid Data.", web.Html);
             Assert.Contains("Enter a valid e-mail address.", web.Html);
         }
@@ -241,12 +241,12 @@ namespace TELSAREX.Tests
         [Fact]
         public void Test_page_shows_the_long_date_answers_its_page_methods_and_makes_the_pdf()
         {
-            var web = new Web().Get("test.aspx");
+            var web = new WebForm(false).Get("test.aspx");
             Assert.StartsWith(DateTime.Now.ToString("dddd, MMMM d, yyyy", System.Globalization.CultureInfo.GetCultureInfo("en-US")), web.Html);
             var json = new System.Net.Http.StringContent("{}", System.Text.Encoding.UTF8, "application/json");
             string answer = new System.Net.Http.HttpClient().PostAsync(new Uri(web.Response.RequestMessage.RequestUri, "test.aspx/GetValueServer"), json).Result.Content.ReadAsStringAsync().Result;
             Assert.Equal("{\"d\":{\"Item1\":81.0324,\"Item2\":33.9897}}", answer);
-            web.Post("test.aspx", "Button2", "PDF");
+            web.Post("Button2", "PDF");
             Assert.Equal("application/pdf", web.ContentType);
             Assert.True(web.Pdf().NumberOfPages > 1);
         }

@@ -1,106 +1,58 @@
-// Test helpers: a WebForms client that keeps its cookies and posts a page back with its hidden fields,
+// Test helpers: the TELSAREX part of the shared WebForm browser (address, catalog, grids and PDFs of its pages),
 // the rows the tests load into SE0085TELSAREX, and the repository folder (for ~/Pdf/ and the mail folder).
 using System;
-using System.Collections.Generic;
-using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
-using System.Net;
-using System.Net.Http;
 using System.Text;
-using System.Text.RegularExpressions;
-using System.Web;
 using Xunit;
 
 [assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
 
-namespace TELSAREX.Tests
+partial class WebForm
 {
-    class Web
+    public const string Root = "http://127.0.0.1:8008/", Database = "Data Source=127.0.0.1;Initial Catalog=SE0085TELSAREX;User ID=sa;Password=sa";
+
+    public static string C(string id) => "ctl00$Main1Content$" + id;
+
+    /// <summary>The grid table's markup, from its id to its end.</summary>
+    public string Table(string id)
     {
-        static readonly string Base = Environment.GetEnvironmentVariable("TELSAREX_URL") ?? "http://127.0.0.1:8008/";
-        readonly HttpClient http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false })
-        { BaseAddress = new Uri(Base), Timeout = TimeSpan.FromMinutes(3) };
-        public HttpResponseMessage Response;
-        public byte[] Body;
-        public string Html => Encoding.UTF8.GetString(Body);
-        public string ContentType => Response.Content.Headers.ContentType?.MediaType;
-
-        public static string C(string id) => "ctl00$Main1Content$" + id;
-
-        public Web Get(string path)
-        {
-            Response = http.GetAsync(path).Result;
-            Body = Response.Content.ReadAsByteArrayAsync().Result;
-            return this;
-        }
-
-        /// <summary>Posts the last page back to path with its hidden fields and the given name/value pairs.</summary>
-        public Web Post(string path, params string[] nameValues)
-        {
-            var form = new Dictionary<string, string>();
-            foreach (Match m in Regex.Matches(Html, "<input[^>]*type=\"hidden\"[^>]*>"))
-            {
-                var name = Regex.Match(m.Value, "name=\"([^\"]*)\"");
-                if (name.Success) form[HttpUtility.HtmlDecode(name.Groups[1].Value)] = HttpUtility.HtmlDecode(Regex.Match(m.Value, "value=\"([^\"]*)\"").Groups[1].Value);
-            }
-            for (int i = 0; i < nameValues.Length; i += 2) form[nameValues[i]] = nameValues[i + 1];
-            Response = http.PostAsync(path, new FormUrlEncodedContent(form)).Result;
-            Body = Response.Content.ReadAsByteArrayAsync().Result;
-            return this;
-        }
-
-        /// <summary>The grid table's markup, from its id to its end.</summary>
-        public string Table(string id)
-        {
-            string html = Html;
-            int i = html.IndexOf("id=\"ctl00_Main1Content_" + id + "\"");
-            return i < 0 ? "" : html.Substring(i, html.IndexOf("</table>", i) - i);
-        }
-
-        /// <summary>The PDF at the head of the body (the page's own markup may follow it).</summary>
-        public iTextSharp.text.pdf.PdfReader Pdf()
-        {
-            string text = Encoding.GetEncoding(28591).GetString(Body);
-            Assert.StartsWith("%PDF", text);
-            int end = text.LastIndexOf("%%EOF") + 5;
-            return new iTextSharp.text.pdf.PdfReader(Body.Take(end).ToArray());
-        }
-
-        public static string PageText(iTextSharp.text.pdf.PdfReader pdf, int page) => Encoding.GetEncoding(28591).GetString(pdf.GetPageContent(page));
-
-        /// <summary>Asserts that the strings appear in text in this order.</summary>
-        public static void InOrder(string text, params string[] items)
-        {
-            int at = -1;
-            foreach (var item in items)
-            {
-                int next = text.IndexOf(item, StringComparison.Ordinal);
-                Assert.True(next > at, item + " out of order in " + string.Join(",", items));
-                at = next;
-            }
-        }
+        string html = Html;
+        int i = html.IndexOf("id=\"ctl00_Main1Content_" + id + "\"");
+        return i < 0 ? "" : html.Substring(i, html.IndexOf("</table>", i) - i);
     }
 
+    /// <summary>The PDF at the head of the body (the page's own markup may follow it).</summary>
+    public iTextSharp.text.pdf.PdfReader Pdf()
+    {
+        string text = Encoding.GetEncoding(28591).GetString(Body);
+        Assert.StartsWith("%PDF", text);
+        int end = text.LastIndexOf("%%EOF") + 5;
+        return new iTextSharp.text.pdf.PdfReader(Body.Take(end).ToArray());
+    }
+
+    public static string PageText(iTextSharp.text.pdf.PdfReader pdf, int page) => Encoding.GetEncoding(28591).GetString(pdf.GetPageContent(page));
+
+    /// <summary>Asserts that the strings appear in text in this order.</summary>
+    public static void InOrder(string text, params string[] items)
+    {
+        int at = -1;
+        foreach (var item in items)
+        {
+            int next = text.IndexOf(item, StringComparison.Ordinal);
+            Assert.True(next > at, item + " out of order in " + string.Join(",", items));
+            at = next;
+        }
+    }
+}
+
+namespace TELSAREX.Tests
+{
     static class Db
     {
-        static readonly string Conn = Environment.GetEnvironmentVariable("TELSAREX_DB")
-            ?? "Data Source=127.0.0.1;Initial Catalog=SE0085TELSAREX;User ID=sa;Password=sa";
-
-        public static object Scalar(string sql, params object[] args)
-        {
-            using (var cn = new SqlConnection(Conn))
-            using (var cmd = new SqlCommand(sql, cn))
-            {
-                for (int i = 0; i < args.Length; i++) cmd.Parameters.AddWithValue("@p" + i, args[i] ?? DBNull.Value);
-                cn.Open();
-                return cmd.ExecuteScalar();
-            }
-        }
-
         static void Shortage(string q2c, string section, string status, string line, string part, int qty, string sector, string po, string promised)
         {
-            Scalar("INSERT INTO Shortage (ShortDate, ShortType, OrdSectsNum, Status, Product_Line, Q2C, Reason, PartDesc, Cell, Sector, PartNumber, Quantity, " +
+            WebForm.Sql("INSERT INTO Shortage (ShortDate, ShortType, OrdSectsNum, Status, Product_Line, Q2C, Reason, PartDesc, Cell, Sector, PartNumber, Quantity, " +
                    "OFO_Comments, Manual_PO_Num, Part_Order, Expeditor_Comment, Closure_comments, Promised, In_Qty, Active) " +
                    "VALUES (@p0, 'Missing', @p1, @p2, @p3, @p4, 'Late supplier', @p5, 'WC7', @p6, @p7, @p8, 'ofo', @p9, 'PT-1', 'chasing', '', @p10, '0', @p11)",
                    new DateTime(2026, 12, 1), section, status, line, q2c, "Desc " + po, sector, part, qty, po, DateTime.Parse(promised), status == "Closed" ? 0 : 1);
@@ -112,10 +64,10 @@ namespace TELSAREX.Tests
         /// </summary>
         public static void Seed()
         {
-            foreach (var t in new[] { "Shortage", "Orders", "Part", "CodeValue", "UserRole" }) Scalar("DELETE FROM " + t);
-            Scalar("INSERT INTO CodeValue (Code, Value) VALUES ('Sector', 'East')");
-            Scalar("INSERT INTO CodeValue (Code, Value) VALUES ('Sector', 'West')");
-            foreach (var p in new[] { "P-1", "P-2", "P-3" }) Scalar("INSERT INTO Part (Part_Number, Part_Name) VALUES (@p0, @p1)", p, "Name " + p);
+            foreach (var t in new[] { "Shortage", "Orders", "Part", "CodeValue", "UserRole" }) WebForm.Sql("DELETE FROM " + t);
+            WebForm.Sql("INSERT INTO CodeValue (Code, Value) VALUES ('Sector', 'East')");
+            WebForm.Sql("INSERT INTO CodeValue (Code, Value) VALUES ('Sector', 'West')");
+            foreach (var p in new[] { "P-1", "P-2", "P-3" }) WebForm.Sql("INSERT INTO Part (Part_Number, Part_Name) VALUES (@p0, @p1)", p, "Name " + p);
             Order("Q100", "2027-01-20", "2027-01-10", "2027-01-02");
             Order("Q200", "2027-01-15", "2027-01-12", "2027-01-06");
             Order("Q300", "2027-01-18", "2027-01-08", "2027-01-04");
@@ -130,7 +82,7 @@ namespace TELSAREX.Tests
 
         static void Order(string q2c, string ship, string target, string orgTarget)
         {
-            Scalar("INSERT INTO Orders (Q2C, JobName, AssyLine, ShipDt, TargetDt, OrgTargetDt, FirstSection, SectionCnt) VALUES (@p0, @p1, 'Line 1', @p2, @p3, @p4, 1, 2)",
+            WebForm.Sql("INSERT INTO Orders (Q2C, JobName, AssyLine, ShipDt, TargetDt, OrgTargetDt, FirstSection, SectionCnt) VALUES (@p0, @p1, 'Line 1', @p2, @p3, @p4, 1, 2)",
                 q2c, "Job " + q2c, DateTime.Parse(ship), DateTime.Parse(target), DateTime.Parse(orgTarget));
         }
     }
