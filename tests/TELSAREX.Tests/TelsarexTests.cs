@@ -75,24 +75,12 @@ namespace TELSAREX.Tests
 
         static string[] Rows(WebForm web) => Regex.Matches(web.Table("grdTELSAREX"), "<td>(PO-[A-G])</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 
-        /// <summary>
-        /// Once the page posts have used System.Web, Mono reads configuration as a web app would, so the library
-        /// reads in a domain of its own that has this project's App.config, as a program of its own would.
-        /// </summary>
         [Fact]
         public void Lvdo_shortages_read_through_the_library_give_the_lvdo_rows()
         {
-            var domain = AppDomain.CreateDomain("TELSAREXLIB", null, AppDomain.CurrentDomain.SetupInformation);
-            try
-            {
-                domain.DoCallBack(ReadLvdo);
-                Assert.Equal(new[] { "PO-E Name P-2 1" }, (string[])domain.GetData("rows"));
-            }
-            finally { AppDomain.Unload(domain); }
+            var rows = new TELSAREX_LIB.TELSAREX().SelectLVDOShortagesByShipDate("ShipDate");
+            Assert.Equal(new[] { "PO-E Name P-2 1" }, rows.Select(r => r.Manual_PO_Num + " " + r.Part_Name + " " + r.Active).ToArray());
         }
-
-        static void ReadLvdo() => AppDomain.CurrentDomain.SetData("rows", new TELSAREX_LIB.TELSAREX().SelectLVDOShortagesByShipDate("ShipDate")
-            .Select(r => r.Manual_PO_Num + " " + r.Part_Name + " " + r.Active).ToArray());
 
         [Fact]
         public void Swbd_grid_column_sort_toggles_between_ascending_and_descending()
