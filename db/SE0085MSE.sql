@@ -131,18 +131,7 @@ GO
 CREATE PROCEDURE dbo.sp_MeasureGateFlow
     @pAssemblyLineAbbrv varchar(20), @pSchedBeginDate datetime, @pSchedEndDate datetime
 AS
-    SELECT MfgGate,
-           CASE WHEN Scheduled = 0 THEN 0 ELSE Completed * 100 / Scheduled END AS PctRunKPI,
-           CASE WHEN Completed = 0 THEN 0 ELSE OnTime * 100 / Completed END AS PctSchKPI
-    FROM (SELECT g.MfgGate, g.GateSeq,
-                 SUM(CASE WHEN s.ScheduledFinish >= @pSchedBeginDate AND s.ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Scheduled,
-                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Completed,
-                 SUM(CASE WHEN s.ActualFinish >= @pSchedBeginDate AND s.ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND s.ActualFinish <= s.ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
-          FROM dbo.MfgGate g
-          LEFT JOIN dbo.MSESchedule s ON s.AssemblyLineAbbrv = g.AssemblyLineAbbrv AND s.MfgGate = g.MfgGate
-          WHERE g.AssemblyLineAbbrv = @pAssemblyLineAbbrv
-          GROUP BY g.MfgGate, g.GateSeq) t
-    ORDER BY GateSeq;
+    EXEC dbo.sp_SelectScheduleExec @pAssemblyLineAbbrv, 'ALL', @pSchedBeginDate, @pSchedEndDate;
 GO
 -- Load per scheduled start day: units (@pReturnUnits = 1) or run hours, per head when @pHeadCount > 0;
 -- finished units only when @pIncFinished = 1.

@@ -10,15 +10,13 @@ Module Program
     Sub Main(ByVal args() As String)
         Select Case args(0)
             Case "backlog"
+                If Not IO.File.Exists(args(1)) Then
+                    Console.WriteLine("Cannot read the backlog file: " & args(1))
+                    Environment.Exit(1)
+                End If
                 Dim plant = New clsPlant().rtnPlantById(1)
                 Dim lines = New clsAssemblyLine(plant).rtnAssemblyLines(True)
                 Dim bo As New clsBackorders(plant.PlantLevel, lines(0))
-                Try
-                    IO.File.OpenText(args(1)).Close()
-                Catch ex As Exception
-                    Console.WriteLine("Cannot read the backlog file: " & ex.Message)
-                    Environment.Exit(1)
-                End Try
                 ' An order line already in CT is updated in place (its ids from LoadSection), not added
                 ' again; a new line of an order seen before in the file joins that order.
                 Dim orderIds As New Dictionary(Of String, Integer)
