@@ -93,7 +93,7 @@ AS
             AND (ActualFinish IS NULL OR ActualFinish > ScheduledFinish)))
     ORDER BY ScheduledStart, Q2C;
 GO
--- Run rate: units finished in the window per unit scheduled to finish in it; on time: finished by their scheduled finish.
+-- Run rate: units finished in the window per unit scheduled to finish in it; on time: finished by their scheduled finish (0 when no unit matches).
 -- The latest thresholds saved for the line and gate colour the bands (0 when none is saved).
 CREATE PROCEDURE dbo.sp_SelectMeasureScheduleExec
     @pAssemblyLineAbbrv varchar(20), @pMfgGate varchar(50), @pSchedBeginDate datetime, @pSchedEndDate datetime
@@ -102,9 +102,9 @@ AS
            CASE WHEN s.Completed = 0 THEN 0 ELSE s.OnTime * 100 / s.Completed END AS PctSchKPI,
            ISNULL(c.RunRateRed, 0) AS PctRunRed, ISNULL(c.RunRateYellow, 0) AS PctRunYellow,
            ISNULL(c.RunRateRed, 0) AS PctSchRed, ISNULL(c.RunRateYellow, 0) AS PctSchYellow
-    FROM (SELECT SUM(CASE WHEN ScheduledFinish >= @pSchedBeginDate AND ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Scheduled,
-                 SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END) AS Completed,
-                 SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND ActualFinish <= ScheduledFinish THEN 1 ELSE 0 END) AS OnTime
+    FROM (SELECT ISNULL(SUM(CASE WHEN ScheduledFinish >= @pSchedBeginDate AND ScheduledFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END), 0) AS Scheduled,
+                 ISNULL(SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) THEN 1 ELSE 0 END), 0) AS Completed,
+                 ISNULL(SUM(CASE WHEN ActualFinish >= @pSchedBeginDate AND ActualFinish < DATEADD(day, 1, @pSchedEndDate) AND ActualFinish <= ScheduledFinish THEN 1 ELSE 0 END), 0) AS OnTime
           FROM dbo.MSESchedule
           WHERE AssemblyLineAbbrv = @pAssemblyLineAbbrv AND (@pMfgGate = 'ALL' OR MfgGate = @pMfgGate)) s
          LEFT JOIN dbo.MSEConfiguration c

@@ -177,7 +177,7 @@ Public Class FabSchedule
         End If
         If MetalType = 2 Then
             Dim record As New List(Of T2_FDL.FAB_Schedule.CuHeaderRecord)
-            record = FAB.SelectCuHeaderRecords(RelUnRel, MetalType, Line, Q2C, FabStatusDue, FabStartFromDt, FabStartToDt)
+            record = FAB.SelectCuHeaderRecordsExcel(RelUnRel, MetalType, Line, Q2C, FabStatusDue, FabStartFromDt, FabStartToDt)
             If record.Count > 0 Then
                 Using sw As New StringWriter()
                     Using htw As New HtmlTextWriter(sw)
@@ -322,7 +322,7 @@ Public Class FabSchedule
         End If
         If MetalType = 2 Then
             Dim record As New List(Of T2_FDL.FAB_Schedule.CuHeaderRecord)
-            record = FAB.SelectCuHeaderRecords(RelUnRel, MetalType, Line, Q2C, FabStatusDue, FabStartFromDt, FabStartToDt)
+            record = FAB.SelectCuHeaderRecordsExcel(RelUnRel, MetalType, Line, Q2C, FabStatusDue, FabStartFromDt, FabStartToDt)
             If record.Count > 0 Then
                 Response.Clear()
                 Response.Charset = ""

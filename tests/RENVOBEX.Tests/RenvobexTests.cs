@@ -105,6 +105,12 @@ namespace RENVOBEX.Tests
                 "PerformanceEndDt", D(0), "__EVENTTARGET", "Button1");
             Assert.Equal("100 0 0", Gauge(web.Html, "chart_Rundiv"));
             Assert.Equal("100 0 0", Gauge(web.Html, "chart_Schedulediv"));
+
+            // A gate with no units shows 0 on both gauges, not the previous figures.
+            web.Post("PerformanceSummaryAssemblyLine", "SWBD", "PerformanceSummaryMfgGate", "Paint", "PerformanceBeginDt", D(-30),
+                "PerformanceEndDt", D(0), "__EVENTTARGET", "Button1");
+            Assert.Equal("0 0 0", Gauge(web.Html, "chart_Rundiv"));
+            Assert.Equal("0 0 0", Gauge(web.Html, "chart_Schedulediv"));
         }
 
         [Fact]

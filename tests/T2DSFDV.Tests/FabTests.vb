@@ -76,7 +76,7 @@ Public Class FabTests
             Dim xls = New Web().Get("FabSchedule.aspx")
             xls.Post("rdbMetalList", metal.ToString(), "ImgExcel.x", "1", "ImgExcel.y", "1")
             Assert.Equal("application/vnd.ms-excel", xls.ContentType)
-            Assert.Contains(">" & If(metal = 2, "Q2C-16-001", "K-" & parts(metal)) & "<", xls.Html)
+            Assert.Contains(">K-" & parts(metal) & "<", xls.Html)
         Next
 
         web.Post("ImgSendMail.x", "1", "ImgSendMail.y", "1")
