@@ -325,6 +325,7 @@ namespace LORLALIN
                         // -- compare from/to -- requires being to the left of what
                         // is to be checked -- very important to remember this going
                         // forward with any format change in the data
+                        AddSections(ldSections, Math.Max(ldFromSectNo, ldToSectNo), ldTermPerHr);
                         IncrementWireCounts(ldSections, ldFromSectNo, ldFromBay, ldFromDevice, ldToSectNo, ldToBay, ldToDevice);
                     }else{
                         Console.WriteLine(ldInput);
@@ -396,7 +397,7 @@ namespace LORLALIN
                     }
                     else {
                 // compare only from/to sections to see if they are the same -- if not increment for direction
-                        if (OnPan(ldFromDevice) && ldFromSectNo <= ldToSectNo ) {
+                        if (OnPan(ldFromDevice) && (ldFromSectNo <= ldToSectNo || !OnPan(ldToDevice))) {
                             ldSections[ldFromSectNo - 1].IncrementPanelTerminations(1);
                             ldSections[ldToSectNo - 1].IncrementStructureTerminations(1);
                         }
@@ -473,7 +474,7 @@ namespace LORLALIN
 	                    strExeFile = @"C:\Program Files\EIS Automation\Document Management\ODMAutomationAccess\ODMAutomationAccess.exe";
                     }
                 }
-	          ShellAndWait(strExeFile, strFilename);
+	          if (strExeFile != string.Empty) ShellAndWait(strExeFile, strFilename);
             
         }
 
