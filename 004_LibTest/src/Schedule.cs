@@ -47,6 +47,7 @@ namespace LibTest
             }
             catch (Exception)
             {
+                throw;
             }
             finally
             {
