@@ -18,7 +18,7 @@ namespace MRA
         {
             lblDate.Text = DateTime.Now.ToShortDateString();
             lblDate.ForeColor = System.Drawing.Color.Red;
-            NCR_Number = CheckNumeric(Request.QueryString["NCR_Number"].ToString().Trim(), 0);
+            NCR_Number = CheckNumeric((Request.QueryString["NCR_Number"] ?? "").Trim(), 0);
             if (!Page.IsPostBack)
             {
                 if (NCR_Number > 0)
@@ -28,7 +28,7 @@ namespace MRA
             }
 
             //Getting Some Components
-            if (int.Parse(txtQuantity.Text.ToString().Trim()) > 0)
+            if (CheckNumeric(txtQuantity.Text.ToString().Trim(), 0) > 0)
             {
                 int Count = int.Parse(txtQuantity.Text.ToString().Trim());
                 Table Table1 = new Table();
