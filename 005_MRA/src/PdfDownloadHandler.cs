@@ -22,7 +22,11 @@ namespace MRA
                     con.Open();
                     using (SqlDataReader sdr = cmd.ExecuteReader())
                     {
-                        sdr.Read();
+                        if (!sdr.Read() || sdr["Attachment"] == DBNull.Value)
+                        {
+                            context.Response.StatusCode = 404;
+                            return;
+                        }
                         bytes = (byte[])sdr["Attachment"];
                         contentType = sdr["Attachment_Content_Type"].ToString();
                         fileName = sdr["Attachment_Name"].ToString();
