@@ -47,7 +47,7 @@ namespace MRA
                     txtSubject.Text = "SCRAP as of " + DateTime.Now.ToShortDateString();
                 }
 
-                lblFileName.Text = Request.QueryString["filename"].ToString();
+                lblFileName.Text = HttpUtility.HtmlEncode(Request.QueryString["filename"].ToString());
                 lblFileName.ForeColor = System.Drawing.Color.Blue;
             }
         }
@@ -108,6 +108,14 @@ namespace MRA
                 catch (Exception ex)
                 {
                     string errormsg = ex.Message;
+                    lblMessage.Text = "Email could not be sent.";
+                    imgInfo.ImageUrl = "~/Images/warning-red.png";
+                    ModalPopupAlertMsg.Show();
+                }
+                finally
+                {
+                    mailMessage.Dispose();
+                    smtpClient.Dispose();
                 }
             }
             else

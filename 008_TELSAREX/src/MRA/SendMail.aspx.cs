@@ -71,8 +71,8 @@ namespace MRA
                 SmtpServer.Credentials = new System.Net.NetworkCredential("test@gmail.com", "password");
                 SmtpServer.EnableSsl = true;
 
-                // Only the send is inside the try block. A failure leaves the page without a
-                // success popup.
+                // Only the send is inside the try block. A failure shows an error popup instead
+                // of the success popup.
                 try
                 {
                     SmtpServer.Send(mail);
