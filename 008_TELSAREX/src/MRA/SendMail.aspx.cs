@@ -83,6 +83,15 @@ namespace MRA
                 catch (Exception Ex)
                 {
                     string ErrMsg = Ex.Message;
+                    System.Diagnostics.Trace.TraceError(ErrMsg);
+                    lblMessage.Text = "Email could not be sent.";
+                    imgInfo.ImageUrl = "~/Images/warning-red.png";
+                    ModalPopupAlertMsg.Show();
+                }
+                finally
+                {
+                    mail.Dispose();
+                    SmtpServer.Dispose();
                 }
             }
             else
