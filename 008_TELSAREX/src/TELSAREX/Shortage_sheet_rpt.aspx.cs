@@ -214,7 +214,7 @@ namespace TELSAREX
 
 
                                 // Convert.ToInt32 throws if OrdSectsNum is not numeric, and the
-                                // catch below then swallows it, so nothing is sent to the browser.
+                                // catch below then shows an error popup instead of the file.
                                 flag1 = Convert.ToInt32(ListRecord.OrdSectsNum);
                                 // Starts a new page when the section number changes from the one
                                 // in the previous record. The check on flag being zero skips the
@@ -385,15 +385,22 @@ namespace TELSAREX
                             // The PDF is written into the current response as an attachment. If
                             // this page runs inside an UpdatePanel, the button needs a full
                             // postback for the download to reach the browser.
+                            Response.Clear();
                             Response.ContentType = "application/pdf";
                             Response.AddHeader("Content-Disposition", string.Format("attachment;filename=" + filenm));
                             Response.BinaryWrite(stream.ToArray());
+                            Response.Flush();
+                            Response.SuppressContent = true;
+                            HttpContext.Current.ApplicationInstance.CompleteRequest();
 
 
                         }
                         catch (Exception ex)
                         {
                             var str = ex.Message;
+                            lblMessage.Text = "Unable to create the report.";
+                            imgInfo.ImageUrl = "~/Images/warning-red.png";
+                            ModalPopupAlertMsg.Show();
                         }
                         finally
                         {
@@ -514,11 +521,11 @@ namespace TELSAREX
                         flag1 = Convert.ToInt32(ListRecord.OrdSectsNum);
                         if (flag != 0 && flag != flag1)
                         {
-                            // Unlike btnSubmit_Click, this path never deletes rows, so each
-                            // section change writes the whole table again, including the earlier
-                            // sections. The page count therefore grows with the number of
-                            // sections, not only the number of rows.
+                            // As in btnSubmit_Click, the rows written so far are removed after
+                            // each section change, so the page count matches the download.
                             document.Add(table);
+                            table.DeleteBodyRows();
+                            table.DeleteRow(3);
                             
                             document.NewPage();
 
