@@ -291,11 +291,15 @@ namespace TELSAREX
                     // The document must be closed before the stream is read. Closing it writes the
                     // rest of the PDF into the memory stream.
                     doc.Close();
+                    Response.Clear();
                     Response.ContentType = "application/pdf";
                     // An attachment disposition makes the browser download the file under the
                     // dated name instead of showing it inline.
                     Response.AddHeader("Content-Disposition", string.Format("attachment;filename=" + FileName));
                     Response.BinaryWrite(memoryStream.ToArray());
+                    Response.Flush();
+                    Response.SuppressContent = true;
+                    HttpContext.Current.ApplicationInstance.CompleteRequest();
 
                 }
                 catch (Exception exc)
