@@ -138,10 +138,11 @@ namespace TELSAREX
             string tempFileName = startupPath + DateTime.Now.ToString("ddMMyyHHmmss");
             string tempImageFileName = tempFileName + ".pdf";
 
+            FileStream fileStream = null;
             try
             {
                 PdfReader pdfReader = new PdfReader(pdfByteContent);
-                FileStream fileStream = new FileStream(tempImageFileName, FileMode.Create, FileAccess.Write, FileShare.None);
+                fileStream = new FileStream(tempImageFileName, FileMode.Create, FileAccess.Write, FileShare.None);
                 PdfStamper pdfStamper = new PdfStamper(pdfReader, fileStream);
 
                 // Get the number of pages in the original document
@@ -165,20 +166,28 @@ namespace TELSAREX
                     pdfPageContents.ShowText(pageNumberText);
                     pdfPageContents.EndText();
                 }
+                pdfStamper.Close();
+                fileStream.Close();
                 // Send the file to the browser
 
                 Response.Clear();
                 Response.AddHeader("content-disposition", "attachment;filename=Export.pdf");
                 Response.ContentType = "application/pdf";
-                // This sends the unstamped bytes from CreatePDF2; the page numbers go only to the
-                // file on the server, and the stamper and file stream are not closed before
-                // Response.End.
-                Response.BinaryWrite(pdfByteContent.ToArray());
+                // This sends the stamped file written on the server; the stamper and file stream
+                // are closed before Response.End.
+                Response.BinaryWrite(File.ReadAllBytes(tempImageFileName));
                 Response.End();
             }
             catch (Exception ex)
             {
                 string str = ex.Message;
+            }
+            finally
+            {
+                if (fileStream != null)
+                {
+                    fileStream.Close();
+                }
             }
         }
 
