@@ -90,6 +90,7 @@ namespace TELSAREX_LIB
                 {
                     int l = j - i;
                     _lmT2ServerName = connString.Substring(i, l);
+                    BuildConnectionString();
                 }
             }
 
@@ -123,16 +124,17 @@ namespace TELSAREX_LIB
 
                 int p1 = connStr.ToUpper().IndexOf("DATA SOURCE=");
                 // For an EntityClient string, this keeps only the span from "Data Source=" up to
-                // ";Application Name". If that marker is missing or comes first, ll is 0 and the
-                // string becomes empty.
+                // ";Application Name". If either is missing or the marker comes first, ll is 0 and
+                // the string is kept whole.
                 int p2 = connStr.ToUpper().IndexOf(";APPLICATION NAME");
                 int ll = 0;
-                if (p2 > p1)
+                if (p1 >= 0 && p2 > p1)
                 {
                     ll = p2 - p1;
                 }
 
-                connStr = connStr.Substring(p1, ll);
+                if (ll > 0)
+                    connStr = connStr.Substring(p1, ll);
             }
             // A plain text replace, so every occurrence of the server name in the string is
             // changed, not only the one after the data source keyword.

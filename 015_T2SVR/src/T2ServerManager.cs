@@ -92,6 +92,7 @@ namespace T2_SVR
 						{
 							intStrLen = intStrLastpos - intStrpos;
 							_lmT2ServerName = strTemp.Substring(intStrpos, intStrLen);
+							BuildConnectionString();
 						}
 					}
 
@@ -109,6 +110,7 @@ namespace T2_SVR
 					{
 						intStrLen = intStrLastpos - intStrpos;
 						_lmT2ServerName = strTemp.Substring(intStrpos, intStrLen);
+						BuildConnectionString();
 					}
 				}
 
@@ -122,8 +124,8 @@ namespace T2_SVR
 			string strConnectionstring = ConfigurationManager.ConnectionStrings[_dbConnectionName].ConnectionString;
 
 			// For EntityClient strings only the span from DATA SOURCE= up to ;APP= is kept; if
-			// ;APP= does not come after DATA SOURCE= the length stays 0 and an empty string
-			// results.
+			// either is missing or ;APP= comes first the length stays 0 and the string is kept
+			// whole.
 			if (strProviderName.Contains("EntityClient"))
 			{
 				// For now we are going to assume it is at the beginning minus the preceding metadata.
@@ -131,12 +133,13 @@ namespace T2_SVR
 				int intModelMetaPos = strConnectionstring.ToUpper().IndexOf(";APP=");
 				int intModelConnectionLength = 0;
 
-				if (intModelMetaPos > intModelPos)
+				if (intModelPos >= 0 && intModelMetaPos > intModelPos)
 				{
 					intModelConnectionLength = intModelMetaPos - intModelPos;
 				}
 
-				strConnectionstring = strConnectionstring.Substring(intModelPos, intModelConnectionLength);
+				if (intModelConnectionLength > 0)
+					strConnectionstring = strConnectionstring.Substring(intModelPos, intModelConnectionLength);
 			}
 
 			// The whole string is upper-cased before the name is swapped, so the server name must
