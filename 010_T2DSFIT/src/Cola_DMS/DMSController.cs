@@ -427,9 +427,9 @@ namespace Cola_DMS
                 File.CreateText(@"C:\Users\dmsuser\DMS_Log.txt").Close();
             }
 
-            // Opening without an append flag overwrites the file, so the log holds only the latest
-            // line.
-            StreamWriter sw = new StreamWriter(@"C:\Users\dmsuser\DMS_Log.txt");
+            // Opening with the append flag adds each line to the end of the file, so earlier lines
+            // are kept.
+            StreamWriter sw = new StreamWriter(@"C:\Users\dmsuser\DMS_Log.txt", true);
 
             sw.WriteLine(ProgramTimeError);
 
