@@ -166,11 +166,16 @@ namespace COLA_DMS
         {
             StatusLog.Rows[6]["Status"] = "Started";
             StatusLog.Rows[6]["Date"] = DateTime.Now;
-            db.CreateMPACScheduleTXT();
-            
-            // Unlike the other workers this has no try/catch, so an exception reaches Completed
-            // with e.Result unset and reading it there throws.
-            e.Result = ed.RunMPACScheduleUpdate();
+            // As in the other workers, any exception is reported only as "Failed" in the grid.
+            try
+            {
+                db.CreateMPACScheduleTXT();
+                e.Result = ed.RunMPACScheduleUpdate();
+            }
+            catch
+            {
+                e.Result = "Failed";
+            }
 
         }
         private void FDU_BW_Completed(object sender, RunWorkerCompletedEventArgs e)
