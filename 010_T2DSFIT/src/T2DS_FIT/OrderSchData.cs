@@ -57,7 +57,7 @@ namespace T2DS_FIT
 
     /// <summary>
     /// Loads holidays from 90 days back onward; keyed by date, so two holidays on the same date
-    /// make Add throw.
+    /// share one entry.
     /// </summary>
     private void LoadDictHolidays()
     {
@@ -81,7 +81,7 @@ namespace T2DS_FIT
           if (hq.Count() > 0)
           {
             foreach (scHolidays ht in hq)
-              _dtHoliday.Add(ht.HolidayDate, ht);
+              _dtHoliday[ht.HolidayDate] = ht;
           }
         }
       }
