@@ -286,7 +286,8 @@ WHERE (CASE WHEN hd.Unreleased > 0 THEN 1 ELSE 0 END) = @pReleaseStatus
 ORDER BY hd.FabStartDt, hd.Q2C
 GO
 
--- The same headers, one row for each of their fab orders.
+-- The same headers, one row for each of their fab orders with that order's sheet-metal or copper pieces; the reader
+-- folds the rows of one Q2C into one record and adds up the pieces.
 CREATE PROCEDURE sp_SelectCommonHeaderRecordsExcel
     @pReleaseStatus INT, @pMetalType INT, @pAssyLine VARCHAR(50) = NULL, @pQ2C VARCHAR(50) = NULL, @pFABStDue INT,
     @pFabDtRng1 VARCHAR(30) = NULL, @pFabDtRng2 VARCHAR(30) = NULL
@@ -294,8 +295,8 @@ AS
 SELECT hd.Line, hd.Q2C, hd.JobName AS JOBName, CONVERT(VARCHAR(10), hd.FABHdrShipSpltDueDt, 101) AS TargetShip,
        CONVERT(VARCHAR(10), hd.FabStartDt, 101) AS FabStart, CONVERT(VARCHAR(10), hd.FabDueDt, 101) AS FabDue, hd.AddOn,
        CONVERT(VARCHAR(10), hd.FABHdrSubmitOrdDt, 101) AS ScheduleSubmitted, hd.SER,
-       (SELECT ISNULL(SUM(o.kb_ord_qty), 0) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 1) AS SMPieces,
-       (SELECT ISNULL(SUM(o.kb_ord_qty), 0) FROM FabOpenOrder o JOIN ProdWCXref x ON x.ProdWorkCtr = o.fb_workctr WHERE o.FABHdrId = hd.FABHdrId AND x.ProgGrpL1Value = 2) AS CuPieces,
+       CASE WHEN x2.ProgGrpL1Value = 1 THEN ol2.kb_ord_qty ELSE 0 END AS SMPieces,
+       CASE WHEN x2.ProgGrpL1Value = 2 THEN ol2.kb_ord_qty ELSE 0 END AS CuPieces,
        (SELECT TOP 1 c.FABHdrCmt FROM FABHdrComment c WHERE c.FABHdrId = hd.FABHdrId ORDER BY c.FABHdrCmtId DESC) AS Note,
        ol2.kb_ord_nbr AS OrderNo, ol2.kb_mfg_part_nbr AS PartNo, ol2.kb_ord_qty AS PartQty,
        DATEDIFF(DAY, hd.FabStartDt, hd.FabDueDt) AS LeadTimeDays, ol2.fb_nest_id AS NestID, ol2.nest_notes AS NestNote,

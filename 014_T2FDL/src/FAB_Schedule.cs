@@ -374,7 +374,7 @@ namespace T2_FDL
                 int rec = 0;
                 // Holds the Q2C value that decides whether the current row starts a new record or
                 // is merged into the previous one.
-                string prevQ2c = "";
+                string prevQ2c = null;
                 while (reader.Read())
                 {
                     CommonHeaderRecord rents = new CommonHeaderRecord();
@@ -413,11 +413,12 @@ namespace T2_FDL
                     try { rents.FABHdrId = int.Parse(reader["FABHdrId"].ToString()); } catch (System.FormatException fe) { System.Console.WriteLine(fe.Message); }
                     try { rents.OrderLineId = int.Parse(reader["OrderLineId"].ToString()); } catch (System.FormatException fe) { System.Console.WriteLine(fe.Message); }
                     // A row whose Q2C equals prevQ2c is not added as a new record; its CuPieces
-                    // and SMPieces are folded into the record added last. prevQ2c starts as the
-                    // empty string and is not reassigned inside this loop.
+                    // and SMPieces are folded into the record added last. prevQ2c starts as null
+                    // and is set to the Q2C of each record that is appended.
                     if (prevQ2c != rents.Q2C)
                     {
                         myCommonHeaderRecordItems.Add(rents);
+                        prevQ2c = rents.Q2C;
                         // rec only advances when a record is appended, so RecordNo stays equal to
                         // the record's index in the returned list even when rows are folded
                         // together.
