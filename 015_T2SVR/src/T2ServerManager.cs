@@ -142,10 +142,10 @@ namespace T2_SVR
 					strConnectionstring = strConnectionstring.Substring(intModelPos, intModelConnectionLength);
 			}
 
-			// The whole string is upper-cased before the name is swapped, so the server name must
-			// match in upper case for the replacement to take effect, and the returned connection
+			// The whole string is upper-cased before the name is swapped, so the server name is
+			// upper-cased too for the match, and the returned connection
 			// string is upper case apart from the password.
-			string strConnect = strConnectionstring.ToUpper().Replace(_lmT2ServerName, _lmT2ServerIPV4Addr);
+			string strConnect = strConnectionstring.ToUpper().Replace(_lmT2ServerName.ToUpper(), _lmT2ServerIPV4Addr);
 			// Finds the ';' that ends the USER ID entry; if USER ID is absent the search starts at
 			// index -1 and an exception results.
 			int intStrpos = strConnect.ToUpper().IndexOf(";", strConnect.ToUpper().IndexOf("USER ID="));
@@ -256,9 +256,9 @@ namespace T2_SVR
 		{
 			set
 			{
-				// Takes effect only on the next BuildConnectionString call, which happens after a
-				// successful ping; the string already built keeps the old password.
+				// The connection string is rebuilt at once so it carries the new password.
 				this._lmPassword = ";Password=" + value;
+				BuildConnectionString();
 			}
 		}
 		/// <summary>
