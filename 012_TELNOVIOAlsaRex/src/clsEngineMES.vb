@@ -55,8 +55,8 @@ Partial Public Class clsEngineMES
             If Not qryHoliday Is Nothing Then
                 If qryHoliday.Count > 0 Then
                     For Each lcRec In qryHoliday
-                        ' Keyed by date, so two holidays on the same date make Add throw.
-                        _dtHoliday.Add(lcRec.HolidayDate, lcRec)
+                        ' Keyed by date, so two holidays on the same date share one entry.
+                        _dtHoliday(lcRec.HolidayDate) = lcRec
                     Next
                 End If
             End If
