@@ -20,7 +20,7 @@ Public Class SendMail
                 txtSubject.Text = "FAB Schedule as of " & DateTime.Now.ToShortDateString()
             End If
 
-            lblFileName.Text = Request.QueryString("filename").ToString()
+            lblFileName.Text = HttpUtility.HtmlEncode(Request.QueryString("filename").ToString())
             lblFileName.ForeColor = Color.Blue
         End If
     End Sub
@@ -56,6 +56,10 @@ Public Class SendMail
                 '' javascript alert ''
                 ScriptManager.RegisterStartupScript(Me, Me.GetType(), "alertMessage", "alert('Email Sent Successfully.');window.close();", True)
             Catch ex As Exception
+                ScriptManager.RegisterStartupScript(Me, Me.GetType(), "alertMessage", "alert('Email could not be sent.');", True)
+            Finally
+                msg.Dispose()
+                smtp.Dispose()
             End Try
         Else
             ScriptManager.RegisterStartupScript(Me, Me.GetType(), "alertMessage", "alert('Invalid Data.');", True)
