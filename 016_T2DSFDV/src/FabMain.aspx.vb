@@ -812,10 +812,12 @@ Partial Public Class FabMain
         myDocument.Add(imagetable)
         myDocument.Close()
         fileName = ReturnFileName()
+        Response.Clear()
         Response.ContentType = "application/pdf"
         ' The attachment disposition makes the browser download the PDF under the generated name.
         Response.AddHeader("Content-Disposition", String.Format("attachment;filename=" & fileName))
         Response.BinaryWrite(pdfStream.ToArray())
+        Response.End()
     End Sub
 
     Private Function ReturnFileName() As String
