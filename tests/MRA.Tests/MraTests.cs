@@ -55,6 +55,7 @@ namespace MRA.Tests
             web.Post("ImgBack.x", "1", "ImgBack.y", "1");
             Assert.Equal("/NCR.aspx?NCR_Number=" + ncr, web.Response.RequestMessage.RequestUri.PathAndQuery);
             Assert.Equal("T-CNI", web.Field("txtPartNo"));
+            Assert.Equal(200, (int)web.Get("CNIAssignment.aspx").Response.StatusCode);     // opened with no NCR number
         }
 
         [Fact]
@@ -130,6 +131,8 @@ namespace MRA.Tests
             Assert.Equal("application/pdf", web.Response.Content.Headers.ContentType.MediaType);
             Assert.Equal("attachment; filename=drawing.pdf", web.Response.Content.Headers.ContentDisposition.ToString());
             Assert.Equal("%PDF-1.4 test", web.Html);
+            // an NCR with no attachment is not found, not a server error
+            Assert.Equal(404, (int)web.Get("PdfDownloadHandler.ashx?Id=" + NewNcr("T-ATT", 1)).Response.StatusCode);
         }
 
         [Fact]

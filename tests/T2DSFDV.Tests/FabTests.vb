@@ -32,6 +32,7 @@ Public Class FabTests
         Dim web = New Web().Get("FabMain.aspx?AssemblyLine=FAB")
         web.Post("imgPdf.x", "3", "imgPdf.y", "3")
         Assert.Equal("application/pdf", web.ContentType)
+        Assert.EndsWith("%%EOF", Text.Encoding.ASCII.GetString(web.Body).TrimEnd()) ' nothing of the page after it
         Dim pdf = PdfText(web.Body)
         Assert.Contains("/Rotate 90", pdf)
         Assert.Contains("(FAB DASHBOARD)", pdf)
@@ -77,6 +78,10 @@ Public Class FabTests
             xls.Post("rdbMetalList", metal.ToString(), "ImgExcel.x", "1", "ImgExcel.y", "1")
             Assert.Equal("application/vnd.ms-excel", xls.ContentType)
             Assert.Contains(">K-" & parts(metal) & "<", xls.Html)
+            If metal = 0 Then ' the sheet-metal and copper order rows of one Q2C make one row with both piece totals
+                Assert.Single(Regex.Matches(xls.Html, ">Q2C-16-001<").Cast(Of Match)())
+                Assert.Contains("<td>SER-1</td><td>10</td><td>4</td>", xls.Html)
+            End If
         Next
 
         web.Post("ImgSendMail.x", "1", "ImgSendMail.y", "1")

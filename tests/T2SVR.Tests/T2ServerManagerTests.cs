@@ -32,6 +32,8 @@ namespace T2SVR.Tests
                 cn.Open();
                 Assert.Equal("SE0085FAB", cn.Database);
             }
+            mgr.SetPassword = "test";
+            Assert.EndsWith(";Password=test", mgr.dBConnectionString);
         }
 
         [Fact]

@@ -188,6 +188,15 @@ namespace TELSAREX.Tests
         }
 
         [Fact]
+        public void A_shortage_saved_with_quantity_zero_still_lists()
+        {
+            var web = new WebForm(false).Get("TELSAREX.aspx");
+            web.Post(Entry("P-9", "0"));
+            Assert.Matches(@"Shortage \d+ saved\.", web.Html);
+            Assert.Contains("P-9", new WebForm(false).Get("TELSAREX.aspx").Table("grdShortage"));
+        }
+
+        [Fact]
         public void Data_entry_refuses_an_empty_required_field()
         {
             var web = new WebForm(false).Get("TELSAREX.aspx");
@@ -237,6 +246,7 @@ namespace TELSAREX.Tests
             web.Post("Button2", "PDF");
             Assert.Equal("application/pdf", web.ContentType);
             Assert.True(web.Pdf().NumberOfPages > 1);
+            Assert.Contains("(Page 1 of ", PageText(web.Pdf(), 1));
         }
     }
 }

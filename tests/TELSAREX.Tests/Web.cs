@@ -22,13 +22,13 @@ partial class WebForm
         return i < 0 ? "" : html.Substring(i, html.IndexOf("</table>", i) - i);
     }
 
-    /// <summary>The PDF at the head of the body (the page's own markup may follow it).</summary>
+    /// <summary>The PDF that is the whole body (none of the page's own markup follows it).</summary>
     public iTextSharp.text.pdf.PdfReader Pdf()
     {
         string text = Encoding.GetEncoding(28591).GetString(Body);
         Assert.StartsWith("%PDF", text);
-        int end = text.LastIndexOf("%%EOF") + 5;
-        return new iTextSharp.text.pdf.PdfReader(Body.Take(end).ToArray());
+        Assert.EndsWith("%%EOF", text.TrimEnd());
+        return new iTextSharp.text.pdf.PdfReader(Body);
     }
 
     public static string PageText(iTextSharp.text.pdf.PdfReader pdf, int page) => Encoding.GetEncoding(28591).GetString(pdf.GetPageContent(page));
