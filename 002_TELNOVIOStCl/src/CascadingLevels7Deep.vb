@@ -72,13 +72,13 @@ Public Class CascadingLevels7Deep ' Community cascading levels class. -- 07.15 C
         ' Unlike the other entries, this one also clears the top bit, so setting level 0
         ' replaces the whole top byte.
         _MaskValues(0) = 72057594037927935 '&H 00FF_FFFF_FFFF_FFFF
-        _MaskValues(1) = 9151595917793558527 ' &H 7F00_FFFF_FFFF_FFFF
-        _MaskValues(2) = 9223091661389692927 ' &H 7FFF_00FF_FFFF_FFFF
-        _MaskValues(3) = 9223370941638115327 ' &H 7FFF_FF00_FFFF_FFFF
-        _MaskValues(4) = 9223372032576585727 ' &H 7FFF_FFFF_00FF_FFFF
-        _MaskValues(5) = 9223372036838064127 ' &H 7FFF_FFFF_FF00_FFFF
-        _MaskValues(6) = 9223372036854710527 ' 7FFF_FFFF_FFFF_00FF
-        _MaskValues(7) = 9223372036854775552 ' 7FFF_FFFF_FFFF_FF00
+        _MaskValues(1) = &HFF00FFFFFFFFFFFF& ' &H FF00_FFFF_FFFF_FFFF
+        _MaskValues(2) = &HFFFF00FFFFFFFFFF& ' &H FFFF_00FF_FFFF_FFFF
+        _MaskValues(3) = &HFFFFFF00FFFFFFFF& ' &H FFFF_FF00_FFFF_FFFF
+        _MaskValues(4) = &HFFFFFFFF00FFFFFF& ' &H FFFF_FFFF_00FF_FFFF
+        _MaskValues(5) = &HFFFFFFFFFF00FFFF& ' &H FFFF_FFFF_FF00_FFFF
+        _MaskValues(6) = &HFFFFFFFFFFFF00FF& ' FFFF_FFFF_FFFF_00FF
+        _MaskValues(7) = &HFFFFFFFFFFFFFF00& ' FFFF_FFFF_FFFF_FF00
 
         _MaskLevelsValues(0) = 0
         _MaskLevelsValues(1) = 9151314442816847872 ' &H 7F00_0000_0000_0000
