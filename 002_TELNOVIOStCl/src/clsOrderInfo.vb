@@ -231,7 +231,7 @@ Public Class scOrdFASInfo
         Set(value As Object)
             If SectNum > 0 And SectNum <= 32 Then
                 Dim SectBit As Integer = SectNum - 1
-                _OrdBldReqSect = CInt(_OrdBldReqSect Or 2 ^ SectBit)
+                _OrdBldReqSect = CInt(_OrdBldReqSect Or (1 << SectBit))
             End If
 
         End Set
