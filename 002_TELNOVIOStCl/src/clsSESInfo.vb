@@ -15,9 +15,8 @@ Public Class clsSESInfo
   ''' <remarks></remarks>
   ReadOnly Property Revision() As String
     Get
-      ' The last two parts split the Revision number into its high and low 16 bits, so Build is
-      ' never shown. For example, Revision 65538 ends the text with ".1.2".
-      Return "Version; " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.MajorRevision & "." & My.Application.Info.Version.MinorRevision
+      ' The four parts are Major, Minor, Build and Revision, as set in AssemblyInfo.vb.
+      Return "Version; " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build & "." & My.Application.Info.Version.Revision
     End Get
   End Property
 
