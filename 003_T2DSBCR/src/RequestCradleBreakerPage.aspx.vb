@@ -79,7 +79,7 @@ Partial Public Class RequestCradleBreakerPage
                 FasDueDateBox.Text = wkDt
             End If
         End If
-        ' Interval is in milliseconds, so the result text is cleared one second after Start.
+        ' Interval is in milliseconds, so the result text is cleared one second after a request.
         lcTimer.Interval = 1000
 
     End Sub
@@ -138,9 +138,12 @@ Partial Public Class RequestCradleBreakerPage
         Dim wkDueDt As Date
         Dim Q2CNumber As String = uXtbQ2CNumber.Text.Trim()
 
-        ' CDate parses with the current culture, the same culture that wrote the default or
+        ' Date.TryParse parses with the current culture, the same culture that wrote the default or
         ' calendar date into the box.
-        wkDueDt = CDate(FasDueDateBox.Text)
+        If Not Date.TryParse(FasDueDateBox.Text, wkDueDt) Then
+            uXtbReqResult.Text = "Enter a valid due date"
+            Exit Sub
+        End If
         If uXtbReqSection.Text.Length = 0 Then
             uXtbReqResult.Text = "Enter a Section #, use * to request breakers for all sections"
             Exit Sub
@@ -150,9 +153,11 @@ Partial Public Class RequestCradleBreakerPage
                 ' The prompt says * requests all sections, so * is sent as section 0.
                 wkSectionNbr = 0
             Else
-                ' The text is converted implicitly to Integer, so a non-numeric section cannot be
-                ' turned into a number here.
-                wkSectionNbr = uXtbReqSection.Text
+                ' The text is parsed as an Integer, and a non-numeric section is reported to the user.
+                If Not Integer.TryParse(uXtbReqSection.Text, wkSectionNbr) Then
+                    uXtbReqResult.Text = "Enter a Section #, use * to request breakers for all sections"
+                    Exit Sub
+                End If
             End If
             'Validate the line item allowing for Durlon Q2C numbers or CB materialnumbers
 
@@ -186,8 +191,10 @@ Partial Public Class RequestCradleBreakerPage
                     uXdgvOrder.DataBind()
                     uXtbReqResult.Text = " Order was not found"
                 End If
-                lcTimer.Start()
+                uXtmrUpdate.Interval = CInt(lcTimer.Interval)
+                uXtmrUpdate.Enabled = True
             Else
+                uXtbReqResult.Text = "Order number is not valid"
             End If
         End If
 
@@ -248,6 +255,8 @@ Partial Public Class RequestCradleBreakerPage
 
 
     Private Sub uXtmrUpdate_Tick(sender As Object, e As EventArgs) Handles uXtmrUpdate.Tick
+        uXtbReqResult.Text = ""
+        uXtmrUpdate.Enabled = False
     End Sub
 
 End Class

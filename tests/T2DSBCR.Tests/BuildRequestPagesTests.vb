@@ -44,8 +44,8 @@ Public Class BuildRequestPagesTests
         Assert.Equal("2 Orders were updated", Request("12345678-001-00-01", "*", "uXbtReqBreaker").Trim())
         Assert.Contains("Orders were already scheduled", Request("123456780010001", "*", "uXbtReqBreaker"))
         Assert.Contains("Order was not found", Request("999999990010001", "1", "uXbtReqBreaker"))
-        ' A malformed number is refused before anything is asked: no result, nothing changed.
-        Assert.Equal("", Request("1234X678001000", "1", "uXbtCancelBkrReq").Trim())
+        ' A malformed number is refused before anything is asked, and nothing changes.
+        Assert.Equal("Order number is not valid", Request("1234X678001000", "1", "uXbtCancelBkrReq").Trim())
         Assert.Contains("1 Orders were updated", Request("123456780010001", "2", "uXbtCancelBkrReq"))
     End Sub
 
