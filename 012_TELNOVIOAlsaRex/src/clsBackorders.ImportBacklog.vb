@@ -161,6 +161,7 @@ Partial Public Class clsBackorders
 
         Dim ImportResults As ArrayList = New ArrayList
         Dim boolRecogHdr As Boolean
+        Try
 
         ' Peek returns -1 at the end of the stream, so the last line is still read without a
         ' trailing newline.
@@ -254,12 +255,12 @@ Partial Public Class clsBackorders
                         End Try
 
                     ' The amount carries four implied decimals: "00000125000" becomes 125000 /
-                    ' 10000 = 12.5. Zero and negative values are stored as 0. CDec parses with the
-                    ' current culture.
+                    ' 10000 = 12.5. Zero, negative and blank values are stored as 0. CDec parses
+                    ' with the current culture.
                     Case 11  'Item Net (Booking Amt)
                         Dim tmpDec As Decimal
 
-                        If CDec(strStr) > 0 Then
+                        If strStr.Trim <> "" AndAlso CDec(strStr) > 0 Then
                             tmpDec = CDec(strStr) / 10000
                         Else
                             tmpDec = 0
@@ -269,7 +270,7 @@ Partial Public Class clsBackorders
                     Case 12  'Item Spare Amount 1 (Net Sales)
                         Dim tmpDec As Decimal
 
-                        If CDec(strStr) > 0 Then
+                        If strStr.Trim <> "" AndAlso CDec(strStr) > 0 Then
                             tmpDec = CDec(strStr) / 10000
                         Else
                             tmpDec = 0
@@ -802,7 +803,9 @@ EndofLine:
                 End If
             End If
         Loop
-        backlogfile.Close()
+        Finally
+            backlogfile.Close()
+        End Try
         Return ImportResults
     End Function
 End Class
