@@ -24,8 +24,8 @@ Public Class clsDashBoard
             Return "Version; " & _
                     My.Application.Info.Version.Major & "." & _
                     My.Application.Info.Version.Minor & "." & _
-                    CStr(My.Application.Info.Version.MajorRevision) & "." & _
-                    CStr(My.Application.Info.Version.MinorRevision)
+                    CStr(My.Application.Info.Version.Build) & "." & _
+                    CStr(My.Application.Info.Version.Revision)
         End Get
     End Property
 
@@ -94,7 +94,7 @@ Public Class clsDashBoard
 
                     'Checking if the query returned anything.
                     '-----------------------------------------------
-                    If Q IsNot Nothing Then
+                    If Q.Any Then
                         'Set the Object to that found using this query
                         '-----------------------------------------------------
                         AssemLn = Q.First
