@@ -85,7 +85,7 @@ Partial Public Class clsEngineAlsaRex
                                                     Dim ptL As New T2DS_FIT.TPickLoc1
                                                     ptL.GroupNum = Location.plGroup
                                                     ptL.Location = Location.plLocation
-                                                    ptL.PartType.PartTypeId = Location.plPartTypeId
+                                                    ptL.PartTypeId = Location.plPartTypeId
                                                     ptL.SpNotes = Location.plSpecialNotes
                                                     ptL.TPickType = rType.First
                                                     ptL.AssyPart = qAssyPart.First
