@@ -5,7 +5,8 @@ Partial Public Class clsEngineAlsaRex
 
     ''' <summary>
     ''' Returns the sum of SaveChanges results across all entries, or 0 when the list is Nothing or
-    ''' empty. Entries whose assembly part or pick type is not found are skipped and add nothing.
+    ''' empty. Entries whose assembly part, pick type or part type is not found are skipped and add
+    ''' nothing.
     ''' </summary>
     Public Function LoadLocs(ByVal LocationList As List(Of TELNOVIO.StCl.scPickLoc)) As Integer
         Dim loaded As Integer
@@ -38,8 +39,8 @@ Partial Public Class clsEngineAlsaRex
                                         partTypeId = b.plPartTypeId
                                         Dim Cps = From q In DataProvider.PartTypes
                                                   Where q.PartTypeId = partTypeId Select q
-                                        If Not Tps Is Nothing Then
-                                            If Tps.Count > 0 Then
+                                        If Not Cps Is Nothing Then
+                                            If Cps.Count > 0 Then
                                                 loc = b.plLocation
                                                 pickTypeId = b.ptPickTypeId
                                                 ' An existing record is matched on assembly part and
@@ -83,6 +84,11 @@ Partial Public Class clsEngineAlsaRex
                                                     End If
                                                 Catch ex As Exception
                                                     Console.WriteLine("Load Failed for: " & loc)
+                                                    For Each ent In DataProvider.ChangeTracker.Entries().ToList()
+                                                        If ent.State <> System.Data.Entity.EntityState.Unchanged Then
+                                                            ent.State = System.Data.Entity.EntityState.Detached
+                                                        End If
+                                                    Next
                                                 End Try
 
                                             End If
