@@ -26,8 +26,8 @@ Partial Public Class clsEngineAlsaRex
                 myOSect = New OrdSection
                 iquOrdSection = From s In CTModel.OrdSections Where s.OrdSectsProdNum = ProductionOrder
                 If iquOrdSection IsNot Nothing Then
-                    ' Only a single match is used. With no match or several, the new object
-                    ' created above is kept.
+                    ' Only a single match is used. With no match or several, nothing is written
+                    ' (see the check before the Add calls).
                     If iquOrdSection.Count = 1 Then
                         myOSect = iquOrdSection.First
                     End If
@@ -56,6 +56,9 @@ Partial Public Class clsEngineAlsaRex
                 ' Entry time is the server's local clock.
                 myProdFL.FlowLaneEnterDt = Date.Now
 
+                If iquOrdSection.Count <> 1 OrElse iquAssyPart.Count <> 1 OrElse iquFLType.Count <> 1 Then
+                    Return rtnval
+                End If
                 ' Adding the record to each parent collection links it to that parent instead of
                 ' setting the IDs directly.
                 myOSect.ProdFlowLanes.Add(myProdFL)
@@ -92,7 +95,7 @@ Partial Public Class clsEngineAlsaRex
         ' The bound is the last second of the engineering release day, so audits updated any time
         ' on that day still count. For example, a release date of 15 March gives 15 March
         ' 23:59:59.
-        Dim myEngrRelDtDTE As Date = CStr(ActualEngrRelDt) & " 23:59:59"
+        Dim myEngrRelDtDTE As Date = ActualEngrRelDt.Date.AddDays(1).AddSeconds(-1)
 
         Using VMSModel As New SE0085VMSEntities1
 
