@@ -56,16 +56,16 @@ Partial Public Class clsEngineAlsaRex
 
         Dim CnStr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\Inetpub\wwwroot\T2_ECN\AppData\ecn_data.mdb;"
 
-        Dim Cnn As New OleDb.OleDbConnection
+        Using Cnn As New OleDb.OleDbConnection
         Cnn.ConnectionString = CnStr
         Cnn.Open()
 
-        Dim Cmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM ECN INNER JOIN Issues ON ECN.[ECN No] = Issues.[ECN No] WHERE ECN.[Order] = ? AND ECN.[Item] = ? ", Cnn)
+        Using Cmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM ECN INNER JOIN Issues ON ECN.[ECN No] = Issues.[ECN No] WHERE ECN.[Order] = ? AND ECN.[Item] = ? ", Cnn)
         ' OleDb parameters bind by position, so these must stay in the same order as the
         ' placeholders: Order first, then Item.
         Cmd.Parameters.AddWithValue("?", If(ldFO, String.Empty))
         Cmd.Parameters.AddWithValue("?", If(ldLine, String.Empty))
-        Dim DA As New OleDb.OleDbDataAdapter
+        Using DA As New OleDb.OleDbDataAdapter
         DA.SelectCommand = Cmd
         Dim DS As New DataSet("WorkTable")
 
@@ -87,6 +87,9 @@ Partial Public Class clsEngineAlsaRex
         Rows = Nothing
         DA.Dispose()
         Cnn.Dispose()
+        End Using
+        End Using
+        End Using
 
     End Function
 
