@@ -121,7 +121,7 @@ Partial Public Class clsEngineMES
 
         Dim FabDueDtStart(listOfordSplit.Count) As Date
         Dim FabDueDtFinish(listOfordSplit.Count) As Date
-        For j As Integer = 1 To listOfordSplit.Count - 1
+        For j As Integer = 0 To listOfordSplit.Count - 1
 
             ' The earliest due_st and the latest due_fn for this split. For example, rows with
             ' 3/5–3/9 and 3/2–3/7 give 3/2–3/9.
