@@ -158,7 +158,8 @@ Public Class scMESOrderInfo
             wOrdLine.OrderLineSS = Trim(_OrderLineSS)
             wOrdLine.OrderLineSL = Trim(_OrderLineSL)
             wOrdLine.OrderLineTargetDt = _OrderLineTargetDt
-            wOrdLine.OrderLineShippedDt = _OrderLineShipDt
+            wOrdLine.OrderLineShipDt = _OrderLineShipDt
+            wOrdLine.OrderLineShippedDt = _OrderLineShippedDt
             wOrdLine.OrderLineShippedbln = _OrderLineShipped
 
             Return wOrdLine
