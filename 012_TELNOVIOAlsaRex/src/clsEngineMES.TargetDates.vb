@@ -168,6 +168,7 @@ Partial Public Class clsEngineMES
         cmdToExecute = New OdbcCommand
         cmdToExecute.Connection = MESConnection
         MESConnection.Open()
+        Try
 
         Dim myDA As OdbcDataAdapter = New OdbcDataAdapter(cmdToExecute)
         myDA.SelectCommand.CommandTimeout = 2000
@@ -243,6 +244,11 @@ Partial Public Class clsEngineMES
             End If
         Next
         Return emSWBDFlowLane.NONE
+        Finally
+            cmdToExecute.Dispose()
+            MESConnection.Close()
+            MESConnection.Dispose()
+        End Try
     End Function
     ''' <summary>
     ''' Reads the BOM rows of one production order in plant '0085' and checks each parent assembly
@@ -259,6 +265,7 @@ Partial Public Class clsEngineMES
         cmdToExecute = New OdbcCommand
         cmdToExecute.Connection = MESConnection
         MESConnection.Open()
+        Try
 
         Dim myDA As OdbcDataAdapter = New OdbcDataAdapter(cmdToExecute)
         myDA.SelectCommand.CommandTimeout = 2000
@@ -352,6 +359,11 @@ Partial Public Class clsEngineMES
             End If
         Next
         Return emSWBDFlowLane.NONE
+        Finally
+            cmdToExecute.Dispose()
+            MESConnection.Close()
+            MESConnection.Dispose()
+        End Try
     End Function
     ''' <summary>
     ''' Builds a new list on every call. Each entry has Complexity 1 and Active True, so adding or
