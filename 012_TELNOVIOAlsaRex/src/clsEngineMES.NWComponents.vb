@@ -42,6 +42,8 @@ Partial Public Class clsEngineMES
 
         Dim dadMEZ_BOM As New OdbcDataAdapter(cmdMES_BOM)
 
+        Try
+
         ' The timeout is in seconds. The adapter was built on cmdMES_BOM, so this sets the timeout
         ' on that same command object.
         dadMEZ_BOM.SelectCommand.CommandTimeout = 2000
@@ -148,13 +150,15 @@ Partial Public Class clsEngineMES
 
         Next
 
+        Return lstBOMHDR
+
+        Finally
         cmdMES_BOM.Dispose()
         dadMEZ_BOM.Dispose()
 
         cnnMES_BOM.Close()
         cnnMES_BOM.Dispose()
-
-        Return lstBOMHDR
+        End Try
 
 
     End Function
@@ -177,6 +181,8 @@ Partial Public Class clsEngineMES
         cnnMES_BOM.Open()
 
         Dim dadMEZ_BOM As New OdbcDataAdapter(cmdMES_BOM)
+
+        Try
 
         dadMEZ_BOM.SelectCommand.CommandTimeout = 2000
         ' SUM adds ext_qty_per over all detail rows that share the grouped columns. For example,
@@ -298,13 +304,15 @@ Partial Public Class clsEngineMES
 
         Next
 
+        Return lstBOMHDR
+
+        Finally
         cmdMES_BOM.Dispose()
         dadMEZ_BOM.Dispose()
 
         cnnMES_BOM.Close()
         cnnMES_BOM.Dispose()
-
-        Return lstBOMHDR
+        End Try
 
     End Function
 
@@ -325,6 +333,8 @@ Partial Public Class clsEngineMES
         cnnMES_BOM.Open()
 
         Dim dadMEZ_BOM As New OdbcDataAdapter(cmdMES_BOM)
+
+        Try
 
         ' 5000 seconds, longer than the other two queries, because this one is filtered only by
         ' part number.
@@ -429,13 +439,15 @@ Partial Public Class clsEngineMES
 
         Next
 
+        Return lstBOMHDR
+
+        Finally
         cmdMES_BOM.Dispose()
         dadMEZ_BOM.Dispose()
 
         cnnMES_BOM.Close()
         cnnMES_BOM.Dispose()
-
-        Return lstBOMHDR
+        End Try
     End Function
 
 #End Region
