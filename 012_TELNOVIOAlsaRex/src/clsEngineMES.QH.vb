@@ -26,6 +26,8 @@ Partial Public Class clsEngineMES
 
         CTS.Open()
 
+        Try
+
         Dim DADAC As New OdbcDataAdapter(CS2)
         ' The timeout is in seconds, about 33 minutes, to allow for the grouped scan.
         DADAC.SelectCommand.CommandTimeout = 2000
@@ -56,9 +58,9 @@ Partial Public Class clsEngineMES
 
         CS2.CommandText = Cmd2
         CS2.Parameters.Clear()
-        ' The date is sent as text from an implicit conversion, so its format follows the
+        ' The date is sent as a typed date parameter, so its format does not depend on the
         ' current culture.
-        Dim Param_update_dt As String = UpdateTm
+        Dim Param_update_dt As DateTime = UpdateTm
         CS2.Parameters.AddWithValue("update_dt", Param_update_dt)
         DADAC.SelectCommand = CS2
         DsODBL.Tables.Clear()
@@ -89,7 +91,9 @@ Partial Public Class clsEngineMES
                     fn & vbTab & vbTab & " " & _
                     r(f_Col) & vbTab & vbTab & r(f_Col).GetType().FullName)
 
-                If fn = "prdn_ord_nbr" Then
+                If IsDBNull(r(f_Col)) Then
+                    ' A null column leaves the property at its default.
+                ElseIf fn = "prdn_ord_nbr" Then
                     ce.OrdSectsProdNum = Trim(r(f_Col))
                 ElseIf fn = "series" Then
                     ce.series = Trim(r(f_Col))
@@ -127,6 +131,10 @@ Partial Public Class clsEngineMES
         Next
 
         Return result
+
+        Finally
+            CTS.Dispose()
+        End Try
 
     End Function
 
