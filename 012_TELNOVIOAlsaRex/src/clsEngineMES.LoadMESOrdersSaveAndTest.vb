@@ -9,7 +9,7 @@ Partial Public Class clsEngineMES
         Dim i As Int16
 
         Dim objDS1 As New System.Data.DataSet
-        Dim cn As OdbcConnection = New OdbcConnection
+        Using cn As OdbcConnection = New OdbcConnection
         ' Connecnction string style
         cn.ConnectionString = "Driver={Sybase ASE ODBC Driver};NA=mesdb01.plant.example,5000;Database=dbmes;Uid=<user>;Pwd=<password>;"
 
@@ -171,6 +171,7 @@ Partial Public Class clsEngineMES
 
         ' ------------------------
         Return Lst1
+        End Using
     End Function
 
     ''' <summary>
@@ -183,7 +184,7 @@ Partial Public Class clsEngineMES
         Dim i As Int16
 
         Dim objDS1 As New System.Data.DataSet
-        Dim cn As OdbcConnection = New OdbcConnection
+        Using cn As OdbcConnection = New OdbcConnection
         ' Connecnction string style
         cn.ConnectionString = "Driver={Sybase ASE ODBC Driver};NA=mesdb01.plant.example,5000;Database=dbmes;Uid=<user>;Pwd=<password>;"
 
@@ -310,6 +311,7 @@ Partial Public Class clsEngineMES
         Next
         ' ------------------------
         Return Lst1
+        End Using
     End Function
 
 End Class
