@@ -128,7 +128,11 @@ Partial Public Class clsEngineMES
         da.SelectCommand = cmd
 
         dsget.Tables.Clear()
-        da.Fill(dsget)
+        Try
+            da.Fill(dsget)
+        Finally
+            connMES.Dispose()
+        End Try
 
         colNames = New List(Of String)
 
@@ -222,11 +226,11 @@ Partial Public Class clsEngineMES
         Dim MESUFullList As List(Of scMESUpdateFull)
 
         'Date assign
-        sS = TargetDateStart.ToShortDateString
+        sS = TargetDateStart.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
         ' The end is pushed one day out and compared with <, so the whole end day counts. A start
         ' of 3/1 and an end of 3/5 give sE 3/6, so a target on 3/5 at any hour matches. Both
-        ' strings follow the current culture's short date pattern.
-        sE = TargetDateEnd.AddDays(1).ToShortDateString
+        ' strings use the yyyyMMdd form, whatever the current culture.
+        sE = TargetDateEnd.AddDays(1).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
 
         '===== Initialize variables =====
 
@@ -287,7 +291,7 @@ Partial Public Class clsEngineMES
             & " ,hd.prdn_ord_nbr " _
             & " ,dt.eto_workctr " _
             & " ,dt.prdn_dtl_status_cd " _
-            & " having hd.eto_ln = ? AND od.trgt_dt > ? AND od.trgt_dt < ? " _
+            & " having hd.eto_ln = ? AND od.trgt_dt >= ? AND od.trgt_dt < ? " _
             & " order by hd.q2c_nbr, od.ln_dsply_seq_nbr, hd.sect_id, due_st "
 
         cmd.CommandText = cmdText
@@ -299,7 +303,7 @@ Partial Public Class clsEngineMES
         cmd.Parameters.AddWithValue("eto_ln", sAL)
 
         sQN = sS
-        ' Position, not name, binds this to od.trgt_dt > ?. Here sQN holds the start date, not a
+        ' Position, not name, binds this to od.trgt_dt >= ?. Here sQN holds the start date, not a
         ' quote number.
         cmd.Parameters.AddWithValue("trgt_dt_st", sQN)
 
@@ -311,7 +315,11 @@ Partial Public Class clsEngineMES
         da.SelectCommand = cmd
 
         dsget.Tables.Clear()
-        da.Fill(dsget)
+        Try
+            da.Fill(dsget)
+        Finally
+            connMES.Dispose()
+        End Try
 
         colNames = New List(Of String)
 
