@@ -83,7 +83,11 @@ Partial Public Class clsEngineMES
 
         ' Clearing leaves the result of this query as Tables(0).
         dsSEProdOrds.Tables.Clear()
-        daMESAdapt.Fill(dsSEProdOrds)
+        Try
+            daMESAdapt.Fill(dsSEProdOrds)
+        Finally
+            dbMESConnection.Close()
+        End Try
 
         lstColList = New List(Of String)
         ' Column names are read once so each row's values can be matched by index to the name used
@@ -102,9 +106,9 @@ Partial Public Class clsEngineMES
             For Each colName As String In lstColList
                 Console.WriteLine(intInd & " - " & colName & vbTab & vbTab & " " & drSEOrds(intInd) & vbTab & vbTab & drSEOrds(intInd).gettype.fullname)
 
-                ' Columns without a Case are ignored. Those assigned without Trim keep their
-                ' database type.
-                Select Case colName
+                ' Columns without a Case, and null values, are skipped, so the field keeps its
+                ' default. Those assigned without Trim keep their database type.
+                Select Case If(IsDBNull(drSEOrds(intInd)), "", colName)
                     Case "eto_ln"
                         lcMesUpdate.hd_eto_ln = Trim(drSEOrds(intInd))
                     Case "q2c_nbr"
@@ -262,10 +266,14 @@ Partial Public Class clsEngineMES
                     Or blnLastRecordRead = True Then
 
 
-                If blnLastRecordRead = True Then
-                    ' The last row is added before the batch is sent so it is included; the row
-                    ' re-added below is never sent because the loop exits.
+                If blnLastRecordRead = True And lcMESPrevLine.OrderFO = lcMESOrdLine.OrderFO _
+                        And lcMESPrevLine.OrderLineNum = lcMESOrdLine.OrderLineNum _
+                        And lcMESPrevLine.OrderLineSL = lcMESOrdLine.OrderLineSL _
+                        And lcMESPrevLine.OrderLineSS = lcMESOrdLine.OrderLineSS Then
+                    ' When it shares the batch's key, the last row is added before the batch is
+                    ' sent so it is included; otherwise the row re-added below is sent alone.
                     lsDelMESData.Add(lcMESOrdLine)
+                    blnEndOfFile = True
                 End If
 
                 ' Copies the count held by lcMESPrevLine onto every row of the batch; with a count
@@ -284,6 +292,9 @@ Partial Public Class clsEngineMES
 
                 lsDelMESData.Clear()
                 lsDelMESData.Add(lcMESOrdLine)
+                If blnLastRecordRead = True And blnEndOfFile = False Then
+                    updateMESData(lsDelMESData)
+                End If
 
             Else
 
@@ -404,8 +415,12 @@ Partial Public Class clsEngineMES
                     Or blnLastRecordRead = True Then
 
 
-                If blnLastRecordRead = True Then
+                If blnLastRecordRead = True And lcMESPrevLine.OrderFO = lcMESOrdLine.OrderFO _
+                        And lcMESPrevLine.OrderLineNum = lcMESOrdLine.OrderLineNum _
+                        And lcMESPrevLine.OrderLineSL = lcMESOrdLine.OrderLineSL _
+                        And lcMESPrevLine.OrderLineSS = lcMESOrdLine.OrderLineSS Then
                     lsDelMESData.Add(lcMESOrdLine)
+                    blnEndOfFile = True
                 End If
 
                 If lcMESPrevLine.OrderLineQty > 1 Then
@@ -422,6 +437,9 @@ Partial Public Class clsEngineMES
 
                 lsDelMESData.Clear()
                 lsDelMESData.Add(lcMESOrdLine)
+                If blnLastRecordRead = True And blnEndOfFile = False Then
+                    updateMESData(lsDelMESData)
+                End If
 
             Else
 
