@@ -104,9 +104,11 @@ Partial Public Class clsEngineMES
                     thisOrderLine = lneQuery.First
                 Catch ex As Exception
                     Call lcLogWriter.logData("Error importing data, aborting MES import for Order; " & wrkOrder.OrderFO)
+                    Exit Sub
                 End Try
             Else
                 Call lcLogWriter.logData("Multiple Order numbers found, aborting MES import for Order; " & wrkOrder.OrderFO)
+                Exit Sub
             End If
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -144,9 +146,11 @@ Partial Public Class clsEngineMES
                     thisSection = sctnQuery.First
                 Catch ex As Exception
                     Call lcLogWriter.logData("Error importing data, aborting MES import for Production Order; " & wrkOrder.OrdSectsProdNum)
+                    Exit Sub
                 End Try
             Else
                 Call lcLogWriter.logData("Multiple Order numbers found, aborting MES import for Production Order; " & wrkOrder.OrdSectsProdNum)
+                Exit Sub
             End If
             ' "Initialize" is a marker so that the first loop entry only takes its own production
             ' number. It must not save or look up again, because that entry's section was resolved
@@ -198,9 +202,11 @@ Partial Public Class clsEngineMES
                                 thisSection = nextSctnQuery.First
                             Catch ex As Exception
                                 Call lcLogWriter.logData("Error importing data, aborting MES import for Production Order; " & wrkOrder.OrdSectsProdNum)
+                                Exit Sub
                             End Try
                         Else
                             Call lcLogWriter.logData("Multiple Order numbers found, aborting MES import for Production Order; " & wrkOrder.OrdSectsProdNum)
+                            Exit Sub
                         End If
 
 
