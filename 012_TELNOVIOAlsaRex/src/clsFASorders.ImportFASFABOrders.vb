@@ -74,6 +74,8 @@ Partial Public Class clsFASorders
 
                 ' If either file cannot be opened, the whole import returns Nothing, even when
                 ' file 1 was already read.
+                oBook.Close(False)
+                oApp.Quit()
                 Return Nothing
             End Try
 
@@ -83,6 +85,7 @@ Partial Public Class clsFASorders
             ' Each file must have a header line. An empty file gives Nothing here and Split
             ' throws.
             Dim skippedfields() As String = FileLine.Split(vbTab)
+            Try
             Do Until src.EndOfStream
 
                 FileLine = src.ReadLine
@@ -201,6 +204,12 @@ Partial Public Class clsFASorders
 
 
             Loop
+            Catch
+                src.Close()
+                oBook.Close(False)
+                oApp.Quit()
+                Throw
+            End Try
             src.Close()
 
             '   Update the counter for moving to the file #2.

@@ -32,7 +32,8 @@ namespace Microsoft.Office.Interop.Excel
         internal Workbook(XLWorkbook book) { _book = book; Worksheets = new Sheets(book); }
         public Sheets Worksheets { get; private set; }
         public void Save() { _book.Save(); }
-        public void Close() { if (_book != null) _book.Dispose(); _book = null; }
+        // Only Close() and Close(False) are called; neither saves.
+        public void Close(object SaveChanges = null) { if (_book != null) _book.Dispose(); _book = null; }
     }
 
     public class Sheets
