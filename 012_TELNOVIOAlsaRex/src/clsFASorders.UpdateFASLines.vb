@@ -108,7 +108,7 @@ Partial Public Class clsFASorders
                 ' that like True here, so the row counts as unchanged and 32765 is returned.
                 If Not changes Then
 
-                    OrdFASExt.FASAsmblLn = FASOrders.FASAsmblLn
+                    OrdFASExt.FASAsmblLn = Left(FASOrders.FASAsmblLn.Trim(), 5)
 
                     ' Completed and unfilled quantities are only taken while the stored completed
                     ' quantity is still 0. Once it is non-zero, later feeds never overwrite them.
