@@ -84,9 +84,9 @@ Partial Public Class clsFASorders
                             Dim sDates As New TimeSpan(2, 0, 0, 0)      ' 2 days
                             AssemblyDueDate = CDate(aOrderLine.OrderLineAssyStartDt + sDates)
                         ElseIf FASOrderLine.FASAsmblLn.Trim = "221B" Then
-                            ' Index 5 is the sixth character of the trimmed catalog number; a
-                            ' shorter catalog number makes Substring throw.
-                            If FASOrderLine.OrdCatlgNbr.Substring(5, 1) = "R" Then
+                            ' Mid is 1-based, so position 6 is the sixth character of the catalog
+                            ' number; a shorter catalog number gives "" and is not "R".
+                            If Mid(FASOrderLine.OrdCatlgNbr, 6, 1) = "R" Then
                                 Dim sDates As New TimeSpan(3, 0, 0, 0)      ' 3 days
                                 AssemblyDueDate = CDate(aOrderLine.OrderLineTargetDt - sDates)
                             Else
@@ -101,7 +101,7 @@ Partial Public Class clsFASorders
                             Dim sDates As New TimeSpan(2, 0, 0, 0)      ' 2 days
                             AssemblyDueDate = CDate(aOrderLine.OrderLineAssyStartDt + sDates)
                         ElseIf FASOrderLine.FASAsmblLn.Trim = "221B" Then
-                            If FASOrderLine.OrdCatlgNbr.Substring(5, 1) = "R" Then
+                            If Mid(FASOrderLine.OrdCatlgNbr, 6, 1) = "R" Then
                                 Dim sDates As New TimeSpan(3, 0, 0, 0)      ' 3 days
                                 AssemblyDueDate = CDate(aOrderLine.OrderLineTargetDt - sDates)
                             Else
@@ -164,10 +164,10 @@ Partial Public Class clsFASorders
                         ' quantity makes lne Nothing, and nothing is reset.
                         If (lne = True) Then
                             aOrderLine.OrderLineShipped = False
-                            ' This reset is written only if SaveChanges runs below, which needs
-                            ' some FAS field to change as well; otherwise it is dropped with the
-                            ' context.
+                            ' Marking the line as adjusted makes SaveChanges run below even
+                            ' when no FAS field changed.
                             aOrderLine.OrderLineShippedDt = "01/01/1901"
+                            AdjustLine = True
                         End If
                     End If
 
@@ -185,7 +185,7 @@ Partial Public Class clsFASorders
                                 Dim sDates As New TimeSpan(2, 0, 0, 0)      ' 2 days
                                 AssemblyDueDate = CDate(aOrderLine.OrderLineAssyStartDt + sDates)
                             ElseIf mFASLine.FASAsmblLn.Trim = "221B" Then
-                                If mFASLine.OrdCatlgNbr.Substring(5, 1) = "R" Then
+                                If Mid(mFASLine.OrdCatlgNbr, 6, 1) = "R" Then
                                     Dim sDates As New TimeSpan(3, 0, 0, 0)      ' 3 days
                                     AssemblyDueDate = CDate(aOrderLine.OrderLineTargetDt - sDates)
                                 Else
@@ -200,7 +200,7 @@ Partial Public Class clsFASorders
                                 Dim sDates As New TimeSpan(2, 0, 0, 0)      ' 2 days
                                 AssemblyDueDate = CDate(aOrderLine.OrderLineAssyStartDt + sDates)
                             ElseIf mFASLine.FASAsmblLn.Trim = "221B" Then
-                                If mFASLine.OrdCatlgNbr.Substring(5, 1) = "R" Then
+                                If Mid(mFASLine.OrdCatlgNbr, 6, 1) = "R" Then
                                     Dim sDates As New TimeSpan(3, 0, 0, 0)      ' 3 days
                                     AssemblyDueDate = CDate(aOrderLine.OrderLineTargetDt - sDates)
                                 Else
@@ -296,7 +296,8 @@ Partial Public Class clsFASorders
                     ' trimmed and cut, so padding alone makes it fail. The chain below repeats the
                     ' check on the trimmed and cut forms to decide whether fields really changed.
                     ' Both use three-valued Boolean? logic: if no field differs but one comparison
-                    ' is Nothing, b_x is Nothing, the block is skipped and 32765 is returned.
+                    ' is Nothing, b_x is Nothing and the block is skipped; 32765 is returned
+                    ' unless the shipped flag was reset.
                     Dim b_x = (lSameLineToChange = False)
                     If (b_x = True) Then
                         Dim bProdDate As Boolean? = mFASLine.FASDueDt = AssemblyStartDate
@@ -390,6 +391,12 @@ Partial Public Class clsFASorders
                             End If
                         Else
                             ret = 32765
+                        End If
+                    ElseIf (AdjustLine = True) Then
+                        If cntEnt.SaveChanges > 0 Then
+                            ret = 32764
+                        Else
+                            ret = 0
                         End If
                     Else
                         ret = 32765
