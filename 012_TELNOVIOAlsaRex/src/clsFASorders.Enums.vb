@@ -13,8 +13,8 @@ Partial Public Class clsFASorders
         Breakers
         Cradles
         Fabrication
-        Plant221 = Breakers
-        Plant221B = Cradles
+        Plant221 = Cradles
+        Plant221B = Breakers
         X221B = Breakers
         X221C = Cradles
         FAB = Fabrication

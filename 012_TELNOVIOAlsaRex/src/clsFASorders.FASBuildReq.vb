@@ -15,8 +15,8 @@ Partial Public Class clsFASorders
         Dim rlst As New List(Of scOrdFASExt)
         asmblLn = " "
         Select Case FasAssemblyLine
-            Case emFASAsmblyLn.Plant221 : asmblLn = "221B"
-            Case emFASAsmblyLn.Plant221B : asmblLn = "221"
+            Case emFASAsmblyLn.Plant221 : asmblLn = "221"
+            Case emFASAsmblyLn.Plant221B : asmblLn = "221B"
             ' Any other line value returns the empty list without opening a database connection.
             Case Else : Return rlst
         End Select

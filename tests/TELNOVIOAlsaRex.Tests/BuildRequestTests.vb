@@ -64,7 +64,7 @@ Public Class BuildRequestTests
         Dim fas As New clsFASorders
         Assert.Equal(32766, fas.Set221OEMBuildReq(Order(), Due, em221BldReqtype.OEM221Rebuild))
         Assert.Equal(1, fas.Set221OEMBuildReq(Order(), Due, em221BldReqtype.BkrDrawoutRebuild))
-        Assert.Equal("MO0001", Assert.Single(fas.rtnFASBuildReq(clsFASorders.emFASAsmblyLn.Plant221)).FASOrdNbr)
+        Assert.Equal("MO0001", Assert.Single(fas.rtnFASBuildReq(clsFASorders.emFASAsmblyLn.Plant221B)).FASOrdNbr)
         fas.Set221InternalBuildReq(Order(), 0, Due, em221BldReqtype.e221BldML)
         fas.updCloseFasOrder("221B", "MO0001", 1, 1)
         Assert.Equal(2, Assert.Single(fas.rtnFASBuildReqLongInternal(clsFASorders.emFASAsmblyLn.Breakers)).OrdSectsNum)
