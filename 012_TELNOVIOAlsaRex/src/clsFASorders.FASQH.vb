@@ -21,7 +21,6 @@ Partial Public Class clsFASorders
         Dim lsFASExt As List(Of scOrdFASExt)
         Dim TimeSpn As TimeSpan
         Dim CmdTimeString As String
-        Dim param As String
         Dim dsBkrOrdBDC As DataSet
         Dim TmpDate As DateTime
         Dim ColNames As List(Of String)
@@ -95,10 +94,9 @@ Partial Public Class clsFASorders
         cmdTmpOdbc.Parameters.Clear()
 
         TmpDate = UpdateTm
-        ' The date is sent as text in the current culture's date format, so the server has to
-        ' accept that format.
-        param = CStr(TmpDate)
-        cmdTmpOdbc.Parameters.AddWithValue("update_dt", param)
+        ' The date is sent as a typed date parameter, so its format does not depend on the
+        ' current culture.
+        cmdTmpOdbc.Parameters.AddWithValue("update_dt", TmpDate)
 
         clsTmpOdbc.SelectCommand = cmdTmpOdbc
         dsBkrOrdBDC.Tables.Clear()
@@ -183,7 +181,6 @@ Partial Public Class clsFASorders
         Dim lsFASExt As List(Of String)
         Dim TimeSpn As TimeSpan
         Dim CmdTimeString As String
-        Dim param As String
         Dim dsBkrOrdBDC As DataSet
         Dim TmpDate As DateTime
         Dim ColNames As List(Of String)
@@ -230,8 +227,7 @@ Partial Public Class clsFASorders
         cmdTmpOdbc.Parameters.Clear()
 
         TmpDate = UpdateTm
-        param = CStr(TmpDate)
-        cmdTmpOdbc.Parameters.AddWithValue("update_dt", param)
+        cmdTmpOdbc.Parameters.AddWithValue("update_dt", TmpDate)
 
         clsTmpOdbc.SelectCommand = cmdTmpOdbc
         dsBkrOrdBDC.Tables.Clear()
