@@ -48,6 +48,7 @@ Partial Public Class clsFASorders
             Return False
         End Try
 
+        Try
         Dim lcEngineT1Q2 As New clsEngineAlsaRex
         Dim lcQ2CdB As New clsT2Q2CdB
         Dim lmHmQ2CCD As Hashtable = lcQ2CdB.getHashmdsq2ccd
@@ -346,8 +347,10 @@ Partial Public Class clsFASorders
             End If
         End Try
 
-        lcFASfileSR.Close()
         Return True
+        Finally
+            lcFASfileSR.Close()
+        End Try
 
     End Function
 
