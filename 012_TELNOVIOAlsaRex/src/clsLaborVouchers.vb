@@ -36,10 +36,12 @@ Public Class clsLaborVouchers
     Public Function ImportLaborData(ByVal ImportFilename As String) As List(Of scLaborData)
         Dim ImportedLaborData As List(Of scLaborData)
         Dim objExcel As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
-        Dim objWB As Workbook = objExcel.Workbooks.Open(ImportFilename)
+        Dim objWB As Workbook = Nothing
         Dim objSheet As Worksheet
         Dim lcRange As Range
 
+        Try
+        objWB = objExcel.Workbooks.Open(ImportFilename)
         objSheet = objWB.Worksheets(1)
         lcRange = objSheet.Cells(1, 8)
 
@@ -107,22 +109,22 @@ Public Class clsLaborVouchers
                             LaborData.Section = Mid(lcRange.Value, 20, 2)
                         Case 3
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.WorkCenter = tmpStr.Trim
+                            LaborData.WorkCenter = Trim(tmpStr)
                         Case 4
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.OperatorName = tmpStr.Trim
+                            LaborData.OperatorName = Trim(tmpStr)
                         Case 5
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.StartDate = tmpStr.Trim
+                            LaborData.StartDate = Trim(tmpStr)
                         Case 6
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.EndDate = tmpStr.Trim
+                            LaborData.EndDate = Trim(tmpStr)
                         Case 7
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.ActualTime = tmpStr.Trim
+                            LaborData.ActualTime = Trim(tmpStr)
                         Case 8
                             Dim tmpStr As String = lcRange.Value
-                            LaborData.StandardTime = tmpStr.Trim
+                            LaborData.StandardTime = Trim(tmpStr)
                     End Select
                 End If
             Next
@@ -147,15 +149,19 @@ Public Class clsLaborVouchers
             LaborDataCount += 1
         Next
 
-' Reached both from the blank-row GoTo and after the last row, so the workbook is closed and Excel
-' is quit on either path.
+' Reached both from the blank-row GoTo and after the last row; the workbook is closed and Excel
+' is quit in the Finally block on every path.
 Cleanup:
         ImportLaborData = ImportedLaborData
+        Finally
         objSheet = Nothing
-        objWB.Close()
+        If objWB IsNot Nothing Then
+            objWB.Close()
+        End If
         objWB = Nothing
         objExcel.Quit()
         objExcel = Nothing
+        End Try
     End Function
 
     Public Function LoadQuickLabor() As List(Of scLaborData)
@@ -184,6 +190,7 @@ Cleanup:
         ORcon.ConnectionString = "Driver={Sybase ASE ODBC Driver};NA=mesdb.example,5000;Database=dbmes;Uid=<user>;Pwd=<password>;" 'test
         ORComm.Connection = ORcon
         ORcon.Open()
+        Try
         OrDapt = New OdbcDataAdapter(ORComm)
         OrDapt.SelectCommand.CommandTimeout = 2000
 
@@ -235,6 +242,9 @@ Cleanup:
                 QuickLaborData.Add(LaborData)
             Next
         Next
+        Finally
+            ORcon.Dispose()
+        End Try
         Return QuickLaborData
     End Function
 
