@@ -121,13 +121,15 @@ Public Class clsRegistryCntl
         ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen", True)
         ParentKey1 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software", True)
         If ReadSignIn Is Nothing Then
-            ParentKey1.CreateSubKey("MibeRen")
+            CloseKey(ParentKey1.CreateSubKey("MibeRen"))
         End If
-        ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
-        ParentKey1 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen", True)
+        ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
+        ParentKey1 = ReopenKey(ParentKey1, "Software\MibeRen")
         If ReadSignIn Is Nothing Then
-            ParentKey1.CreateSubKey("SE0085VMS")
+            CloseKey(ParentKey1.CreateSubKey("SE0085VMS"))
         End If
+        CloseKey(ReadSignIn)
+        CloseKey(ParentKey1)
     End Sub
     Public Sub SaveConfiguration()
 
@@ -141,29 +143,30 @@ Public Class clsRegistryCntl
         End If
         ' Reopened after InitRegistry. If the key still cannot be opened, nothing is saved and no
         ' error is reported.
-        ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
-        ParentKey1 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen", True)
+        ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
+        ParentKey1 = ReopenKey(ParentKey1, "Software\MibeRen")
+        CloseKey(ParentKey1)
         If ReadSignIn Is Nothing Then
             Return
         End If
 
         '=========================================================================
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("Plant") = _Plant.PlantId Then
                 ReadSignIn.SetValue("Plant", _Plant.PlantId)
             End If
         Catch ex As Exception
         End Try
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("AssemblyLine") = _AssemblyLine.LevelId Then
                 ReadSignIn.SetValue("AssemblyLine", _AssemblyLine.LevelId)
             End If
         Catch ex As Exception
         End Try
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("VerificationPoint") = _Verificationpoint.VPointComposite Then
                 ReadSignIn.SetValue("VerificationPoint", _Verificationpoint.VPointComposite)
             End If
@@ -177,21 +180,21 @@ Public Class clsRegistryCntl
             For i As Integer = 0 To _QCAssociates.Count - 1
                 CIDs(i) = _QCAssociates(i).AssocId
             Next
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             ReadSignIn.SetValue("QCAssociates", CIDs)
         Catch ex As Exception
         End Try
 
 
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("dbServerIP") = _dbServerIP Then
                 ReadSignIn.SetValue("dbServerIP", _dbServerIP)
             End If
         Catch ex As Exception
         End Try
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("dbCatalog") = _dbCatalog Then
                 ReadSignIn.SetValue("dbCatalog", _dbCatalog)
             End If
@@ -199,7 +202,7 @@ Public Class clsRegistryCntl
         End Try
 
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             ' SetValue stores a Boolean as the text True or False, which converts back to Boolean
             ' on load.
             If Not ReadSignIn.GetValue("SearchAllQCAssoc") = _SearchAllQCAssoc Then
@@ -208,12 +211,13 @@ Public Class clsRegistryCntl
         Catch ex As Exception
         End Try
         Try
-            ReadSignIn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\MibeRen\SE0085VMS", True)
+            ReadSignIn = ReopenKey(ReadSignIn, "Software\MibeRen\SE0085VMS")
             If Not ReadSignIn.GetValue("MailCopyToCurrentUser") = _MailCopyToCurrentUser Then
                 ReadSignIn.SetValue("MailCopyToCurrentUser", _MailCopyToCurrentUser)
             End If
         Catch ex As Exception
         End Try
+        CloseKey(ReadSignIn)
     End Sub
     Public Sub LoadConfiguration()
         Dim ReadSignIn As Microsoft.Win32.RegistryKey
@@ -268,11 +272,11 @@ Public Class clsRegistryCntl
             End If
         End If
 
-        ' A missing value converts to False, so an unsaved key turns this off even though the
-        ' default is True.
-        Dim _R_SearchAllQCAssoc As Boolean = ReadSignIn.GetValue("SearchAllQCAssoc")
+        ' A missing value keeps the current setting, so an unsaved key leaves the default in
+        ' force.
+        Dim _R_SearchAllQCAssoc As Object = ReadSignIn.GetValue("SearchAllQCAssoc")
         Try
-            _SearchAllQCAssoc = _R_SearchAllQCAssoc
+            If _R_SearchAllQCAssoc IsNot Nothing Then _SearchAllQCAssoc = CBool(_R_SearchAllQCAssoc)
         Catch ex As Exception
             _SearchAllQCAssoc = True
         End Try
@@ -283,6 +287,7 @@ Public Class clsRegistryCntl
         Catch ex As Exception
             _MailCopyToCurrentUser = False
         End Try
+        CloseKey(ReadSignIn)
     End Sub
     ''' <summary>
     ''' Only a positive Plant value counts as a saved configuration. A key without it reports False.
@@ -294,8 +299,16 @@ Public Class clsRegistryCntl
         If Not ReadSignIn Is Nothing Then
             Dim _R_Plant As Integer = ReadSignIn.GetValue("Plant")
             If _R_Plant > 0 Then ConfigExist = True
+            CloseKey(ReadSignIn)
         End If
     End Function
+    Private Shared Function ReopenKey(ByVal key As RegistryKey, ByVal name As String) As RegistryKey
+        CloseKey(key)
+        Return Microsoft.Win32.Registry.CurrentUser.OpenSubKey(name, True)
+    End Function
+    Private Shared Sub CloseKey(ByVal key As RegistryKey)
+        If key IsNot Nothing Then key.Close()
+    End Sub
 #End Region
 
 End Class
