@@ -837,14 +837,18 @@ Partial Public Class clsRoutings
             End If
 
             _RoutingStart = New TELNOVIO.StCl.scSectionsRoutingInfo
-            ' Both lookups expect WorkCenterStart and WorkCenterEnd to be positions on this line
-            ' that have a routing for this section. IsWcRequired above only shows that one of them
-            ' has a routing, and an unrecognised line leaves the map empty while processing still
-            ' goes on.
-            _RoutingStart = CType(_HashCurrentPos.Item(datArray.Item(WorkCenterStart.Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
+            ' When only one end has a routing at a mapped position on this line, both lookups use
+            ' that end. When neither has one, or the line is not recognised, the status is
+            ' returned with only IsWcRequired set.
+            Dim HasStart As Boolean = datArray.ContainsKey(WorkCenterStart.Trim) AndAlso _HashCurrentPos.ContainsKey(datArray.Item(WorkCenterStart.Trim))
+            Dim HasEnd As Boolean = datArray.ContainsKey(WorkCenterEnd.Trim) AndAlso _HashCurrentPos.ContainsKey(datArray.Item(WorkCenterEnd.Trim))
+            If Not HasStart And Not HasEnd Then
+                Return _ReturnStatus
+            End If
+            _RoutingStart = CType(_HashCurrentPos.Item(datArray.Item(If(HasStart, WorkCenterStart, WorkCenterEnd).Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
 
             _RoutingEnd = New TELNOVIO.StCl.scSectionsRoutingInfo
-            _RoutingEnd = CType(_HashCurrentPos.Item(datArray.Item(WorkCenterEnd.Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
+            _RoutingEnd = CType(_HashCurrentPos.Item(datArray.Item(If(HasEnd, WorkCenterEnd, WorkCenterStart).Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
 
             ' Backlog holds while either end of the span is unfinished, so it can be True together
             ' with WIPq or WIPip.
@@ -1143,10 +1147,15 @@ Partial Public Class clsRoutings
             End If
 
             _RoutingStart = New TELNOVIO.StCl.scSectionsRoutingInfo
-            _RoutingStart = CType(_HashCurrentPos.Item(datArray.Item(WorkCenterStart.Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
+            Dim HasStart As Boolean = datArray.ContainsKey(WorkCenterStart.Trim) AndAlso _HashCurrentPos.ContainsKey(datArray.Item(WorkCenterStart.Trim))
+            Dim HasEnd As Boolean = datArray.ContainsKey(WorkCenterEnd.Trim) AndAlso _HashCurrentPos.ContainsKey(datArray.Item(WorkCenterEnd.Trim))
+            If Not HasStart And Not HasEnd Then
+                Return _ReturnStatus
+            End If
+            _RoutingStart = CType(_HashCurrentPos.Item(datArray.Item(If(HasStart, WorkCenterStart, WorkCenterEnd).Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
 
             _RoutingEnd = New TELNOVIO.StCl.scSectionsRoutingInfo
-            _RoutingEnd = CType(_HashCurrentPos.Item(datArray.Item(WorkCenterEnd.Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
+            _RoutingEnd = CType(_HashCurrentPos.Item(datArray.Item(If(HasEnd, WorkCenterEnd, WorkCenterStart).Trim)), TELNOVIO.StCl.scSectionsRoutingInfo)
 
             If (_RoutingStart.RoutingActFinishDt <= ActualDate Or _RoutingEnd.RoutingActFinishDt <= ActualDate) _
                 And _ReturnStatus.IsWcRequired Then
