@@ -174,8 +174,8 @@ Public Class clsT2Q2CdB
         Dim Ld2Coll As ObjectQuery(Of mdsbodq2c) = ldDataProCT.mdsbodq2c
         Dim CollCnt As Integer = 0
 
-        ' The rows are projected straight into scmdsbodq2c, so the 1901-01-01 ship date and blank
-        ' carrier defaults used by the other readers are not applied here.
+        ' The rows are projected straight into scmdsbodq2c, so the blank carrier default used by
+        ' the other readers is not applied here. A null ship date becomes 1901-01-01, as there.
         Ld2Qri = From q In Ld2Coll
                  Where q.purch_po_nbr = PONum
                  Order By q.curr_prom_dt, q.shp_sched_id
@@ -186,7 +186,7 @@ Public Class clsT2Q2CdB
                                               .orig_prom_dt = q.orig_prom_dt,
                                               .curr_prom_dt = q.curr_prom_dt,
                                               .not_b4_dt = q.not_b4_dt,
-                                              .shpd_dt = CDate(q.shpd_dt),
+                                              .shpd_dt = If(q.shpd_dt, #1/1/1901#),
                                               .shpg_loc = q.shpg_loc,
                                               .hold_ord_ind = q.hold_ord_ind,
                                               .srce_loc = q.srce_loc,

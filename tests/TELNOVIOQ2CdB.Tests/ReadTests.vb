@@ -31,6 +31,7 @@ Public Class ReadTests
         Assert.Single(lines)
         Assert.Equal(#4/20/2015#, lines(0).shpd_dt)
         Assert.Equal("DHL", lines(0).carr)
+        Assert.Equal(#1/1/1901#, Q2C.savegetByPOmdsbodq2c("PO-1")(1).shpd_dt)
     End Sub
 
     <Fact>
