@@ -8,6 +8,8 @@ Imports System.Web.UI
 Public Class DemoPrint
     Inherits System.Web.UI.Page
 
+    Private theFilename As String
+
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim theMonth As String
         Dim theDay As String
@@ -25,7 +27,7 @@ Public Class DemoPrint
             theDay = "0" & wDateTime.Day.ToString()
         End If
 
-        Dim theFilename As String = "FabDashboard_" & theMonth & "_" & theDay & "_" & wDateTime.Year & "_" & wDateTime.Hour & "_" & wDateTime.Minute & "_" & wDateTime.Second & ".pdf"
+        theFilename = "FabDashboard_" & theMonth & "_" & theDay & "_" & wDateTime.Year & "_" & wDateTime.Hour & "_" & wDateTime.Minute & "_" & wDateTime.Second & ".pdf"
 
         Dim strArray() As String = {"Mango", "Apple", "Orange", "Banana"}
         Dim intArrayValues() As Integer = {200, 112, 55, 96}
@@ -59,9 +61,9 @@ Public Class DemoPrint
         pdfDoc.Add(pdfImage)
         pdfDoc.Close()
         Response.ContentType = "application/pdf"
-        Response.AddHeader("content-disposition", "attachment;filename=Chart.pdf")
+        Response.AddHeader("content-disposition", "attachment;filename=" & theFilename)
         Response.Cache.SetCacheability(HttpCacheability.NoCache)
-        Response.Write(pdfDoc)
+        Response.Flush()
         ' Ends the response so no page HTML follows the PDF bytes.
         Response.End()
 
