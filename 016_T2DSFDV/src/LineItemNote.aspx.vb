@@ -86,6 +86,7 @@ Public Class LineItemNote
         LineItemNoteList = New List(Of FAB_Schedule.LineItemNoteRecord)
         LineItemNoteList = objFAB_Schedule.SelectLineItemNotesByQ2C(Q2C)
         sbHdrCmtHistory = New StringBuilder
+        txtPreviousNotes.Text = ""
 
         If LineItemNoteList IsNot Nothing AndAlso LineItemNoteList.Count > 0 Then
             For Each note In LineItemNoteList
