@@ -159,7 +159,9 @@ Partial Public Class clsEngineMES
 
                 'Build order from query
 
-                If entry = "eto_ln" Then : MESUFull.hd_eto_ln = Trim(row.Item(i))
+                If IsDBNull(row.Item(i)) Then
+                    ' A null column keeps the field's default.
+                ElseIf entry = "eto_ln" Then : MESUFull.hd_eto_ln = Trim(row.Item(i))
                 ElseIf entry = "q2c_nbr" Then : MESUFull.hd_q2c_nbr = Trim(row.Item(i))
                 ElseIf entry = "ln_dsply_seq_nbr" Then : MESUFull.od_ln_dsply_seq_nbr = Trim(row.Item(i))
                 ElseIf entry = "sub_ln_itm_id" Then : MESUFull.hd_sub_ln_itm_id = Trim(row.Item(i))
@@ -343,7 +345,9 @@ Partial Public Class clsEngineMES
 
                 'Build order from query
 
-                If entry = "eto_ln" Then : MESUFull.hd_eto_ln = Trim(row.Item(i))
+                If IsDBNull(row.Item(i)) Then
+                    ' A null column keeps the field's default.
+                ElseIf entry = "eto_ln" Then : MESUFull.hd_eto_ln = Trim(row.Item(i))
                 ElseIf entry = "q2c_nbr" Then : MESUFull.hd_q2c_nbr = Trim(row.Item(i))
                 ElseIf entry = "ln_dsply_seq_nbr" Then : MESUFull.od_ln_dsply_seq_nbr = Trim(row.Item(i))
                 ElseIf entry = "sub_ln_itm_id" Then : MESUFull.hd_sub_ln_itm_id = Trim(row.Item(i))

@@ -117,9 +117,9 @@ Partial Public Class clsEngineMES
             For Each strFld As String In lstFields1
                 ' Every column value and its runtime type are written to the console for each row.
                 Console.WriteLine(i & " - " & strFld & vbTab & vbTab & " " & objRow(i) & vbTab & vbTab & objRow(i).GetType.FullName)
-                If strFld = "eto_ln" Then
-                    ' Trim converts the value to String, so a NULL in any trimmed column raises
-                    ' InvalidCastException and no list is returned.
+                If IsDBNull(objRow(i)) Then
+                    ' A null column keeps the field's default.
+                ElseIf strFld = "eto_ln" Then
                     u1.hd_eto_ln = Trim(objRow(i))
                 ElseIf strFld = "q2c_nbr" Then
                     u1.hd_q2c_nbr = Trim(objRow(i))
@@ -264,7 +264,9 @@ Partial Public Class clsEngineMES
 
             For Each strFld As String In lstFields1
                 Console.WriteLine(i & " - " & strFld & vbTab & vbTab & " " & objRow(i) & vbTab & vbTab & objRow(i).GetType.FullName)
-                If strFld = "eto_ln" Then
+                If IsDBNull(objRow(i)) Then
+                    ' A null column keeps the field's default.
+                ElseIf strFld = "eto_ln" Then
                     u1.hd_eto_ln = Trim(objRow(i))
                 ElseIf strFld = "q2c_nbr" Then
                     u1.hd_q2c_nbr = Trim(objRow(i))
