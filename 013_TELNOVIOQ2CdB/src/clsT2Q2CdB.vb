@@ -12,7 +12,7 @@ Public Class clsT2Q2CdB
 
     Public ReadOnly Property Revision As String
         Get
-            Return "Version; " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.MajorRevision & "." & My.Application.Info.Version.MinorRevision
+            Return "Version; " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build & "." & My.Application.Info.Version.Revision
         End Get
     End Property
 
