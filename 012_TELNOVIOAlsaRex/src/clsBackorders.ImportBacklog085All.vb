@@ -285,6 +285,7 @@ Partial Public Class clsBackorders
         ColumnStart(121) = 1193
         ColumnLength(121) = 10
 
+        Try
         While lcOrderImport.Peek() >= 0
 
             Thread.CurrentThread.Join(0)
@@ -373,7 +374,7 @@ Partial Public Class clsBackorders
                         End Try
 
                     Case 11 'OriPrice1
-                        If CDec(InString) > 0 Then
+                        If InString.Trim <> "" AndAlso CDec(InString) > 0 Then
                             lcValue = CDec(InString) / 10000
                         Else
                             lcValue = 0
@@ -382,7 +383,7 @@ Partial Public Class clsBackorders
 
                     Case 12 'OriPrice2
 
-                        If CDec(InString) > 0 Then
+                        If InString.Trim <> "" AndAlso CDec(InString) > 0 Then
                             lcValue = CDec(InString) / 10000
                         Else
                             lcValue = 0
@@ -703,8 +704,9 @@ Partial Public Class clsBackorders
 
         End While
 
-
-        lcOrderImport.Close()
+        Finally
+            lcOrderImport.Close()
+        End Try
         Return newScheduleImports
 
     End Function

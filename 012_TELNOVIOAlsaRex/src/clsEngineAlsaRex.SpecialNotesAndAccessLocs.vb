@@ -101,6 +101,11 @@ Partial Public Class clsEngineAlsaRex
 
                                             Catch ex As Exception
                                                 Console.WriteLine("Load Failed for: " & ptLocation)
+                                                For Each ent In pw.ChangeTracker.Entries().ToList()
+                                                    If ent.State <> System.Data.Entity.EntityState.Unchanged Then
+                                                        ent.State = System.Data.Entity.EntityState.Detached
+                                                    End If
+                                                Next
                                             End Try
 
                                         End If
