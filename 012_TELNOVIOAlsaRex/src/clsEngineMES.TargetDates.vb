@@ -21,6 +21,7 @@ Partial Public Class clsEngineMES
         cmdToExecute = New OdbcCommand
         cmdToExecute.Connection = MESConnection
         MESConnection.Open()
+        Try
         ' create data adapter
         Dim myDA As OdbcDataAdapter = New OdbcDataAdapter(cmdToExecute)
         ' CommandTimeout is in seconds: 2000 is about 33 minutes 20 seconds before the query is
@@ -60,12 +61,12 @@ Partial Public Class clsEngineMES
                 index = index + 1
             Next
         Next
-        ' These run only when every step above succeeds. An exception leaves the connection open
-        ' until it is collected.
-        cmdToExecute.Dispose()
         myDA.Dispose()
-        MESConnection.Close()
-        MESConnection.Dispose()
+        Finally
+            cmdToExecute.Dispose()
+            MESConnection.Close()
+            MESConnection.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Sets trgt_dt on the messordr row matched by the fixed plant, order number, line, sub-line
@@ -84,6 +85,7 @@ Partial Public Class clsEngineMES
         ' ExecuteNonQuery needs an open connection, whereas Fill would open and close one by
         ' itself.
         MESConnection.Open()
+        Try
 
         Dim myDA As OdbcDataAdapter = New OdbcDataAdapter(cmdToExecute)
         ' The adapter's SelectCommand is the same object as cmdToExecute. This 2000 second
@@ -108,10 +110,12 @@ Partial Public Class clsEngineMES
         ' involved, and the count of affected rows is discarded.
         myDA.UpdateCommand.ExecuteNonQuery()
 
-        cmdToExecute.Dispose()
         myDA.Dispose()
-        MESConnection.Close()
-        MESConnection.Dispose()
+        Finally
+            cmdToExecute.Dispose()
+            MESConnection.Close()
+            MESConnection.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Sets due_to_fnsh_dt on mespohdr. This header table is keyed by the numeric ln_nbr rather
@@ -128,6 +132,7 @@ Partial Public Class clsEngineMES
         cmdToExecute = New OdbcCommand
         cmdToExecute.Connection = MESConnection
         MESConnection.Open()
+        Try
 
         Dim myDA As OdbcDataAdapter = New OdbcDataAdapter(cmdToExecute)
         myDA.SelectCommand.CommandTimeout = 2000
@@ -149,10 +154,12 @@ Partial Public Class clsEngineMES
         ' same command object.
         myDA.UpdateCommand.ExecuteNonQuery()
 
-        cmdToExecute.Dispose()
         myDA.Dispose()
-        MESConnection.Close()
-        MESConnection.Dispose()
+        Finally
+            cmdToExecute.Dispose()
+            MESConnection.Close()
+            MESConnection.Dispose()
+        End Try
 
     End Sub
     ''' <summary>

@@ -115,6 +115,7 @@ Partial Public Class clsEngineMES
         Dim lcOdbcCmd As New OdbcCommand
         lcOdbcCmd.Connection = lcOdbcConn
         lcOdbcConn.Open()
+        Try
         Dim lcOdbcAdp As New OdbcDataAdapter(lcOdbcCmd)
         ' The timeout is in seconds and lands on lcOdbcCmd, which is the adapter's select command.
         lcOdbcAdp.SelectCommand.CommandTimeout = 2000
@@ -143,10 +144,12 @@ Partial Public Class clsEngineMES
             Next
 
         Next
-        lcOdbcCmd.Dispose()
         lcOdbcAdp.Dispose()
-        lcOdbcConn.Close()
-        lcOdbcConn.Dispose()
+        Finally
+            lcOdbcCmd.Dispose()
+            lcOdbcConn.Close()
+            lcOdbcConn.Dispose()
+        End Try
 
     End Sub
     Public Sub Finddtl()
@@ -157,6 +160,7 @@ Partial Public Class clsEngineMES
         Dim lcOdbcCmd As New OdbcCommand
         lcOdbcCmd.Connection = lcOdbcConn
         lcOdbcConn.Open()
+        Try
         Dim lcOdbcAdp As New OdbcDataAdapter(lcOdbcCmd)
         lcOdbcAdp.SelectCommand.CommandTimeout = 2000
 
@@ -183,10 +187,12 @@ Partial Public Class clsEngineMES
             Next
 
         Next
-        lcOdbcCmd.Dispose()
         lcOdbcAdp.Dispose()
-        lcOdbcConn.Close()
-        lcOdbcConn.Dispose()
+        Finally
+            lcOdbcCmd.Dispose()
+            lcOdbcConn.Close()
+            lcOdbcConn.Dispose()
+        End Try
 
     End Sub
 
