@@ -46,6 +46,7 @@ Public Class BuildRequestPagesTests
         Assert.Contains("Order was not found", Request("999999990010001", "1", "uXbtReqBreaker"))
         ' A malformed number is refused before anything is asked, and nothing changes.
         Assert.Equal("Order number is not valid", Request("1234X678001000", "1", "uXbtCancelBkrReq").Trim())
+        Assert.Contains("Enter a Section #", Request("123456780010001", "A", "uXbtCancelBkrReq"))
         Assert.Contains("1 Orders were updated", Request("123456780010001", "2", "uXbtCancelBkrReq"))
     End Sub
 

@@ -30,6 +30,10 @@ Public Class BacklogTests
         Assert.Equal(#7/15/2026#, rec.OrderLineShipDt)
         Assert.Equal("DCS", rec.OrderLineEngrGrp)
         Assert.Equal(25D, rec.OrderLineBook)
+        ' Blank amount fields import as 0 instead of stopping the import.
+        Put(l, 148, 11, "") : Put(l, 160, 11, "")
+        IO.File.WriteAllLines(file, {New String(l)})
+        Assert.Equal(0D, Assert.Single(bo.ImportBacklog(file, plant, lines).Cast(Of scOrderImportInfo)).OrderLineNet)
 
         Assert.Contains("3 Order Line/Section Records Added", bo.UpdateSection(rec))
         Dim loaded = bo.LoadSection(New scOrderImportInfo With {.OrderFO = "22223333", .OrderLineNum = "001", .OrderLineSL = "00", .OrderLineSS = "01", .OrdSectsNum = 2})

@@ -39,4 +39,15 @@ Public Class FasImportTests
         ' The MO is attached to both sections of its parent line.
         Assert.Equal(2, CInt(Scalar("SE0085CT", "SELECT COUNT(*) FROM OrdFASExtDtl d JOIN OrdFASExt f ON f.OrdFASExtId = d.OrdFASExtId WHERE f.FASOrdNbr = 'MO0001'")))
     End Sub
+
+    <Fact>
+    Public Sub ImportFAS_ShortCatalogOn221B_IsAdded()
+        Db.Base()
+        Db.Line(1, "12345678", 1, "001", 3, 2)
+        Dim file = Path.Combine(Path.GetTempPath(), "mpac open orders.txt")
+        IO.File.WriteAllLines(file, {"header", Row("C12", 3, "06/15/2026", 250, "085-12345678-001-00-01", "", 0)})
+        Assert.True(New clsFASorders().ImportFAS(file))
+        ' Too short to be returnable: due 2 days after assembly start.
+        Assert.Equal(#6/3/2026#, CDate(Scalar("SE0085CT", "SELECT FASDueDt FROM OrdFASExt WHERE FASOrdNbr = @p0", "085-12345678-001-00-01")))
+    End Sub
 End Class

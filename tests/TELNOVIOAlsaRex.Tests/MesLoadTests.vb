@@ -38,4 +38,22 @@ Public Class MesLoadTests
         Assert.Equal(0, CInt(Scalar("SE0085CT", "SELECT COUNT(*) FROM OrdSection WHERE OrdSectsId = 12")))
         Assert.Equal(1, CInt(Scalar("SE0085CT", "SELECT COUNT(*) FROM SectionsRouting")))
     End Sub
+
+    <Fact>
+    Public Sub MESLoad_LastRowOfAnotherOrder_GetsItsOwnBatch()
+        Db.Base()
+        Db.Line(1, "55556666", 1, "001", 1, 1)
+        Db.Line(2, "99990000", 2, "001", 1, 1)
+        Ins("SectionsRouting", "RoutingId,OrdSectsId,RoutingWorkCenter,RoutingRunTimeMin", 1, 11, "FRAMES", 10)
+        Ins("SectionsRouting", "RoutingId,OrdSectsId,RoutingWorkCenter,RoutingRunTimeMin", 2, 21, "FRAMES", 10)
+        Dim plant = New clsPlant().rtnPlantById(1)
+        Dim swbd = New clsAssemblyLine(plant).rtnAssemblyLineById(1)
+        Dim last = RtStep("99990000", 1, "FRAMES", #7/1/2026 7:00:00 AM#)
+        last.hd_prdn_ord_nbr = "008500000021"
+
+        Call New clsEngineMES(plant.PlantLevel, swbd.AssemLevel).MESLoad(plant, swbd, New List(Of scMESUpdateFull) From {RtStep("55556666", 1, "FRAMES", #1/1/1901#), last}, True)
+
+        Assert.Equal(90, CInt(Scalar("SE0085CT", "SELECT RoutingRunTimeMin FROM SectionsRouting WHERE RoutingId = 1")))
+        Assert.Equal(90, CInt(Scalar("SE0085CT", "SELECT RoutingRunTimeMin FROM SectionsRouting WHERE RoutingId = 2")))
+    End Sub
 End Class
