@@ -111,6 +111,8 @@ Public Class FabTests
 
         web.Get("LineItemNote.aspx?Q2C=Q2C-16-002&Id=2").Post("txtQ2C", "Q2C-16-001", "btnLoad", "Load")
         Assert.Contains("cut the blanks again", web.Html)
+        ' An order with no notes shows none of the previous order's.
+        Assert.DoesNotContain("cut the blanks again", web.Post("txtQ2C", "Q2C-16-002", "btnLoad", "Load").Html)
     End Sub
 
     <Fact>
@@ -154,6 +156,7 @@ Public Class FabTests
         web.Post("btnExportPDF", "Export to PDF")
         Assert.Equal("application/pdf", web.ContentType)
         Assert.Equal(2, Regex.Matches(PdfText(web.Body), "/Subtype\s*/Image").Count) ' the pie PNG and its alpha mask
+        Assert.EndsWith("%%EOF", Text.Encoding.ASCII.GetString(web.Body).TrimEnd())
     End Sub
 
     ''' <summary>The PDF's text with its compressed streams inflated.</summary>
