@@ -247,13 +247,6 @@ Partial Public Class RequestCradleBreakerPage
         Return lcIsValid
     End Function
 
-    Private Sub lcTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles lcTimer.Elapsed
-        lcTimer.Stop()
-        uXtbReqResult.Text = ""
-        uXtmrUpdate.Enabled = True
-    End Sub
-
-
     Private Sub uXtmrUpdate_Tick(sender As Object, e As EventArgs) Handles uXtmrUpdate.Tick
         uXtbReqResult.Text = ""
         uXtmrUpdate.Enabled = False

@@ -83,10 +83,7 @@ Partial Public Class clsEngineAlsaRex
             LoadECNCount = R(0)
         Next
 
-        Cmd.Dispose()
         Rows = Nothing
-        DA.Dispose()
-        Cnn.Dispose()
         End Using
         End Using
         End Using
