@@ -94,7 +94,7 @@ namespace MRA
                 mailMessage.Attachments.Add(attachment);
 
                 smtpClient.Port = 587;
-                smtpClient.Credentials = new System.Net.NetworkCredential("sender@example.com", "YOUR_SMTP_PASSWORD");
+                smtpClient.Credentials = new System.Net.NetworkCredential("sender@example.com", System.Configuration.ConfigurationManager.AppSettings["SmtpPassword"]);
 
                 smtpClient.EnableSsl = true;
 

@@ -48,7 +48,7 @@ Public Class SendMail
             Dim att As New System.Net.Mail.Attachment(Server.MapPath("~/Pdf/" & System.IO.Path.GetFileName(FileName)))
             msg.Attachments.Add(att)
             smtp.Port = 587
-            smtp.Credentials = New System.Net.NetworkCredential("test@gmail.com", "password")
+            smtp.Credentials = New System.Net.NetworkCredential("test@gmail.com", ConfigurationManager.AppSettings("SmtpPassword"))
             smtp.EnableSsl = True
             '' send mail ''
             Try

@@ -68,7 +68,7 @@ namespace MRA
                 mail.Attachments.Add(attachment);
 
                 SmtpServer.Port = 587;
-                SmtpServer.Credentials = new System.Net.NetworkCredential("test@gmail.com", "password");
+                SmtpServer.Credentials = new System.Net.NetworkCredential("test@gmail.com", System.Configuration.ConfigurationManager.AppSettings["SmtpPassword"]);
                 SmtpServer.EnableSsl = true;
 
                 // Only the send is inside the try block. A failure shows an error popup instead
