@@ -502,7 +502,7 @@ Public Class FabSchedule
         Dim gridRow As GridViewRow = DirectCast(lnkQ2C.NamingContainer, GridViewRow)
         Dim lblQ2C As Label = DirectCast(gridRow.FindControl("lblQ2C"), Label)
         Dim lblFABHdrId As Label = DirectCast(gridRow.FindControl("lblFABHdrId"), Label)
-        Dim url As String = "LineItemNote.aspx?" + "Q2C=" + lblQ2C.Text.ToString() + "&" + "Id=" + lblFABHdrId.Text.ToString()
+        Dim url As String = "LineItemNote.aspx?" + "Q2C=" + HttpUtility.UrlEncode(lblQ2C.Text.ToString()) + "&" + "Id=" + lblFABHdrId.Text.ToString()
         Dim script As String = "window.open('" & url & "', 'popup_window', 'width=650,height=400,left=100,top=100,resizable=yes');"
         ClientScript.RegisterStartupScript(Me.[GetType](), "script", script, True)
     End Sub
@@ -760,7 +760,7 @@ Public Class FabSchedule
             ' An empty IB result still binds both grids, so rows left from an earlier filter are
             ' cleared. The other metal types show the popup instead.
             If record.Count = 0 Then
-                grdCommonHeader.BottomPagerRow.Visible = True
+                If grdCommonHeader.BottomPagerRow IsNot Nothing Then grdCommonHeader.BottomPagerRow.Visible = True
                 hdfieldTotalRecord.Value = record.Count.ToString()
                 grdCommonHeader.PageSize = Pagesize
                 grdCommonHeader.DataSource = record
@@ -998,7 +998,8 @@ Public Class FabSchedule
     Protected Sub grdCommonHeader_DataBound(sender As Object, e As EventArgs)
         Dim row As GridViewRow = grdCommonHeader.BottomPagerRow
         ' GridView hides the pager row when everything fits on one page. Forcing it visible keeps
-        ' the page-size list and the record labels on screen.
+        ' the page-size list and the record labels on screen. An empty bind has no pager row.
+        If row Is Nothing Then Exit Sub
         grdCommonHeader.BottomPagerRow.Visible = True
         Dim ImageButton1 As ImageButton = DirectCast(row.Cells(0).FindControl("ImageButton1"), ImageButton)
         Dim ImageButton2 As ImageButton = DirectCast(row.Cells(0).FindControl("ImageButton2"), ImageButton)
@@ -1081,6 +1082,7 @@ Public Class FabSchedule
 
     Protected Sub grdFasOrderDetails_DataBound(sender As Object, e As EventArgs)
         Dim row As GridViewRow = grdFasOrderDetails.BottomPagerRow
+        If row Is Nothing Then Exit Sub
         grdFasOrderDetails.BottomPagerRow.Visible = True
         Dim ImageButton1 As ImageButton = DirectCast(row.Cells(0).FindControl("ImageButton1"), ImageButton)
         Dim ImageButton2 As ImageButton = DirectCast(row.Cells(0).FindControl("ImageButton2"), ImageButton)

@@ -64,6 +64,11 @@ Public Class FabTests
         web.Post("txtQ2C", "Q2C-NONE", "ImgQ2CNestListView.x", "1", "ImgQ2CNestListView.y", "1")
         Assert.Matches("pnlpopup"" style=""[^""]*display:block", web.Html)
         Assert.Equal("Data not available.", web.Text("lblMessage"))
+        ' IB filters with no records give an empty grid, on a repeated search too.
+        For i = 1 To 2
+            web.Post("rdbMetalList", "3", "txtQ2C", "Q2C-NONE", "ImgQ2CNestListView.x", "1", "ImgQ2CNestListView.y", "1")
+            Assert.DoesNotContain("Q2C-16-", web.Grid("grdCommonHeader"))
+        Next
 
         web.Post("btnClear", "Clear")
         Assert.Contains("Displaying 1-5 of 6", web.Html)
@@ -113,6 +118,10 @@ Public Class FabTests
         Assert.Contains("cut the blanks again", web.Html)
         ' An order with no notes shows none of the previous order's.
         Assert.DoesNotContain("cut the blanks again", web.Post("txtQ2C", "Q2C-16-002", "btnLoad", "Load").Html)
+        ' The order number goes into the popup's address encoded.
+        Exec("UPDATE FabOpenOrder SET fb_q2c_nbr = 'Q2C 16&1' WHERE FABHdrId = 1")
+        web.Get("FabSchedule.aspx").Post("__EVENTTARGET", Regex.Match(web.Html, "&#39;([^&]*\$lnkQ2C)&#39;").Groups(1).Value)
+        Assert.Contains("window.open('LineItemNote.aspx?Q2C=Q2C+16%261&Id=1'", web.Html)
     End Sub
 
     <Fact>
