@@ -84,7 +84,7 @@ Partial Public Class clsEngineMES
 
     ''' <summary>
     ''' Returns labor minutes for the routing step, or 0 when no row matches all six keys. Only the
-    ''' first match is used.
+    ''' first match is used; null hours count as 0.
     ''' </summary>
     Public Function LoadLabor(ByVal RtStep As scMESUpdateFull) As Integer
         Dim liHrs As Integer = 0
@@ -99,7 +99,7 @@ Partial Public Class clsEngineMES
                     Dim ldHr As Decimal? = qryLabor.First()
                     ' Hours times 60 gives minutes. For example, 1.5 h gives 90. Convert.ToInt32
                     ' rounds halves to even, so 0.0375 h (2.25 min) gives 2.
-                    liHrs = Convert.ToInt32(CDec(ldHr * ldSec))
+                    liHrs = Convert.ToInt32(CDec(ldHr.GetValueOrDefault() * ldSec))
                 End If
             End If
             BDC.Database.Connection.Close()

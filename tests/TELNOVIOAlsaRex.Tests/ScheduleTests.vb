@@ -6,7 +6,7 @@
 Public Class ScheduleTests
 
     Private Shared Function RtStep(wc As String, target As Date) As scMESUpdateFull
-        Return New scMESUpdateFull With {.FOLineSLSS = "555566660010001", .hd_eto_ln = "SWBD", .hd_sect_id = 1, .dt_eto_workctr = wc, .od_trgt_dt = target}
+        Return New scMESUpdateFull With {.FOLineSLSS = "555566660010001", .hd_q2c_nbr = "55556666", .od_ln_dsply_seq_nbr = "001", .hd_sub_ln_itm_id = "00", .hd_orig_shpschd_id = "01", .hd_eto_ln = "SWBD", .hd_sect_id = 1, .dt_eto_workctr = wc, .od_trgt_dt = target}
     End Function
 
     <Fact>
@@ -17,6 +17,9 @@ Public Class ScheduleTests
         Dim seq = "RtSeqId,AssemLineId,RtSeqWorkCenter,RtSeqNextWorkCtr,RtSeqSeries,RtSeqQueueTm,RtSeqLeadTm,RtSeqBaseTm,RtSeqFeatureTm1,RtSeqFeatureTm2,RtSeqFeatureTm3,RtSeqFeatureTm4,RtSeqFeatureTm5,RtSeqFeatureKey"
         Ins("RoutingSeq", seq, 1, 1, "TEST", "", "A", 120, 0, 240, 0, 0, 0, 0, 0, "")
         Ins("RoutingSeq", seq, 2, 1, "ASSY", "TEST", "A", 0, 0, 480, 0, 0, 0, 0, 0, "")
+        ' ASSY has a labour entry whose hours are null (no rate for the gate), which adds nothing.
+        Ins("GatexRef", "GatexRefId,GateMESWorkCtr,GateName,GateOpsPerHour", 1, "ASSY", "Assembly", 0)
+        Ins("SectLaborContent", "GatexRefId,OrdSectsId,SectTotalOperations", 1, 11, 30)
         ' A Monday at least two weeks ahead, which is a holiday.
         Dim mon = Date.Today.AddDays(14)
         Do Until mon.DayOfWeek = DayOfWeek.Monday
