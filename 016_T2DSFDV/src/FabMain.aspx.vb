@@ -610,7 +610,9 @@ Partial Public Class FabMain
         ' Depth-1 nodes carry the level-1 id directly as Value. Deeper nodes are looked up in the
         ' hierarchy rows to recover their parents' ids. When several rows match, the last one
         ' wins; when none match, the defaults 1, 0, 0 set above stay.
-        If (lvl = 1) Then
+        If Not e.Node.Checked Then
+            ' An unchecked node keeps the defaults, the ids of the SM title set above.
+        ElseIf (lvl = 1) Then
             ProgGrpL1 = Convert.ToInt32(e.Node.Value.ToString())
             ProgGrpL2 = 0
             ProgGrpL3 = 0

@@ -109,8 +109,9 @@ Public Class FabSchedule
         Else
             FabStartToDt = txtFabStartToDt.Text.Trim
         End If
-        ' The file is HTML with an .xls name, and Excel opens it as a sheet.
-        Dim FileName As String = ReturnFileName() + ".xls"
+        ' The file is HTML with an .xls name, and Excel opens it as a sheet. A GUID after the day's
+        ' name gives each mail export a file of its own.
+        Dim FileName As String = ReturnFileName() + "_" + Guid.NewGuid().ToString("N") + ".xls"
         Dim FAB As New T2_FDL.FAB_Schedule
         If MetalType = 0 Then
             Dim record As New List(Of T2_FDL.FAB_Schedule.CommonHeaderRecord)
@@ -121,9 +122,7 @@ Public Class FabSchedule
                         ' mso-number-format:\@ makes Excel read every cell as text, so values keep
                         ' leading zeros and are not turned into numbers or dates.
                         htw.WriteLine("<style> TD { mso-number-format:\@; } </style> ")
-                        ' AppendText adds to an existing file. Because the name changes only once
-                        ' per day, a second mail export on the same day is written after the first
-                        ' one in the same file.
+                        ' The name is new for each export, so AppendText creates the file.
                         Dim writer As StreamWriter = File.AppendText(path & FileName)
                         ' A GridView created here has no Page, so rendering it does not require a
                         ' server form.

@@ -25,6 +25,13 @@ Public Class FabTests
         Assert.Contains("alt=""CU PRODUCTIVITY""", web.Html)
         Assert.Contains("title=""" & Date.Today.AddDays(-1).ToString("MM/dd/yyyy") & ", 900 Pieces""", web.Html)
         Assert.Equal("0.00", web.Text("lblYrDt"))
+
+        ' Unchecking a checked node goes back to SM: its title and its figures.
+        Dim cuBox = Regex.Match(web.Html, "name=""([^""]+)"" type=""checkbox""[^>]*/><a[^>]*>CU<").Groups(1).Value
+        web.Post(cuBox, "on")
+        web.Post(cuBox, Nothing)
+        Assert.Contains("alt=""SM PRODUCTIVITY""", web.Html)
+        Assert.Contains("title=""" & d & ", 500 Pieces""", web.Html)
     End Sub
 
     <Fact>
@@ -89,11 +96,15 @@ Public Class FabTests
             End If
         Next
 
-        web.Post("ImgSendMail.x", "1", "ImgSendMail.y", "1")
-        Dim file = "FabSchedule_" & Date.Now.ToString("MM_dd_yyyy") & ".xls"
-        Assert.Contains("SendMail.aspx?filename=" & file & "&Flag=2", web.Html)
-        Assert.Contains("Q2C-16-006", IO.File.ReadAllText(IO.Path.Combine(AppDir, "Pdf", file)))
-        IO.File.Delete(IO.Path.Combine(AppDir, "Pdf", file))
+        ' Each mail export writes a file of its own that holds its table once.
+        Dim files As New List(Of String)
+        For i = 0 To 1
+            web.Post("ImgSendMail.x", "1", "ImgSendMail.y", "1")
+            files.Add(Regex.Match(web.Html, "SendMail.aspx\?filename=(FabSchedule_" & Date.Now.ToString("MM_dd_yyyy") & "\w*\.xls)&Flag=2").Groups(1).Value)
+            Assert.Single(Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(AppDir, "Pdf", files(i))), ">Q2C-16-006<").Cast(Of Match)())
+        Next
+        Assert.NotEqual(files(0), files(1))
+        files.ForEach(Sub(f) IO.File.Delete(IO.Path.Combine(AppDir, "Pdf", f)))
 
         web.Post("__EVENTTARGET", web.Name("rdbMetalList"), "rdbMetalList", "2")
         web.Post("__EVENTTARGET", web.Name("chkRCV"), "chkRCV", "on")
